@@ -1,0 +1,53 @@
+Partial Class frm_GPSTrack
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents lblTrackSpeed As System.Windows.Forms.Label
+    Friend WithEvents webMap As System.Windows.Forms.WebBrowser
+    Friend WithEvents lblPicShowTime As System.Windows.Forms.Label
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents TrackBarZoom As System.Windows.Forms.TrackBar
+    Friend WithEvents TransparentPictureBox1 As iDiary4D.TransparentPictureBox
+    Friend WithEvents TransparentPictureBox2 As iDiary4D.TransparentPictureBox
+    Friend WithEvents pic1 As System.Windows.Forms.PictureBox
+    Friend WithEvents pic2 As System.Windows.Forms.PictureBox
+    Friend WithEvents panTrackControl As System.Windows.Forms.Panel
+    Friend WithEvents btnStop As System.Windows.Forms.Button
+    Friend WithEvents TrackSpeed As System.Windows.Forms.TrackBar
+    Friend WithEvents btnPlay As System.Windows.Forms.Button
+    Friend WithEvents btnPause As System.Windows.Forms.Button
+    Friend WithEvents pic_run As System.Windows.Forms.PictureBox
+    Friend WithEvents chkShowPic As System.Windows.Forms.CheckBox
+    Public WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents pic0 As System.Windows.Forms.PictureBox
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents LabelLoading As System.Windows.Forms.Label
+    Friend WithEvents PicLoading As System.Windows.Forms.PictureBox
+    Friend WithEvents Timer2 As System.Windows.Forms.Timer
+    Friend WithEvents RangeBar1 As Zzzz.ZzzzRangeBar
+    Friend WithEvents lblStartTime As System.Windows.Forms.Label
+    Friend WithEvents lblEndTime As System.Windows.Forms.Label
+    Friend WithEvents btn_closeGPS4 As System.Windows.Forms.Button
+    Friend WithEvents PanelInfo As System.Windows.Forms.Panel
+    Friend WithEvents GroupBoxInfo As System.Windows.Forms.GroupBox
+    Friend WithEvents LabInfo4 As System.Windows.Forms.Label
+    Friend WithEvents AxWindowsMediaPlayer1 As AxWMPLib.AxWindowsMediaPlayer
+    Friend WithEvents LabInfo3 As System.Windows.Forms.Label
+    Friend WithEvents LabInfo2 As System.Windows.Forms.Label
+    Friend WithEvents PictureBoxInfo As System.Windows.Forms.PictureBox
+    Friend WithEvents LabInfo1 As System.Windows.Forms.Label
+    Friend WithEvents CloseInfo As System.Windows.Forms.Button
+    Friend WithEvents Timer3 As System.Windows.Forms.Timer
+    Friend WithEvents BtnRoomIn As System.Windows.Forms.Button
+    Friend WithEvents BtnRoomOut As System.Windows.Forms.Button
+    Friend WithEvents TrackFileShowLimit As System.Windows.Forms.TrackBar
+    Friend WithEvents lblGPSTimeInfo As System.Windows.Forms.Label
+    Friend WithEvents btnBack As System.Windows.Forms.Button
+    Friend WithEvents btnAutoEdit As System.Windows.Forms.Button
+    Friend WithEvents panelMap As System.Windows.Forms.Panel
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents btnHideShow As System.Windows.Forms.Button
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,5 @@
+Partial Class frm_GPSTrack
+    Inherits System.Windows.Forms.Form
+
+
+End Class

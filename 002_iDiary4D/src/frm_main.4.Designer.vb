@@ -1,0 +1,55 @@
+Partial Class frm_main
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ToolStrip4 As System.Windows.Forms.ToolStrip
+    Friend WithEvents btnProjAdd As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnProjEdit As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnProjDel As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripMap As System.Windows.Forms.ToolStrip
+    Friend WithEvents txtSearchWord As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents btnSearch As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TabDataCtrl As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage5 As System.Windows.Forms.TabPage
+    Friend WithEvents ToolStrip6 As System.Windows.Forms.ToolStrip
+    Friend WithEvents btnAllHistory As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnSearchHistory As System.Windows.Forms.ToolStripButton
+    Friend WithEvents lblWebLink As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents tsFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ts_ImportFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ts_ExportFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ts_ImportGPSData As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ts_ExportGPSData As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator13 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ts_UploadToPLRS As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ts_FileShare As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator14 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnLogin As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnLogout As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ts_End As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsView As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ts_ShowFileType As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ts_AllFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator15 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ts_GPSFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ts_NoGPSFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ts_GPSFileModify As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator16 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ts_TimeFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ts_NoTimeFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ts_TimeFileModify As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator17 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ts_MySchedule As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ts_NotMySchedule As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ts_selectDC As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsSet As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ts_SetPTR As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsTool As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ts_SYSBackup As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ts_SYSRestore As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator18 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ts_UserManage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ts_UserAdd As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ts_EditPass As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ts_ResetPass As System.Windows.Forms.ToolStripMenuItem
+End Class

@@ -1,0 +1,55 @@
+Partial Class frm_main
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents f_paste As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ContextMenuStripForDir As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents menu_DelDir As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menu_EditDir As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menu_AddDir As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menu_PasteFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator30 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents f_Import As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ContextMenuStripForProj As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents menu_ProjAdd As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menu_ProjEdit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menu_ProjDel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator33 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents menu_ProjPaste As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ts_PTRManage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ProgressBar2 As System.Windows.Forms.ProgressBar
+    Friend WithEvents ProgressBar3 As System.Windows.Forms.ProgressBar
+    Friend WithEvents TPIC0 As iDiary4D.TransparentPictureBox
+    Friend WithEvents ToolStripButton4 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnDIY As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripDIY As System.Windows.Forms.ToolStrip
+    Friend WithEvents btnDIYAdd As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnDIYClass As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents lblDIYClass As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents imgDIYClass As System.Windows.Forms.ToolStripButton
+    Friend WithEvents txtDiy As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents btnDIYUndo As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnDIYRedo As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator34 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents lblCID As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents ToolStripGPS As System.Windows.Forms.ToolStrip
+    Friend WithEvents btn_undo As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btn_redo As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btn_restore As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnEdit As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnEditMode As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents editmode_1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents editmode_2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents editmode_3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents editmode_4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents editmode_5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents editmode_6 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents editmode_7 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator35 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnDrawLine As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnShowAll As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnShowTimeAltChart As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnShowTimeSpeedChart As System.Windows.Forms.ToolStripButton
+    Friend WithEvents PanelGPS_Section As System.Windows.Forms.Panel
+    Friend WithEvents lblStartTime2 As System.Windows.Forms.Label
+    Friend WithEvents lblStartTime As System.Windows.Forms.Label
+End Class

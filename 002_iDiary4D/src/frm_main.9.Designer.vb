@@ -1,0 +1,52 @@
+Partial Class frm_main
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ShowFileWithTimeDataToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ShowFileWithAlteredTimeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ShowFileWOTimeDataToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator41 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ShowFileOfMyTripToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ShowFileNotMyTripToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator42 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ShowLinkedFileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ShowFileNotLinkedToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btn_SetCoverFile As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolTipProj As System.Windows.Forms.ToolTip
+    Friend WithEvents panelFileList As System.Windows.Forms.Panel
+    Friend WithEvents picFileList_left As System.Windows.Forms.PictureBox
+    Friend WithEvents picFileList_right As System.Windows.Forms.PictureBox
+    Friend WithEvents panelFileList_FileArea As System.Windows.Forms.Panel
+    Friend WithEvents picFileList_close As System.Windows.Forms.PictureBox
+    Friend WithEvents fileList_New As System.Windows.Forms.Panel
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents lblUserID As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnExportGPS As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator43 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnOpenGPSData As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator44 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator45 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnTimeAdjust As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnTimeRestore As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnClearGPS As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnDelFile As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator46 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnMergeGPSData As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnSeperateGPS As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnDelGPSData As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator47 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnSYSBackup As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnSYSRestore As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnFileMergeGPS As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator49 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator50 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator48 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents btnMaxMap As System.Windows.Forms.PictureBox
+    Friend WithEvents menu_ShareDir As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnShareDir As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnShareCancel As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents TreeViewSearch As System.Windows.Forms.TreeView
+    Friend WithEvents PanelSearch As System.Windows.Forms.Panel
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+End Class
