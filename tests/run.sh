@@ -8,12 +8,14 @@ rm -rf "$out"; mkdir -p "$out"
 projects="tests/Message.Tests/Message.Tests.vbproj"
 [ -f tests/iDiary4D.Tests/iDiary4D.Tests.vbproj ] && projects="$projects tests/iDiary4D.Tests/iDiary4D.Tests.vbproj"
 for p in $projects; do dotnet build "$p" -c Release -nologo -v q; done
-runner=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
+runner=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472)
 set +e
 for p in $projects; do
   n=$(basename "$p" .vbproj)
   dir=$(dirname "$p")/bin/Release/net48
-  (cd "$dir" && xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "$n.dll" -parallel none -noshadow -xml "$OLDPWD/$out/$n.xml")
+  # The runner sits beside the tests, so that Application.StartupPath is the programs' own folder.
+  cp -n "$runner"/* "$dir"/
+  (cd "$dir" && xvfb-run -a -s "-screen 0 1280x1024x24" mono xunit.console.exe "$n.dll" -parallel none -noshadow -xml "$OLDPWD/$out/$n.xml")
 done
 python3 - "$out" <<'PY'
 import glob, sys, xml.etree.ElementTree as ET
