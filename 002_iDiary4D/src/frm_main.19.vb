@@ -6,7 +6,7 @@ Imports ZzzzRangeBar
 Imports Microsoft.WindowsAPICodePack
 Imports Microsoft.WindowsAPICodePack.Taskbar
 Imports System.Drawing.Imaging
-Imports Interop.PTRDownloaderEXE
+Imports PTRDownloaderEXE
 
 Partial Public Class frm_main
     Inherits System.Windows.Forms.Form

@@ -1,7 +1,7 @@
 Imports Microsoft.Office.Interop.PowerPoint
 Imports System.Runtime.InteropServices.Marshal
 Imports Microsoft.Win32 'For SystemEvent
-Imports Interop.PTRDownloaderEXE
+Imports PTRDownloaderEXE
 Imports System.Drawing.Drawing2D
 Imports System.Drawing.Text
 Imports System.Math
