@@ -378,7 +378,7 @@ Partial Module Module1
         builder = New SQLiteConnectionStringBuilder
 
 
-        builder.DataSource = Application.StartupPath & "\" & SDB_File
+        builder.DataSource = (Application.StartupPath & "\" & SDB_File).Replace("\"c, IO.Path.DirectorySeparatorChar)
         ' connSysDB must already be an instance; it is declared but never created in this module.
         connSysDB.ConnectionString = builder.ToString
         connSysDB.Open()
@@ -400,7 +400,7 @@ Partial Module Module1
         builder = New SQLiteConnectionStringBuilder
 
 
-        builder.DataSource = Application.StartupPath & "\User\" & ShareUserID & "\DB\" & UDB_File
+        builder.DataSource = (Application.StartupPath & "\User\" & ShareUserID & "\DB\" & UDB_File).Replace("\"c, IO.Path.DirectorySeparatorChar)
 
         connShareUserDB.ConnectionString = builder.ToString
         connShareUserDB.Open()
@@ -422,7 +422,7 @@ Partial Module Module1
         builder = New SQLiteConnectionStringBuilder
 
 
-        builder.DataSource = Application.StartupPath & "\User\" & UserID & "\DB\" & UDB_File
+        builder.DataSource = (Application.StartupPath & "\User\" & UserID & "\DB\" & UDB_File).Replace("\"c, IO.Path.DirectorySeparatorChar)
 
         connUserDB.ConnectionString = builder.ToString
         connUserDB.Open()

@@ -153,23 +153,10 @@ Partial Module Module1
         <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=MAX_PATH)> Public szDisplayName As String
         <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=80)> Public szTypeName As String
     End Structure
-    Public Declare Function WritePrivateProfileString Lib "kernel32" _
-    Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, _
-    ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
-    ''' <summary>
-    ''' This is the ANSI variant. lpReturnedString must already hold at least nSize characters for
-    ''' the result to be written into.
-    ''' </summary>
-    Public Declare Function GetPrivateProfileString Lib "kernel32" _
-    Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, _
-    ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, _
-    ByVal nSize As Integer, ByVal lpFileName As String) As Integer
     Public ErrRpt As Boolean
     Public YR() As String
     Public TL_YR() As String
     Public Declare Function OpenIcon Lib "user32" (ByVal hwnd As Long) As Long
-
-    Public Declare Auto Function SHGetFileInfo Lib "shell32.dll" (ByVal pszPath As String, ByVal dwFileAttributes As Integer, ByRef psfi As SHFILEINFO, ByVal cbFileInfo As Integer, ByVal uFlags As Integer) As IntPtr
 
     Public mapLayerMax As Integer = 19
     Public mapLayerDiff As Integer = 0

@@ -11,9 +11,6 @@ Public Class frm_ImportAlert
     Dim totalALLTransFileSize As Long = 0
 
     '-----------------------------------------------進度相關資訊
-    Private Declare Auto Function CopyFileEx Lib "kernel32.dll" Alias "CopyFileEx" (ByVal lpExistingFileName As String, _
-        ByVal lpNewFileName As String, ByVal lpProgressRoutine As CopyProgressRoutine, ByVal lpData As Int32, _
-        ByVal lpBool As Int32, ByVal dwCopyFlags As Int32) As Int32
     Const PROGRESS_CANCEL = 1
     ''' <summary>
     ''' With this flag the copy fails, and CopyFileEx returns 0, when the destination file already

@@ -323,10 +323,6 @@ Public Class frm_ImportFile
         <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=80)> Public szTypeName As String
     End Structure
 
-    Private Declare Auto Function SHGetFileInfo Lib "shell32.dll" (ByVal pszPath As String, _
-    ByVal dwFileAttributes As Integer, ByRef psfi As SHFILEINFO, ByVal cbFileInfo As Integer, _
-    ByVal uFlags As Integer) As IntPtr
-
     Const SHGFI_ICON As Integer = &H100 'get icon 
     Const SHGFI_SMALLICON As Integer = &H1 ' get small icon 
     Const SHGFI_LARGEICON As Integer = &H0    ' get large icon 

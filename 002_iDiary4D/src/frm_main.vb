@@ -35,14 +35,6 @@ Partial Public Class frm_main
     ''' in a Finally block.
     ''' </summary>
     Private Declare Function LockWindowUpdate Lib "user32" (ByVal hwndLock As Long) As Long
-    ''' <summary>
-    ''' Declare Auto binds to the Unicode CopyFileExW entry point on Windows NT-based systems, so
-    ''' path strings are marshalled as UTF-16 and non-ASCII file names keep their characters. The
-    ''' call blocks until the copy ends and returns zero on failure, including when the progress
-    ''' routine cancels. Declare statements record the last Win32 error, so Err.LastDllError holds
-    ''' the reason right after a zero result.
-    ''' </summary>
-    Private Declare Auto Function CopyFileEx Lib "kernel32.dll" (ByVal lpExistingFileName As String, ByVal lpNewFileName As String, ByVal lpProgressRoutine As CopyProgressRoutine, ByVal lpData As Integer, ByVal lpBool As Integer, ByVal dwCopyFlags As Integer) As Integer
     Dim timerFolderPath As String
     Dim routeDistance As Double
     Dim avgPointSpan As Double
