@@ -153,19 +153,6 @@ Partial Module Module1
         ReDim Preserve a(UBound(a) - 1)
     End Sub
 
-    Structure SHFILEINFO
-        Public hIcon As IntPtr
-        Public iIcon As Integer
-        Public dwAttributes As Integer
-        ''' <summary>
-        ''' Field order and these fixed sizes must match the Win32 SHFILEINFO layout.
-        ''' </summary>
-        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=260)> _
-        Public szDisplayName As String
-        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=80)> _
-        Public szTypeName As String
-    End Structure
-
 
     Public Sub ViewDocInWebbrowser(ByVal filename As String, ByVal Otype As String, ByVal Source As String)
         Dim savepath As String

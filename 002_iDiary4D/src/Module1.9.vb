@@ -443,7 +443,7 @@ Partial Module Module1
                          & "Error Code :" & ErrCode
         Call ErrorReport(ErrMsg)
     End Sub
-    Public Function getUtcOffset(ByVal myTZI As TimeZoneInfo, ByVal myTime As Date) As Double
+    Public Function getUtcOffset(ByVal myTZI As TimeZone, ByVal myTime As Date) As Double
         Tzi = myTZI
         Dim daylightTime As DaylightTime = Tzi.GetDaylightChanges(myTime.Year)
 
@@ -452,10 +452,10 @@ Partial Module Module1
         ' The comparison is strict, so the exact start and end instants count as standard time.
         If startDate > daylightTime.Start And startDate < daylightTime.End Then
             '    ' Daylight saving.
-            Return Tzi.CurrentUtcOffset.TotalHours
+            Return Tzi.GetUtcOffset(startDate).TotalHours
         Else
             '    ' Standard time.
-            Return Tzi.StandardUtcOffset.TotalHours
+            Return Tzi.GetUtcOffset(startDate).TotalHours
         End If
 
 

@@ -41,7 +41,7 @@ Partial Module Module1
     Public ritiPTR As New PTRDownloaderEXE.PTRDownloader
     Public StartUpdate As Boolean = False
     Public NotOpened As Boolean = True
-    Public Tzi As TimeZoneInfo = TimeZoneInfo.CurrentTimeZone
+    Public Tzi As TimeZone = TimeZone.CurrentTimeZone
 
     Public CID As String
     Public PID As String
@@ -99,6 +99,7 @@ Partial Module Module1
     Public Const SHGFI_ICON = &H100
     Public Const SHGFI_SMALLICON = &H1
     Public Const SHGFI_LARGEICON = &H0
+    Public Const SHGFI_OVERLAYINDEX = &H40
     Public Const MAX_PATH = 260
 
     Public coverStartRecTime() As Date
@@ -299,7 +300,7 @@ Partial Module Module1
     ''' This line must stay above CurrentTimeZone, which reads it during initialization.
     ''' </summary>
     Public TimeZoneLocal As TimeZoneInformation = TimeZoneInformation.CurrentTimeZone
-    Public CurrentTimeZoneName As String = TimeZoneInfo.CurrentTimeZone.ToString
+    Public CurrentTimeZoneName As String = TimeZoneLocal.ToString
     Public currentNow As Date = Now
     ''' <summary>
     ''' This offset is measured once, when the module loads. A daylight-saving change during the run

@@ -777,7 +777,7 @@ Public Class frm_MergeProcess
             For Each zone As TimeZoneInformation In tz
                 If zone.ToString = cboTimeZoneList.Text Then
                     ' Only the standard bias is used here; no daylight value is read.
-                    frm_main.TimeZoneForFile = zone.StandardBias
+                    frm_main.TimeZoneForFile = -zone.StandardBias / 60
                     SelTimeZone = zone.StandardName
                     Exit For
                 End If
