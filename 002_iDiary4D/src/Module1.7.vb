@@ -370,6 +370,35 @@ Partial Module Module1
 
     End Function
 
+    ''' <summary>
+    ''' The overloads below run SQL whose values are given apart and bound to @p0, @p1, ... in
+    ''' order, and then set the database file ReadOnly as the plain ones do.
+    ''' </summary>
+    Private Function ExecuteSQLWithValues(ByVal conn As SQLiteConnection, ByVal sql As String, ByVal values() As Object) As DataTable
+        Dim cmd As New SQLiteCommand(sql, conn)
+        For i As Integer = 0 To values.Length - 1
+            cmd.Parameters.AddWithValue("@p" & i, values(i))
+        Next
+        Dim dt As New DataTable
+        dt.Load(cmd.ExecuteReader())
+        Return dt
+    End Function
+
+    Public Function UDB_ExecuteSQL(ByVal sql As String, ByVal ParamArray values() As Object) As DataTable
+        UDB_ExecuteSQL = ExecuteSQLWithValues(connUserDB, sql, values)
+        IO.File.SetAttributes(Application.StartupPath & "\User\" & UserID & "\DB\" & UDB_File, IO.FileAttributes.ReadOnly)
+    End Function
+
+    Public Function UDBShare_ExecuteSQL(ByVal sql As String, ByVal shareUserID As String, ByVal ParamArray values() As Object) As DataTable
+        UDBShare_ExecuteSQL = ExecuteSQLWithValues(connShareUserDB, sql, values)
+        IO.File.SetAttributes(Application.StartupPath & "\User\" & shareUserID & "\DB\" & UDB_File, IO.FileAttributes.ReadOnly)
+    End Function
+
+    Public Function SDB_ExecuteSQL(ByVal sql As String, ByVal ParamArray values() As Object) As DataTable
+        SDB_ExecuteSQL = ExecuteSQLWithValues(connSysDB, sql, values)
+        IO.File.SetAttributes(Application.StartupPath & "\" & SDB_File, IO.FileAttributes.ReadOnly)
+    End Function
+
 
     Public Sub SysDBConnection()
         SDB_File = "SysDB.db"

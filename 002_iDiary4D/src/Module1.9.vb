@@ -16,6 +16,7 @@ Partial Module Module1
 #Region "Public Parameter"
 
     Public garvoviaPTR As PTRDownloaderEXE.PTRDownloader
+    Public telneLio As New PTRDownloaderEXE.PTRDownloader
 
 #End Region
 
@@ -515,5 +516,26 @@ Partial Module Module1
         Dim sn As String = objs.InstancesOf(devCls)(dev).SerialNumber.ToString().Trim
         Return sn
     End Function
+    ''' <summary>
+    ''' Reverses Coord_EnCode of frm_ExportGPS: undoes * 31 + 17, then drops the random digit on
+    ''' each side and keeps the sign. For example 96785.67 gives "3121.57", which gives 121.5.
+    ''' </summary>
+    Public Function Coord_DeCode(ByVal coord As Double) As Double
+        Dim strCoord As String
+        Dim sign As Integer = 1
+        If coord < 0 Then sign = -1
+        strCoord = Trim(CStr((Math.Abs(coord) - 17) / 31))
+        strCoord = Mid(strCoord, 2, Len(strCoord) - 2)
+        Return sign * Val(strCoord)
+    End Function
+    ''' <summary>
+    ''' Sets key to value under HKEY_CURRENT_USER\Software\(product name)\section, creating the key if
+    ''' it is missing.
+    ''' </summary>
+    Public Sub CreateRegKey(ByVal section As String, ByVal key As String, ByVal value As String)
+        Using regKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\" & Application.ProductName & "\" & section)
+            regKey.SetValue(key, value)
+        End Using
+    End Sub
 
 End Module

@@ -339,7 +339,7 @@ Partial Module ModulePTR
                 Case 3
                     ' 找不到前面一點，也找不到後面一點，只有秀通知，沒有資料可以取代
                     If frm_main.ts_FlagNoticeOpen.Checked = True Then
-                        MsgBox(CStr(dNewTime.AddHours(CDouble(dtNoXY.Rows(i2).Item("TimeZone")))) & vbCrLf & vbCrLf & My.Resources.String0396, MsgBoxStyle.Exclamation, My.Resources.String0397)
+                        MsgBox(CStr(dNewTime.AddHours(CDbl(dtNoXY.Rows(i2).Item("TimeZone")))) & vbCrLf & vbCrLf & My.Resources.String0396, MsgBoxStyle.Exclamation, My.Resources.String0397)
                     End If
             End Select
             ' Only states 0–2 write. Points in state 3 stay without X and are selected again on
@@ -529,7 +529,7 @@ Partial Module ModulePTR
                         Case 3
                             ' 找不到前面一點，也找不到後面一點，只有秀通知，沒有資料可以取代
                             If frm_main.ts_FlagNoticeOpen.Checked = True Then
-                                MsgBox(CStr(dNewTime.AddHours(CDouble(dtNoXY.Rows(i).Item("TimeZone")))) & vbCrLf & vbCrLf & My.Resources.String0396, MsgBoxStyle.Exclamation, My.Resources.String0397)
+                                MsgBox(CStr(dNewTime.AddHours(CDbl(dtNoXY.Rows(i).Item("TimeZone")))) & vbCrLf & vbCrLf & My.Resources.String0396, MsgBoxStyle.Exclamation, My.Resources.String0397)
                             End If
                     End Select
                     If check_sql < 3 Then

@@ -114,7 +114,7 @@ Partial Public Class frm_FileTimeFix
             ListViewGPSData.Items(i).SubItems.Add(Format(EndDate, "yy/MM/dd HH:mm:ss"))
         Next
 
-        FocusGPSHistory()
+        frm_main.FocusGPSHistory(ListViewGPSData)
         OpenGPSData()
     End Sub
 

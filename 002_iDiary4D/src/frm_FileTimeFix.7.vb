@@ -563,6 +563,43 @@ Partial Public Class frm_FileTimeFix
         Return ts
     End Function
 
+    ''' <summary>
+    ''' Shows the recorded time of the selected file as its fixed time and, through getDateDiff,
+    ''' the distance of the picked time from it.
+    ''' </summary>
+    Private Sub setFixedTime()
+        lblFixedTime.Text = Format(origFileTime.Value, "yyyy/MM/dd HH:mm:ss")
+        getDateDiff()
+    End Sub
+
+    ''' <summary>
+    ''' Splits the shift from the recorded time (origFileTime) to the picked time (txtSDate) into
+    ''' calendar years, months, days, hours, minutes and seconds, all with the sign of the shift.
+    ''' For example 2012/01/31 10:00:00 to 2013/03/01 09:00:00 gives 1 year, 1 month, 0 days and
+    ''' 23 hours; the way back gives the same values negative.
+    ''' </summary>
+    Private Sub getDateDiff()
+        Dim fromTime As Date = origFileTime.Value
+        Dim toTime As Date = txtSDate.Value
+        Dim sign As Integer = 1
+        If toTime < fromTime Then
+            sign = -1
+            fromTime = txtSDate.Value
+            toTime = origFileTime.Value
+        End If
+        ' The month count ignores the days, so it is one too many when the day and time of the
+        ' later date come before those of the earlier one.
+        Dim months As Integer = getMonthSpan_bk(fromTime, toTime)
+        If fromTime.AddMonths(months) > toTime Then months -= 1
+        Dim rest As TimeSpan = toTime.Subtract(fromTime.AddMonths(months))
+        txtYear.Value = sign * (months \ 12)
+        txtMonth.Value = sign * (months Mod 12)
+        txtDay.Value = sign * rest.Days
+        txtHour.Value = sign * rest.Hours
+        txtMin.Value = sign * rest.Minutes
+        txtSec.Value = sign * rest.Seconds
+    End Sub
+
     Private Sub txtSDate_ValueChanged(sender As Object, e As EventArgs) Handles txtSDate.ValueChanged
         ' getDateDiff runs only when chk was 0 on entry, and chk always returns to 0. A
         ' ValueChanged raised again while getDateDiff runs sees chk = 2 and is skipped, which

@@ -57,7 +57,7 @@ Partial Public Class frm_FileTimeFix
     Private WithEvents BtnMap As System.Windows.Forms.Button
     Private WithEvents TimerMapUpdate As System.Windows.Forms.Timer
     Private WithEvents BtnReDraw As System.Windows.Forms.Button
-    Private WithEvents BtnLang As System.Windows.Forms.Button
+    Friend WithEvents BtnLang As System.Windows.Forms.Button
 
 #Region "variable declaration"
     Dim networkOK As Boolean = True

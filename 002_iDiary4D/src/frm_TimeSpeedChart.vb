@@ -175,7 +175,7 @@ Public Class frm_TimeSpeedChart
     Private Sub Chart1_CursorPositionChanging(ByVal sender As Object, ByVal e As System.Windows.Forms.DataVisualization.Charting.CursorEventArgs) Handles Chart1.CursorPositionChanging
         If e.Axis.Name = Chart1.ChartAreas("ChartArea1").AxisX.Name Then
             ' Update the call-out's label text to the cursor's position on the axis
-            calloutAnnotation.Text = CType(DateTime.FromOADate(e.NewPosition), [Date])
+            calloutAnnotation.Text = CType(DateTime.FromOADate(e.NewPosition), Date)
             ' The callout is hidden while the cursor moves, and its text is replaced on the next
             ' click.
             calloutAnnotation.Visible = False

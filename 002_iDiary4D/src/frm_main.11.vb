@@ -888,6 +888,14 @@ SetFileXY:
 
     End Sub
 
+    ''' <summary>
+    ''' Links the file record to a GPS track again after its time changed, as
+    ''' addFiledataToGPSDataAuto does, offering FX/FY as the file's own position.
+    ''' </summary>
+    Public Sub addFiledataToGPSData(ByVal FileDT As DataTable, ByVal FX As String, ByVal FY As String)
+        addFiledataToGPSDataAuto(FileDT, FX, FY, False)
+    End Sub
+
 
 #End Region
 

@@ -409,19 +409,19 @@ Partial Public Class frm_main
                                         ' 999 only the last three digits are kept, so tags repeat.
                                         UpdateStr = UpdateStr & "update GPSData" & yStr &
                                          " set X=X+" & Moving_X & ",Y=Y+" & Moving_Y &
-                                         ",IfModify=IfModify||'*" & Right("00" & UndoIndex, 3) &
+                                         ",IfModify=IfModify||'*" & Strings.Right("00" & UndoIndex, 3) &
                                          "', Source = 51" &
                                              " where GPSTime = '" & CDate(SelectRows(j)("GPSTime")).ToString("s") & "'; "
                                     Else
                                         UpdateStr = UpdateStr & "update GPSData" & yStr &
                                             " set X=X+" & Moving_X & ",Y=Y+" & Moving_Y &
-                                            ",IfModify=IfModify||'*" & Right("00" & UndoIndex, 3) &
+                                            ",IfModify=IfModify||'*" & Strings.Right("00" & UndoIndex, 3) &
                                             "' where GPSTime = '" & CDate(SelectRows(j)("GPSTime")).ToString("s") & "'; "
                                     End If
                                 Else
                                     UpdateStr = UpdateStr & "update GPSData" & yStr &
                                            " set X=X+" & Moving_X & ",Y=Y+" & Moving_Y &
-                                           ",IfModify=IfModify||'*" & Right("00" & UndoIndex, 3) &
+                                           ",IfModify=IfModify||'*" & Strings.Right("00" & UndoIndex, 3) &
                                            "' where GPSTime = '" & CDate(SelectRows(j)("GPSTime")).ToString("s") & "'; "
                                 End If
 
@@ -441,7 +441,7 @@ Partial Public Class frm_main
                             ' table in YR.
                             yStr = NextSelectTime.ToString("s").Substring(0, 4)
                             UpdateStr = "update GPSData" & yStr & " set X=X+" & Moving_X & ",Y=Y+" & Moving_Y &
-                                    ",IfModify=IfModify||'*" & Right("00" & UndoIndex, 3) &
+                                    ",IfModify=IfModify||'*" & Strings.Right("00" & UndoIndex, 3) &
                                     "' where (X between " & WE_S & " and " & WE_E &
                                     ") and (Y between " & NS_E & " and " & NS_S &
                                     ") and " & IIf(EditMode = 7, " flag='L' and ", "") & GPSTimeQueryString & " and GPSTime='" & NextSelectTime.ToString("s") & "'" & Condition
@@ -472,7 +472,7 @@ Partial Public Class frm_main
                             UpdateStr = UpdateStr & "update GPSData" & YR(i) &
                              " set X=X+" & -1 * Moving_X & ",Y=Y+" & -1 * Moving_Y &
                              ",IfModify=substr(IfModify,1,length(IfModify)-4)" &
-                             " where (IfModify like '%" & "*" & Right("00" & UndoIndex, 3) & "%') and (X between " & WE_S + Moving_X & " and " & WE_E + Moving_X &
+                             " where (IfModify like '%" & "*" & Strings.Right("00" & UndoIndex, 3) & "%') and (X between " & WE_S + Moving_X & " and " & WE_E + Moving_X &
                              ") and (Y between " & NS_E + Moving_Y & " and " & NS_S + Moving_Y &
                              ") and " & IIf(EditMode = 7, " flag='L' and ", "") & GPSTimeQueryString & Condition & ";" & vbNewLine
 

@@ -45,9 +45,11 @@ Partial Public Class frm_main
         Return total_arr
 
     End Function
-    Public Sub FocusGPSHistory()
+    Public Sub FocusGPSHistory(Optional ByVal gpsList As ListView = Nothing)
         Dim i As Integer
         Dim tempid As String
+        ' Without a list given, the track list of this form is used.
+        If gpsList Is Nothing Then gpsList = ListViewGPSData
 
         If focusGPSID = "" Then Exit Sub
 
@@ -56,10 +58,10 @@ Partial Public Class frm_main
         ' selected, so several can be selected at once.
         tempid = ";" & focusGPSID
 
-        For i = 0 To ListViewGPSData.Items.Count - 1
-            If InStr(tempid, ";" & ListViewGPSData.Items(i).Name.ToString & ";") > 0 Then
-                ListViewGPSData.Items(i).Selected = True
-                ListViewGPSData.Items(i).EnsureVisible()
+        For i = 0 To gpsList.Items.Count - 1
+            If InStr(tempid, ";" & gpsList.Items(i).Name.ToString & ";") > 0 Then
+                gpsList.Items(i).Selected = True
+                gpsList.Items(i).EnsureVisible()
             End If
         Next
     End Sub
@@ -410,8 +412,8 @@ Partial Public Class frm_main
         End If
 
         ' Both values are parsed as hex, so "100" gives 256 and "8638" gives 34360.
-        usbPTR.ProductId = Integer.Parse("100", System.Globalization.NumberStyles.HexNumber)
-        usbPTR.VendorId = Integer.Parse("8638", System.Globalization.NumberStyles.HexNumber)
+        usb.ProductId = Integer.Parse("100", System.Globalization.NumberStyles.HexNumber)
+        usb.VendorId = Integer.Parse("8638", System.Globalization.NumberStyles.HexNumber)
 
         CreateRegKey("AP", "StartupPath", Application.StartupPath)
 

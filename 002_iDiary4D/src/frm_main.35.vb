@@ -129,7 +129,7 @@ Partial Public Class frm_main
                 ' The forward update appends "*" plus three digits, which is four characters, so
                 ' undo removes the last four. This holds only if this edit's tag is still the last
                 ' one on the row.
-                UndoString = UndoString & "Update GPSData" & sqUndo & " set X=" & ASB(i) & ",Y=" & BSB(i) & ",IfModify=substr(IfModify,1,length(IfModify)-4) where (IfModify like '%*" & Right("00" & UndoIndex, 3) & "%') and (GPSTime='" & HisTime.ToString("s") & "');" & vbCrLf
+                UndoString = UndoString & "Update GPSData" & sqUndo & " set X=" & ASB(i) & ",Y=" & BSB(i) & ",IfModify=substr(IfModify,1,length(IfModify)-4) where (IfModify like '%*" & Strings.Right("00" & UndoIndex, 3) & "%') and (GPSTime='" & HisTime.ToString("s") & "');" & vbCrLf
                 UndoString = UndoString & "Update ImportFileRec set X=" & ASB(i) & ",Y=" & BSB(i) & " where FileName='" & EscapeSqlText(SDR(i)("FileName")) & "' and PID='" & EscapeSqlText(SDR(i)("PID")) & "' ;"
 
             Next
@@ -155,7 +155,7 @@ Partial Public Class frm_main
                 ' Right("00" & UndoIndex, 3) pads to three digits: 7 gives "007" and 12 gives
                 ' "012". From 1000 upward it keeps only the last three digits, so 1007 also gives
                 ' "007".
-                sq = sq & "Update GPSData" & sqUndo & " set X=" & ASB(i) & ",Y=" & BSB(i) & ",IfModify=IfModify||'*" & Right("00" & UndoIndex, 3) & "' where GPSTime='" & HisTime.ToString("s") & "';" & vbCrLf
+                sq = sq & "Update GPSData" & sqUndo & " set X=" & ASB(i) & ",Y=" & BSB(i) & ",IfModify=IfModify||'*" & Strings.Right("00" & UndoIndex, 3) & "' where GPSTime='" & HisTime.ToString("s") & "';" & vbCrLf
                 sq = sq & "Update ImportFileRec set X=" & ASB(i) & ",Y=" & BSB(i) & " where FileName='" & EscapeSqlText(SDR(i)("FileName")) & "' and PID='" & EscapeSqlText(SDR(i)("PID")) & "' ;"
 
             Next
@@ -214,7 +214,7 @@ Partial Public Class frm_main
 
                 HisTime = SDR(i)("GPSTime")
                 sqUndo = HisTime.ToString("s").Substring(0, 4)
-                UndoString = UndoString & "Update GPSData" & sqUndo & " set X=" & ASB(i) & ",Y=" & BSB(i) & ",IfModify=substr(IfModify,1,length(IfModify)-4) where (IfModify like '%*" & Right("00" & UndoIndex, 3) & "%') and (GPSTime='" & HisTime.ToString("s") & "');" & vbCrLf
+                UndoString = UndoString & "Update GPSData" & sqUndo & " set X=" & ASB(i) & ",Y=" & BSB(i) & ",IfModify=substr(IfModify,1,length(IfModify)-4) where (IfModify like '%*" & Strings.Right("00" & UndoIndex, 3) & "%') and (GPSTime='" & HisTime.ToString("s") & "');" & vbCrLf
                 UndoString = UndoString & "Update ImportFileRec set X=" & ASB(i) & ",Y=" & BSB(i) & " where FileName='" & EscapeSqlText(SDR(i)("FileName")) & "' and PID='" & EscapeSqlText(SDR(i)("PID")) & "' ;"
             Next
             UndoString = UndoString & "COMMIT;" & vbCrLf
@@ -230,7 +230,7 @@ Partial Public Class frm_main
 
                 HisTime = SDR(i)("GPSTime")
                 sqUndo = HisTime.ToString("s").Substring(0, 4)
-                sq = sq & "Update GPSData" & sqUndo & " set X=" & ASB(i) & ",Y=" & BSB(i) & ",IfModify=IfModify||'*" & Right("00" & UndoIndex, 3) & "' where GPSTime='" & HisTime.ToString("s") & "';" & vbCrLf
+                sq = sq & "Update GPSData" & sqUndo & " set X=" & ASB(i) & ",Y=" & BSB(i) & ",IfModify=IfModify||'*" & Strings.Right("00" & UndoIndex, 3) & "' where GPSTime='" & HisTime.ToString("s") & "';" & vbCrLf
                 sq = sq & "Update ImportFileRec set X=" & ASB(i) & ",Y=" & BSB(i) & " where FileName='" & EscapeSqlText(SDR(i)("FileName")) & "' and PID='" & EscapeSqlText(SDR(i)("PID")) & "' ;"
 
             Next

@@ -351,7 +351,7 @@ ShowManual:
 
             Exit Sub
         End Try
-        myString = Split(Response, ",", , CompareMethod.Binary)
+        myString = Split(Response, ",", , Microsoft.VisualBasic.CompareMethod.Binary)
         RandomNum = Int(Rnd() * 10)
         If Not RandomNum > UBound(myString) Then
             Doc_URL = myString(RandomNum)

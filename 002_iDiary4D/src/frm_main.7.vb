@@ -64,7 +64,7 @@ Partial Public Class frm_main
             TreeViewDir.Nodes.Item(tmp.Rows(i)("DirKeyWord") & My.Resources.String0163).Nodes.Add(tmp.Rows(i)("DID"), tmp.Rows(i)("DirName") & " (" & recCount & ")")
             TreeViewDir.Nodes.Item(tmp.Rows(i)("DirKeyWord") & My.Resources.String0163).LastNode.ImageIndex = GP
             TreeViewDir.Nodes.Item(tmp.Rows(i)("DirKeyWord") & My.Resources.String0163).LastNode.SelectedImageIndex = GP
-            sql1 = "select * from ShareDir where  UserID = '" & Replace(UserID, "'", "''") & "' And DirName = '" & tmp.Rows(i)("DirName").ToString.Replace("'", "''") & "'"
+            sql1 = "select * from ShareDir where  UserID = '" & Strings.Replace(UserID, "'", "''") & "' And DirName = '" & tmp.Rows(i)("DirName").ToString.Replace("'", "''") & "'"
             tmp2 = SDB_ExecuteSQL(sql1)
             Dim treeviewExplanation As String = ""
             treeviewExplanation = My.Resources.String0001 & tmp.Rows(i)("DirName") & vbNewLine
@@ -79,7 +79,7 @@ Partial Public Class frm_main
         Next
         ' ShareUserID holds recipients as "*id;" entries, so this finds folders that other users
         ' share with the current user.
-        sql1 = "select * from ShareDir where  ShareUserID like '%*" & Replace(UserID, "'", "''") & ";%'"
+        sql1 = "select * from ShareDir where  ShareUserID like '%*" & Strings.Replace(UserID, "'", "''") & ";%'"
         tmp2 = SDB_ExecuteSQL(sql1)
 
         If tmp2.Rows.Count <> 0 Then
