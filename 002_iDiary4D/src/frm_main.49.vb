@@ -178,9 +178,14 @@ Partial Public Class frm_main
             MapComp = "googlemap"
         End If
         ' The first layer from the top whose view, less a 5-pixel margin, holds the whole box wins.
+        Dim fits As Boolean
         For i As Integer = mapLayerMax - 1 To 1 Step -1
-            If (MapComp = "map" AndAlso pWidth(i) * (TransparentPictureBox1.Width - 5) / 1024 > (MaxX - MinX) And pWidth(i) * (TransparentPictureBox1.Height - 5) / 1024 > (MaxY - MinY)) _
-                OrElse (MapComp <> "map" AndAlso pGWidth(i + mapLayerDiff) * (TransparentPictureBox1.Width - 5) / 1024 > (MaxX - MinX) And PixelToDegree(i, CenterY, (TransparentPictureBox1.Height - 5) / 2, "N") - PixelToDegree(i, CenterY, TransparentPictureBox1.Height / 2, "S") > (MaxY - MinY)) Then
+            If MapComp = "map" Then
+                fits = pWidth(i) * (TransparentPictureBox1.Width - 5) / 1024 > (MaxX - MinX) And pWidth(i) * (TransparentPictureBox1.Height - 5) / 1024 > (MaxY - MinY)
+            Else
+                fits = pGWidth(i + mapLayerDiff) * (TransparentPictureBox1.Width - 5) / 1024 > (MaxX - MinX) And PixelToDegree(i, CenterY, (TransparentPictureBox1.Height - 5) / 2, "N") - PixelToDegree(i, CenterY, TransparentPictureBox1.Height / 2, "S") > (MaxY - MinY)
+            End If
+            If fits Then
                 TrackbarZoom.Value = i
                 MapLayer = i
                 Exit For
@@ -446,14 +451,12 @@ Partial Public Class frm_main
     End Sub
 
     ''' <summary>
-    ''' Enables the commands on selected tracks when the GPS tab opens. Export stays off in std.
+    ''' Enables the commands on the tracks selected in the GPS list when its tab opens. Export
+    ''' stays off in std.
     ''' </summary>
     Private Sub enableGPSButtons()
         btnDelGPSData.Enabled = True
         ts_DelGPSData.Enabled = True
-        btnOpenGPSData.Enabled = True
-        ts_OpenGPSData.Enabled = True
-        btnGPS.Enabled = True
         If APVersion <> "std" Then
             btnExportGPS.Enabled = True
             ts_ExportGPSData.Enabled = True
@@ -461,14 +464,11 @@ Partial Public Class frm_main
     End Sub
 
     ''' <summary>
-    ''' Disables the commands on selected tracks when the GPS tab is left.
+    ''' Disables the commands on the tracks selected in the GPS list when its tab is left.
     ''' </summary>
     Private Sub disableGPSButtons()
         btnDelGPSData.Enabled = False
         ts_DelGPSData.Enabled = False
-        btnOpenGPSData.Enabled = False
-        ts_OpenGPSData.Enabled = False
-        btnGPS.Enabled = False
         btnExportGPS.Enabled = False
         ts_ExportGPSData.Enabled = False
     End Sub
