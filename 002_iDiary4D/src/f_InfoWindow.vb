@@ -3,6 +3,15 @@ Public Class f_InfoWindow
 
     Dim filename As String = ""
 
+    ''' <summary>
+    ''' The list whose files this window steps through; f_infoWindowFileFix gives frm_FileTimeFix's.
+    ''' </summary>
+    Protected Overridable ReadOnly Property fileList() As ListView
+        Get
+            Return frm_main.fileList
+        End Get
+    End Property
+
     Private Sub f_InfoWindow_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Dim fileINI As String = System.Windows.Forms.Application.StartupPath & "\User\" & UserID & "\plrs.ini"
 
@@ -67,9 +76,9 @@ Public Class f_InfoWindow
     Private Sub btnNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNext.Click
         ' Next stops at the last item, but chkFileIndex still runs to refresh the selection and
         ' buttons.
-        If CInt(txtFileIndex.Text) < frm_main.fileList.Items.Count Then
+        If CInt(txtFileIndex.Text) < fileList.Items.Count Then
             txtFileIndex.Text = (CInt(txtFileIndex.Text) + 1).ToString
-            filename = frm_main.fileList.Items(CInt(txtFileIndex.Text) - 1).Name
+            filename = fileList.Items(CInt(txtFileIndex.Text) - 1).Name
             UpdateControl()
         End If
         chkFileIndex()
@@ -82,19 +91,19 @@ Public Class f_InfoWindow
         btnPre.Enabled = True
         btnFirst.Enabled = True
 
-        frm_main.fileList.SelectedItems.Clear()
+        fileList.SelectedItems.Clear()
         ' txtFileIndex is 1-based, so "3" selects Items(2); the SelectedItems(0) reads below
         ' depend on this selection.
-        frm_main.fileList.Items(CInt(txtFileIndex.Text) - 1).Selected = True
-        frm_main.fileList.Items(CInt(txtFileIndex.Text) - 1).EnsureVisible()
-        frm_main.fileList.Focus()
+        fileList.Items(CInt(txtFileIndex.Text) - 1).Selected = True
+        fileList.Items(CInt(txtFileIndex.Text) - 1).EnsureVisible()
+        fileList.Focus()
 
         Dim isPublic As Boolean = False
 
         ' Items whose Name is numeric are not file paths, so their text is shown with line breaks
         ' replaced and the lookup is skipped.
-        If IsNumeric(frm_main.fileList.SelectedItems(0).Name) Then
-            lblFileName.Text = frm_main.fileList.SelectedItems(0).Text.Replace(vbCrLf, " ~ ")
+        If IsNumeric(fileList.SelectedItems(0).Name) Then
+            lblFileName.Text = fileList.SelectedItems(0).Text.Replace(vbCrLf, " ~ ")
             lblFileTime.Text = ""
             PictureBox1.Image = Nothing
             Me.UseWaitCursor = False
@@ -103,7 +112,7 @@ Public Class f_InfoWindow
 
         ' Name is a path whose last segment is the file name and whose parent folder is the PID,
         ' e.g. "...\1234\a.jpg" gives "a.jpg" and "1234".
-        Dim tStr As String = frm_main.fileList.SelectedItems(0).Name
+        Dim tStr As String = fileList.SelectedItems(0).Name
         Dim fileOrg As String = tStr.Substring(tStr.LastIndexOf("\"c) + 1)
 
         tStr = Microsoft.VisualBasic.Left(tStr, tStr.LastIndexOf("\"c))
@@ -128,7 +137,7 @@ Public Class f_InfoWindow
             frm_main.fileSelectStr = fileOrg & ";"
 
             ' The end-of-list buttons are disabled only when a matching record was found.
-            If CInt(txtFileIndex.Text) >= frm_main.fileList.Items.Count Then
+            If CInt(txtFileIndex.Text) >= fileList.Items.Count Then
                 btnNext.Enabled = False
                 btnLast.Enabled = False
             End If
@@ -145,9 +154,9 @@ Public Class f_InfoWindow
     ''' </summary>
     Private Sub btnLast_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLast.Click
         Try
-            filename = frm_main.fileList.Items((frm_main.fileList.Items.Count - 1)).Name
+            filename = fileList.Items((fileList.Items.Count - 1)).Name
             UpdateControl()
-            txtFileIndex.Text = frm_main.fileList.Items.Count.ToString
+            txtFileIndex.Text = fileList.Items.Count.ToString
             chkFileIndex()
         Catch ex As Exception
         End Try
@@ -156,14 +165,14 @@ Public Class f_InfoWindow
     Private Sub btnPre_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPre.Click
         If CInt(txtFileIndex.Text) > 1 Then
             txtFileIndex.Text = (CInt(txtFileIndex.Text) - 1).ToString
-            filename = frm_main.fileList.Items(CInt(txtFileIndex.Text) - 1).Name
+            filename = fileList.Items(CInt(txtFileIndex.Text) - 1).Name
             UpdateControl()
         End If
         chkFileIndex()
     End Sub
 
     Private Sub btnFirst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFirst.Click
-        filename = frm_main.fileList.Items(0).Name
+        filename = fileList.Items(0).Name
         UpdateControl()
         txtFileIndex.Text = "1"
         chkFileIndex()
@@ -171,7 +180,7 @@ Public Class f_InfoWindow
 
     Private Sub txtFileIndex_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtFileIndex.KeyDown
         If e.KeyCode = Keys.Enter Then
-            filename = frm_main.fileList.Items(CInt(txtFileIndex.Text) - 1).Name
+            filename = fileList.Items(CInt(txtFileIndex.Text) - 1).Name
             UpdateControl()
             chkFileIndex()
         End If
