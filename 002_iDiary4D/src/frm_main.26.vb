@@ -242,7 +242,7 @@ Partial Public Class frm_main
         End Try
     End Sub
     Private Sub PTRManageToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ts_PTRManage.Click
-        callForm(frm_PTRList, Me)
+        callForm(frm_PTRDownload, Me)
     End Sub
 
     Private Sub TPIC0_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TPIC0.MouseClick
