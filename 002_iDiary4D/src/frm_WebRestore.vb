@@ -50,7 +50,7 @@ Public Class frm_WebRestore
         '取出檔名為目錄名
         Dim DirName As String = OpenFileDialog1.FileName
         ' "C:\Backups\Trip.Set.WebBackup" gives "Trip.Set": only the last extension is dropped.
-        DirName = DirName.Substring(DirName.LastIndexOf("\") + 1)
+        DirName = IO.Path.GetFileName(DirName)
         DirName = Microsoft.VisualBasic.Left(DirName, DirName.LastIndexOf("."))
 
         ini = Application.StartupPath & "\User\" & UserID & "\File\" & DirName & "\plrs.ini"
@@ -115,7 +115,7 @@ Public Class frm_WebRestore
 
         ProgressBar1.Value = 0
         For i = 0 To Files.Length - 1
-            f = Files(i).Substring(Files(i).LastIndexOf("\") + 1)
+            f = IO.Path.GetFileName(Files(i))
             ' ini and xml files are metadata, not photos, and get no file record.
             If Not ((Microsoft.VisualBasic.Right(f.ToLower(), 4) = ".ini") Or (Microsoft.VisualBasic.Right(f.ToLower(), 4) = ".xml")) Then
                 sql1 = "select * from ImportFileRec where PID='" & SqlText(DirName) & "' and Filename='" & SqlText(f) & "'"
@@ -123,7 +123,10 @@ Public Class frm_WebRestore
                 ' Existing records are left untouched, so restoring the same archive twice adds no
                 ' duplicates.
                 If DT1.Rows.Count = 0 Then
-                    ImportDate = CDate(ChangeDateFormat(ReadJpgTime(Files(i))))
+                    ' A file without an EXIF time takes its file time, as the import does.
+                    Dim FileTimeStr As String = ReadJpgTime(Files(i))
+                    If FileTimeStr = "" Then FileTimeStr = Format(IO.File.GetLastWriteTime(Files(i)), "yyyy:MM:dd HH:mm:ss")
+                    ImportDate = CDate(ChangeDateFormat(FileTimeStr))
                     ' X takes lng and Y takes lat, each "0" when the ini has no entry.
                     sql2 = "Insert into ImportFileRec(PID,Filename,FileTime,X,Y) values ( '" & SqlText(DirName) & "','" & SqlText(f) & "','" & ImportDate.ToString("s") & "','" & SqlText(GetINIKey(f, "lng", "0", ini)) & "','" & SqlText(GetINIKey(f, "lat", "0", ini)) & "')"
                     DT2 = UDB_ExecuteSQL(sql2)
@@ -205,6 +208,7 @@ Public Class frm_WebRestore
                         readBytesize = zipFSin.Read(myBytesBuffer, 0, 4096)
                     Loop
                     outStream.Close()
+                    IO.File.SetLastWriteTime(entryPath, zipFileEntry.DateTime)
                     ProgressBar1.Value = ProgressBar1.Value + 1
                     Application.DoEvents()
 
@@ -231,9 +235,9 @@ Public Class frm_WebRestore
     End Sub
 
     Private Function EntryTargetPath(ByVal baseDir As String, ByVal entryName As String) As String
-        ' Root always ends in one backslash, so "File\A" cannot prefix-match a sibling such as
+        ' Root always ends in one separator, so "File\A" cannot prefix-match a sibling such as
         ' "File\A2".
-        Dim root As String = IO.Path.GetFullPath(If(String.IsNullOrEmpty(baseDir), ".", baseDir)).TrimEnd("\"c, "/"c) & "\"
+        Dim root As String = IO.Path.GetFullPath(If(String.IsNullOrEmpty(baseDir), ".", baseDir)).TrimEnd("\"c, "/"c) & IO.Path.DirectorySeparatorChar
         Dim target As String = IO.Path.GetFullPath(root & entryName)
         ' Entry names that resolve outside baseDir (for example "..\x.ini") give Nothing, and
         ' ExtractArchive skips them.
