@@ -114,7 +114,6 @@ Partial Class frm_SlideShow
         Me.BackColor = System.Drawing.Color.Black
         Me.CancelButton = Me.btnClose
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Sizable
-        Me.KeyPreview = True
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font

@@ -64,20 +64,23 @@ Public Class frm_SlideShow
         Close()
     End Sub
 
-    Private Sub frm_SlideShow_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        If PicFiles.Count = 0 Then Exit Sub
-        Select Case e.KeyCode
-            Case Keys.Left, Keys.PageUp
-                ShowPic(PicIndex - 1)
-                e.Handled = True
-            Case Keys.Right, Keys.PageDown
-                ShowPic(PicIndex + 1)
-                e.Handled = True
-            Case Keys.Space
-                btnPlay_Click(btnPlay, EventArgs.Empty)
-                e.Handled = True
-        End Select
-    End Sub
+    Protected Overrides Function ProcessCmdKey(ByRef msg As System.Windows.Forms.Message, ByVal keyData As System.Windows.Forms.Keys) As Boolean
+        ' Taken before the buttons, which would use the arrows and space themselves.
+        If PicFiles.Count > 0 Then
+            Select Case keyData
+                Case Keys.Left, Keys.PageUp
+                    ShowPic(PicIndex - 1)
+                    Return True
+                Case Keys.Right, Keys.PageDown
+                    ShowPic(PicIndex + 1)
+                    Return True
+                Case Keys.Space
+                    btnPlay_Click(btnPlay, EventArgs.Empty)
+                    Return True
+            End Select
+        End If
+        Return MyBase.ProcessCmdKey(msg, keyData)
+    End Function
 
     Private Sub frm_SlideShow_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Timer1.Enabled = False
