@@ -25,7 +25,6 @@ Partial Class frm_AboutPLRS
         Me.lblProduct = New System.Windows.Forms.Label()
         Me.lblVersion = New System.Windows.Forms.Label()
         Me.lblProductCode = New System.Windows.Forms.Label()
-        Me.lblCopyright = New System.Windows.Forms.Label()
         Me.btnRegister = New System.Windows.Forms.Button()
         Me.btnOK = New System.Windows.Forms.Button()
         Me.SuspendLayout()
@@ -55,29 +54,21 @@ Partial Class frm_AboutPLRS
         Me.lblProductCode.TabIndex = 2
         Me.lblProductCode.Text = "Edition"
         '
-        'lblCopyright
-        '
-        Me.lblCopyright.Location = New System.Drawing.Point(14, 96)
-        Me.lblCopyright.Name = "lblCopyright"
-        Me.lblCopyright.Size = New System.Drawing.Size(328, 18)
-        Me.lblCopyright.TabIndex = 3
-        Me.lblCopyright.Text = "Copyright"
-        '
         'btnRegister
         '
-        Me.btnRegister.Location = New System.Drawing.Point(14, 130)
+        Me.btnRegister.Location = New System.Drawing.Point(14, 108)
         Me.btnRegister.Name = "btnRegister"
         Me.btnRegister.Size = New System.Drawing.Size(100, 25)
-        Me.btnRegister.TabIndex = 4
+        Me.btnRegister.TabIndex = 3
         Me.btnRegister.Text = "Register..."
         Me.btnRegister.UseVisualStyleBackColor = True
         '
         'btnOK
         '
-        Me.btnOK.Location = New System.Drawing.Point(267, 130)
+        Me.btnOK.Location = New System.Drawing.Point(267, 108)
         Me.btnOK.Name = "btnOK"
         Me.btnOK.Size = New System.Drawing.Size(75, 25)
-        Me.btnOK.TabIndex = 5
+        Me.btnOK.TabIndex = 4
         Me.btnOK.Text = "OK"
         Me.btnOK.UseVisualStyleBackColor = True
         '
@@ -86,10 +77,9 @@ Partial Class frm_AboutPLRS
         Me.AcceptButton = Me.btnOK
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(354, 167)
+        Me.ClientSize = New System.Drawing.Size(354, 145)
         Me.Controls.Add(Me.btnOK)
         Me.Controls.Add(Me.btnRegister)
-        Me.Controls.Add(Me.lblCopyright)
         Me.Controls.Add(Me.lblProductCode)
         Me.Controls.Add(Me.lblVersion)
         Me.Controls.Add(Me.lblProduct)
@@ -106,7 +96,6 @@ Partial Class frm_AboutPLRS
     Friend WithEvents lblProduct As System.Windows.Forms.Label
     Friend WithEvents lblVersion As System.Windows.Forms.Label
     Friend WithEvents lblProductCode As System.Windows.Forms.Label
-    Friend WithEvents lblCopyright As System.Windows.Forms.Label
     Friend WithEvents btnRegister As System.Windows.Forms.Button
     Friend WithEvents btnOK As System.Windows.Forms.Button
 End Class

@@ -4,7 +4,6 @@ Public Class frm_AboutPLRS
         lblProduct.Text = My.Application.Info.ProductName
         lblVersion.Text = "Version " & ReleaseVersion & " (" & DesignVersion & ")"
         lblProductCode.Text = "Edition: " & ProductCode
-        lblCopyright.Text = My.Application.Info.Copyright
     End Sub
 
     Private Sub btnRegister_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRegister.Click

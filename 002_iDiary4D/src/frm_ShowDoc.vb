@@ -17,9 +17,11 @@ Public Class frm_ShowDoc
         ' every other tag is dropped and the entities are decoded.
         html = Regex.Replace(html, "<(head|script|style)[^>]*>.*?</\1\s*>", "", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
         html = Regex.Replace(html, "\s*\r?\n\s*", " ")
-        html = Regex.Replace(html, "<br[^>]*>|</(p|div|h[1-6]|li|tr|table)\s*>", vbCrLf, RegexOptions.IgnoreCase)
+        html = Regex.Replace(html, "</(p|h[1-6]|table)\s*>", vbCrLf & vbCrLf, RegexOptions.IgnoreCase)
+        html = Regex.Replace(html, "<br[^>]*>|</(div|li|tr)\s*>", vbCrLf, RegexOptions.IgnoreCase)
         html = Regex.Replace(html, "<[^>]*>", "")
         html = Regex.Replace(html, " *\r\n *", vbCrLf)
+        html = Regex.Replace(html, "(\r\n){3,}", vbCrLf & vbCrLf)
         RichTextBox1.Text = System.Net.WebUtility.HtmlDecode(html).Trim()
     End Sub
 
