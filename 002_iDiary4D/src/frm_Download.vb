@@ -3,7 +3,7 @@ Imports System.Net
 
 ''' <summary>
 ''' Downloads what TextBox1 names: a manual ("Manual_&lt;lang&gt;", a PDF from Doc_URL, opened
-''' when done) or a program package ("iDiary4D" or "Minor", from FileInfo_URL into the update
+''' when done) or a program package (the full one or "Minor", from FileInfo_URL into the update
 ''' folder for the updater). TextBox1.Tag holds the package version the caller compared.
 ''' </summary>
 Public Class frm_Download
