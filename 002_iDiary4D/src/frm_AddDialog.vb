@@ -182,7 +182,7 @@ Err:
     End Sub
 
     Private Sub frm_AddDialog_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Me.ImeModeBase = Windows.Forms.ImeMode.OnHalf
+        Me.ImeMode = Windows.Forms.ImeMode.OnHalf
 
         lblSign.Visible = False
         dtpTimeE.Visible = False

@@ -27,7 +27,7 @@ Public Class frm_DIYClassEdit
         Dim UserINI As String
         Dim StartX As Integer, StartY As Integer
 
-        Me.ImeModeBase = Windows.Forms.ImeMode.OnHalf
+        Me.ImeMode = Windows.Forms.ImeMode.OnHalf
 
         UserINI = Application.StartupPath & "\User\" & UserID & "\plrs.ini"
         ' Both keys must be present, or the window keeps its default position.

@@ -18,7 +18,7 @@ Public Class frm_ExportGPS
     Dim initTree As Boolean = False
 
     Private Sub frm_ExportGPS_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Me.ImeModeBase = Windows.Forms.ImeMode.OnHalf
+        Me.ImeMode = Windows.Forms.ImeMode.OnHalf
 
         Dim i As Integer
         Dim fs As String

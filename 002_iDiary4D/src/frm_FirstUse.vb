@@ -34,7 +34,7 @@ Public Class frm_FirstUse
                 Label1.Text = ""
         End Select
 
-        ImeModeBase = ImeMode.OnHalf
+        ImeMode = ImeMode.OnHalf
         Dim PictureBoxLabel6Location = PictureBox2.Location
         Dim PictureBoxLabel6LocationX = PictureBoxLabel6Location.X
         Dim PictureBoxLabel6LocationY = PictureBoxLabel6Location.Y

@@ -346,7 +346,7 @@ Public Class frm_ImportAlert
     End Sub
 
     Private Sub ImportAlert_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        Me.ImeModeBase = Windows.Forms.ImeMode.OnHalf
+        Me.ImeMode = Windows.Forms.ImeMode.OnHalf
         ' Dir with vbDirectory also returns plain files, so GetAttr keeps only the folders.
         pname = Microsoft.VisualBasic.Dir(Application.StartupPath + "\User\" + UserID + "\File\", Microsoft.VisualBasic.vbDirectory)
         Do While pname <> ""

@@ -36,7 +36,7 @@ Public Class frm_MultiUser
                 Label3.Visible = False
                 Label3.Enabled = False
         End Select
-        Me.ImeModeBase = ImeMode.OnHalf
+        Me.ImeMode = ImeMode.OnHalf
         Me.Focus()
 
         UserNameList.Items.Clear()

@@ -42,7 +42,7 @@ Public Class frm_EditFlagMark
     End Sub
 
     Private Sub frm_EditFlagMark_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Me.ImeModeBase = Windows.Forms.ImeMode.OnHalf
+        Me.ImeMode = Windows.Forms.ImeMode.OnHalf
 
         Dim inifilepath As String = Application.StartupPath & "\User\" & UserID & "\plrs.ini"
         Dim my_state As Integer

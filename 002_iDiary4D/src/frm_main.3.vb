@@ -307,7 +307,7 @@ Partial Public Class frm_main
 
         resetGarvoviaPTR()
 
-        Me.ImeModeBase = ImeMode.OnHalf
+        Me.ImeMode = ImeMode.OnHalf
         PicTopic.Visible = False
         Me.Controls.Add(PicTopic)
 
