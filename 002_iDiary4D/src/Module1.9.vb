@@ -286,14 +286,12 @@ Partial Module Module1
 
                 My.Computer.FileSystem.CreateDirectory(Application.StartupPath & "\User\" & UserID & "\File\")
                 My.Computer.FileSystem.CreateDirectory(Application.StartupPath & "\User\" & UserID & "\DB\")
-                ' With UICancelOption.DoNothing, cancelling the copy dialog raises no error and
-                ' leaves the DB folder empty.
-                My.Computer.FileSystem.CopyFile(Application.StartupPath & "\UserDB.db", Application.StartupPath & "\User\" & UserID & "\DB\UserDB.db", FileIO.UIOption.AllDialogs, FileIO.UICancelOption.DoNothing)
+                My.Computer.FileSystem.CopyFile(Application.StartupPath & "\UserDB.db", Application.StartupPath & "\User\" & UserID & "\DB\UserDB.db")
             End If
         Else
             My.Computer.FileSystem.CreateDirectory(Application.StartupPath & "\User\" & UserID & "\File\")
             My.Computer.FileSystem.CreateDirectory(Application.StartupPath & "\User\" & UserID & "\DB\")
-            My.Computer.FileSystem.CopyFile(Application.StartupPath & "\UserDB.db", Application.StartupPath & "\User\" & UserID & "\DB\UserDB.db", FileIO.UIOption.AllDialogs, FileIO.UICancelOption.DoNothing)
+            My.Computer.FileSystem.CopyFile(Application.StartupPath & "\UserDB.db", Application.StartupPath & "\User\" & UserID & "\DB\UserDB.db")
         End If
     End Sub
     Public Sub resetGarvoviaPTR()
