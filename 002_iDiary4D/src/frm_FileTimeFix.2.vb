@@ -123,7 +123,8 @@ Partial Public Class frm_FileTimeFix
         ' This keeps the map type in use at load time, so closing the form can restore the shared
         ' MapType.
         MapType_main = MapType
-        Me.TabControlEX1.Enabled = True
+        ' The std edition keeps the tabs off, as main_Load sets them.
+        Me.TabControlEX1.Enabled = (APVersion <> "std")
 
         ' With OSM the lowest zoom level allowed is 2 instead of 1.
         If OSM = True Then

@@ -6,8 +6,8 @@ Partial Public Class frm_FileTimeFix
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Loads the track for the first selected list row, so SelectedItems(0) throws when nothing is
-    ''' selected. Columns 5 and 6 hold start and end with a two-digit year; column 3 holds the
+    ''' Loads the track for the first selected list row; with no row selected nothing is loaded.
+    ''' Columns 5 and 6 hold start and end with a two-digit year; column 3 holds the
     ''' track's time zone in hours.
     ''' </summary>
     Private Sub OpenGPSData()
@@ -15,6 +15,7 @@ Partial Public Class frm_FileTimeFix
         Dim LimitPointSQL As String = ""
         Dim removedLayer As String = ""
 
+        If ListViewGPSData.SelectedItems.Count = 0 Then Exit Sub
         Module1.GPSTimeQueryString = ""
         Module1.GPSHistoryQueryString = ""
         Module1.ts = ListViewGPSData.SelectedItems(i).SubItems(5).Text

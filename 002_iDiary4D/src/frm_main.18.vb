@@ -266,7 +266,7 @@ Partial Public Class frm_main
     End Sub
 
     Private Sub ts_SYSRestore_Click(sender As Object, e As EventArgs) Handles ts_SYSRestore.Click, btnSYSRestore.Click
-        callForm(frm_Restore, Me)
+        callForm(frm_WebRestore, Me)
     End Sub
 
     Private Sub ts_ImportFile_Click(sender As Object, e As EventArgs) Handles btn_importFile.Click, ts_ImportFile.Click

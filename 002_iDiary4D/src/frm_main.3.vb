@@ -231,6 +231,7 @@ Partial Public Class frm_main
     End Sub
     Private Sub main_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Cursor = Cursors.WaitCursor
+        Language = GetINIKey("RITI", "Language", "", RegPath)
         Debug.Print("****************** Begin frm_main load : " & (Now - TestTime).TotalSeconds.ToString & " sec")
         TestTime = Now
 

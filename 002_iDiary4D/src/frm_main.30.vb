@@ -293,7 +293,7 @@ Partial Public Class frm_main
         Call UpdateAddPIC(PicEditStartTime, PicEditEndTime)
     End Sub
 
-    Private Sub btnAddPicCancel_Click(sender As Object, e As EventArgs) Handles btnAddPicCancel.Click
+    Private Sub btnAddPicCancel_Click(sender As Object, e As EventArgs) Handles btnAddPicCancel.Click, btnAddPicBySecCancel.Click
         PanelAddPic.Visible = False
         SelectX = 0
         SelectY = 0

@@ -423,8 +423,8 @@ Partial Public Class frm_main
         lblMapInfo.Visible = False
     End Sub
 
-    Private Sub ToolStripButton5_Click(sender As Object, e As EventArgs)
-
+    Private Sub ToolStripButton5_Click(sender As Object, e As EventArgs) Handles ToolStripButton5.Click, ts_ImportPTRData.Click
+        callForm(frm_PTRDownload, Me)
     End Sub
 #Region "split tool bar"
     Private Sub PictureBox2_Click(sender As Object, e As EventArgs) Handles PictureBox2.Click

@@ -598,7 +598,7 @@ Partial Public Class frm_main
         ' checkNetworkTimer takes over from TimerMapInit while the network is down.
         checkNetworkTimer.Enabled = True
     End Sub
-    Private Sub TransparentPictureBox1_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles TransparentPictureBox1.DragDrop
+    Private Sub TransparentPictureBox1_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles TransparentPictureBox1.DragDrop, ListViewGPSData.DragDrop
         If GPSDataDrag = True Then
             ts_OpenGPSData_Click(sender, e)
         End If
