@@ -66,14 +66,15 @@ Partial Public Class frm_FileTimeFix
 
     ''' <summary>
     ''' When a bar is let go, only the track points between the label times are drawn. The labels
-    ''' hold local time and the points GMT, so the track's zone is taken off.
+    ''' hold local time and the points GMT, so the track's zone is taken off. The times are given
+    ''' in the stored "s" form, which compares right whether GPSTime is read as text or as a date.
     ''' </summary>
     Private Sub RangeBar1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles RangeBar1.MouseUp, RangeBar2.MouseUp
         If dtTrack Is Nothing Then Exit Sub
         Dim t1 As Date = CDate(lblStartTime.Text).AddHours(-TimeZoneHourForGpsTrack)
         Dim t2 As Date = CDate(lblEndTime.Text).AddHours(-TimeZoneHourForGpsTrack)
         dtTimeLimit = dtTrack.Clone()
-        For Each row As DataRow In dtTrack.Select("GPSTime>='" & Format(t1, "yyyy/MM/dd HH:mm:ss") & "' and GPSTime<='" & Format(t2, "yyyy/MM/dd HH:mm:ss") & "'")
+        For Each row As DataRow In dtTrack.Select("GPSTime>='" & t1.ToString("s") & "' and GPSTime<='" & t2.ToString("s") & "'")
             dtTimeLimit.ImportRow(row)
         Next
         ResetMap()
