@@ -85,7 +85,6 @@ Partial Class frm_OverlayGPSDialog
         'btnYes
         '
         resources.ApplyResources(Me.btnYes, "btnYes")
-        Me.btnYes.DialogResult = System.Windows.Forms.DialogResult.Yes
         Me.btnYes.Name = "btnYes"
         Me.btnYes.UseVisualStyleBackColor = True
         '

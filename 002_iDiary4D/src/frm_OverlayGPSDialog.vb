@@ -85,7 +85,6 @@ Public Class frm_OverlayGPSDialog
             Panel2.Controls.Add(chk)
         Next
         If DoAll > 0 Then
-            Me.DialogResult = Windows.Forms.DialogResult.Yes
             For i As Integer = 0 To Panel2.Controls.Count - 1
                 If DoAll < 3 Then
                     coverOverwrite(i) = True
@@ -93,12 +92,15 @@ Public Class frm_OverlayGPSDialog
                     coverOverwrite(i) = False
                 End If
             Next
+            ' Setting the result closes the dialog (at once under Mono), so the flags are set first.
+            Me.DialogResult = Windows.Forms.DialogResult.Yes
             Me.Close()
         End If
     End Sub
 
     ''' <summary>
-    ''' btnYes carries DialogResult.Yes, so closing here returns Yes.
+    ''' The result Yes is set after the flags are read, because setting it closes the dialog (at
+    ''' once under Mono, disposing the checkboxes).
     ''' </summary>
     Private Sub btnYes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnYes.Click
         Dim chk As System.Windows.Forms.CheckBox
@@ -111,7 +113,7 @@ Public Class frm_OverlayGPSDialog
                 coverOverwrite(i) = False
             End If
         Next
-        Me.Close()
+        Me.DialogResult = Windows.Forms.DialogResult.Yes
 
     End Sub
 
