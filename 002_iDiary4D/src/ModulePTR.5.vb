@@ -494,7 +494,7 @@ Partial Module ModulePTR
                     If BatchWrite <> 0 Then
                         If frm.Name = "frm_ImportGPS" Then
                             With frm_ImportGPS
-                                .ProgressBar1.Value = IIf((.ProgressBar1.Value + 2 > .ProgressBar1.Maximum), .ProgressBar1.Maximum, (.ProgressBar1.Value + BatchWrite * 2))
+                                .ProgressBar1.Value = IIf((.ProgressBar1.Value + BatchWrite * 2 > .ProgressBar1.Maximum), .ProgressBar1.Maximum, (.ProgressBar1.Value + BatchWrite * 2))
                                 .ProgressBar1.Update()
                                 If .ProgressBar2.Value + (.sizePerGPSData * BatchWrite * 2) > .ProgressBar2.Maximum Then .ProgressBar2.Value = .ProgressBar2.Maximum Else .ProgressBar2.Value += (.sizePerGPSData * BatchWrite * 2)
                                 .Ratio2.Text = Int(.ProgressBar2.Value / .ProgressBar2.Maximum * 100) & " %"
@@ -506,7 +506,7 @@ Partial Module ModulePTR
 
                         Select Case frm.Name
                             Case "frm_ImportGPS" : With frm_ImportGPS
-                                    .ProgressBar1.Value = IIf((.ProgressBar1.Value + 1 > .ProgressBar1.Maximum), .ProgressBar1.Maximum, (.ProgressBar1.Value + BatchWrite))
+                                    .ProgressBar1.Value = IIf((.ProgressBar1.Value + BatchWrite > .ProgressBar1.Maximum), .ProgressBar1.Maximum, (.ProgressBar1.Value + BatchWrite))
                                     .ProgressBar1.Update()
                                     If .ProgressBar2.Value + (.sizePerGPSData * BatchWrite) > .ProgressBar2.Maximum Then .ProgressBar2.Value = .ProgressBar2.Maximum Else .ProgressBar2.Value += (.sizePerGPSData * BatchWrite)
                                     .Ratio2.Text = Int(.ProgressBar2.Value / .ProgressBar2.Maximum * 100) & " %"
@@ -538,7 +538,7 @@ Partial Module ModulePTR
 
             Select Case frm.Name
                 Case "frm_ImportGPS" : With frm_ImportGPS
-                        .ProgressBar1.Value = IIf((.ProgressBar1.Value + 1 > .ProgressBar1.Maximum), .ProgressBar1.Maximum, (.ProgressBar1.Value + BatchWrite))
+                        .ProgressBar1.Value = IIf((.ProgressBar1.Value + BatchWrite > .ProgressBar1.Maximum), .ProgressBar1.Maximum, (.ProgressBar1.Value + BatchWrite))
                         .ProgressBar1.Update()
                         If .ProgressBar2.Value + (.sizePerGPSData * BatchWrite) > .ProgressBar2.Maximum Then .ProgressBar2.Value = .ProgressBar2.Maximum Else .ProgressBar2.Value += (.sizePerGPSData * BatchWrite)
                         .Ratio2.Text = Int(.ProgressBar2.Value / .ProgressBar2.Maximum * 100) & " %"
@@ -546,7 +546,7 @@ Partial Module ModulePTR
                 Case "frm_ImportGPS_PTR" : With frm_ImportGPS_PTR
                         ' The PTR window advances 2.25 per point of the skipped track, e.g. 400
                         ' points give 900.
-                        .ProgressBar1.Value = IIf((.ProgressBar1.Value + 1 > .ProgressBar1.Maximum), .ProgressBar1.Maximum, (.ProgressBar1.Value + TrackDataList(itemTrack).Count * 2.25))
+                        .ProgressBar1.Value = IIf((.ProgressBar1.Value + TrackDataList(itemTrack).Count * 2.25 > .ProgressBar1.Maximum), .ProgressBar1.Maximum, (.ProgressBar1.Value + TrackDataList(itemTrack).Count * 2.25))
                         .Ratio1.Text = CInt(.ProgressBar1.Value / .ProgressBar1.Maximum * 100) & " %"
                     End With
                 Case "frm_ImportGPS_PPC" : With frm_ImportGPS_PPC
