@@ -20,8 +20,8 @@ Public Class frm_OverlayGPSDialog
         Dim tmpWidth As String
 
         tmpINIString = Application.StartupPath & "\User\" & UserID & "\plrs.ini"
-        ' With an apply-to-all choice the dialog answers itself: it opens minimized and closes at
-        ' the end of Load.
+        ' With an apply-to-all choice the dialog answers itself: it opens minimized and closes as
+        ' soon as it is shown.
         If DoAll > 0 Then
             Me.WindowState = FormWindowState.Minimized
             frm_main.BringToFront()
@@ -92,9 +92,9 @@ Public Class frm_OverlayGPSDialog
                     coverOverwrite(i) = False
                 End If
             Next
-            ' Setting the result closes the dialog (at once under Mono), so the flags are set first.
-            Me.DialogResult = Windows.Forms.DialogResult.Yes
-            Me.Close()
+            ' Setting the result closes the dialog, here once its message loop runs: closed in Load,
+            ' Mono would dispose it (FormClosed) before showing it.
+            Me.BeginInvoke(New MethodInvoker(Sub() Me.DialogResult = Windows.Forms.DialogResult.Yes))
         End If
     End Sub
 
