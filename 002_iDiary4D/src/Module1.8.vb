@@ -279,9 +279,10 @@ Partial Module Module1
 
     Function IsOpen(ByVal fn As String) As Boolean
         Dim res As Boolean = False
-        ' OpenForms returns Nothing when no open form has this name.
+        ' OpenForms returns Nothing when no open form has this name. Mono keeps there a form that
+        ' closed itself in its Load (disposed before it had a window), which counts as not open.
         Dim frm As Windows.Forms.Form = Windows.Forms.Application.OpenForms(fn)
-        If frm Is Nothing Then
+        If frm Is Nothing OrElse frm.IsDisposed Then
             res = False
         Else
             res = True
