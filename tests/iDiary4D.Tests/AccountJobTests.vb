@@ -1,3 +1,4 @@
+Imports System.Drawing
 Imports System.IO
 Imports System.Reflection
 Imports System.Windows.Forms
@@ -143,6 +144,56 @@ Public Class AccountJobTests
         login.btnLogin.PerformClick()
         Assert.Equal("ben", UserID)
         login.Dispose()
+    End Sub
+
+    ' Logs in as the given user when the program's login window asks, once.
+    Private Class LoginWhenAsked
+        Private WithEvents watcher As New Timer With {.Interval = 200}
+        Private ReadOnly id, pw As String
+        Private seen As Integer
+
+        Sub New(id As String, pw As String)
+            Me.id = id
+            Me.pw = pw
+            watcher.Start()
+        End Sub
+
+        Private Sub watcher_Tick(sender As Object, e As EventArgs) Handles watcher.Tick
+            Dim f = Application.OpenForms.OfType(Of frm_MultiUser).FirstOrDefault(Function(x) x.Modal AndAlso x.btnLogin.Enabled)
+            ' The window pumps messages while it loads; it is answered once it waits for the user.
+            If f Is Nothing Then Return
+            seen += 1
+            If seen < 2 Then Return
+            watcher.Stop()
+            f.UserNameList.Text = id
+            f.txtPass.Text = pw
+            f.btnLogin.PerformClick()
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub LogOutAndLogInAsAnotherUser()
+        Answer()
+        AccountTests.CreateFirstUser("anna", "pw1")
+        AddUser("ben", "pw2", "", "", False)
+        AddUser("carl", "pw3", "", "", False)
+        ' The program opens the system database itself when it starts.
+        connSysDB.Close()
+        UserID = ""
+        Dim main = Forms.frm_main
+        ' The pointer is kept off the map, whose charts Mono's WinForms cannot make.
+        Cursor.Position = Point.Empty
+        Dim login As New LoginWhenAsked("ben", "pw2")
+        main.Show()
+        Assert.Equal("ben", UserID)
+        Assert.True(main.btnLogout.Enabled)
+        login = New LoginWhenAsked("carl", "pw3")
+        main.btnLogout.PerformClick()
+        Assert.Equal("carl", UserID)
+        Assert.Equal("carl", main.lblUserID.Text)
+        Assert.Contains("carl", connUserDB.FileName)
+        Assert.False(main.btnLogin.Enabled)
+        main.Dispose()
     End Sub
 
     <Fact>
