@@ -150,7 +150,7 @@ Public Class frm_MultiUser
 
     Private Sub txtPass_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles txtPass.KeyDown
         If e.KeyCode = Keys.Enter Then
-            CheckLogin()
+            Call btnLogin_Click(sender, e)
         End If
     End Sub
 

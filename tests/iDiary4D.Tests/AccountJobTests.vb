@@ -34,9 +34,13 @@ Public Class AccountJobTests
         End Get
     End Property
 
-    ' A click on a label, as the user gives it.
+    ' A click on a label or a key pressed in a box, as the user gives them.
     Private Shared Sub ClickOn(c As Control)
         GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    End Sub
+
+    Private Shared Sub PressKey(c As Control, key As Keys)
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New KeyEventArgs(key)})
     End Sub
 
     <Fact>
@@ -146,7 +150,7 @@ Public Class AccountJobTests
         login.Dispose()
     End Sub
 
-    ' Logs in as the given user when the program's login window asks, once.
+    ' Logs in as the given user when the program's login window asks, once, with Enter in the password box.
     Private Class LoginWhenAsked
         Private WithEvents watcher As New Timer With {.Interval = 200}
         Private ReadOnly id, pw As String
@@ -167,7 +171,7 @@ Public Class AccountJobTests
             watcher.Stop()
             f.UserNameList.Text = id
             f.txtPass.Text = pw
-            f.btnLogin.PerformClick()
+            PressKey(f.txtPass, Keys.Enter)
         End Sub
     End Class
 
@@ -184,16 +188,19 @@ Public Class AccountJobTests
         ' The pointer is kept off the map, whose charts Mono's WinForms cannot make.
         Cursor.Position = Point.Empty
         Dim login As New LoginWhenAsked("ben", "pw2")
-        main.Show()
-        Assert.Equal("ben", UserID)
-        Assert.True(main.btnLogout.Enabled)
-        login = New LoginWhenAsked("carl", "pw3")
-        main.btnLogout.PerformClick()
-        Assert.Equal("carl", UserID)
-        Assert.Equal("carl", main.lblUserID.Text)
-        Assert.Contains("carl", connUserDB.FileName)
-        Assert.False(main.btnLogin.Enabled)
-        main.Dispose()
+        Try
+            main.Show()
+            Assert.Equal("ben", UserID)
+            Assert.True(main.btnLogout.Enabled)
+            login = New LoginWhenAsked("carl", "pw3")
+            main.btnLogout.PerformClick()
+            Assert.Equal("carl", UserID)
+            Assert.Equal("carl", main.lblUserID.Text)
+            Assert.Contains("carl", connUserDB.FileName)
+            Assert.False(main.btnLogin.Enabled)
+        Finally
+            main.Dispose()
+        End Try
     End Sub
 
     <Fact>
