@@ -198,6 +198,7 @@ Public Class AccountJobTests
             Assert.Equal("carl", main.lblUserID.Text)
             Assert.Contains("carl", connUserDB.FileName)
             Assert.False(main.btnLogin.Enabled)
+            Assert.Empty(Application.OpenForms.OfType(Of frm_MultiUser))
         Finally
             main.Dispose()
         End Try
