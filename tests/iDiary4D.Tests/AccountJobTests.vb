@@ -150,7 +150,8 @@ Public Class AccountJobTests
         login.Dispose()
     End Sub
 
-    ' Logs in as the given user when the program's login window asks, once, with Enter in the password box.
+    ' Logs in as the given user when the program's login window asks, once, with Enter in the password box;
+    ' with no user it cancels.
     Private Class LoginWhenAsked
         Private WithEvents watcher As New Timer With {.Interval = 200}
         Private ReadOnly id, pw As String
@@ -169,6 +170,10 @@ Public Class AccountJobTests
             seen += 1
             If seen < 2 Then Return
             watcher.Stop()
+            If id Is Nothing Then
+                f.btnCancel.PerformClick()
+                Return
+            End If
             f.UserNameList.Text = id
             f.txtPass.Text = pw
             PressKey(f.txtPass, Keys.Enter)
@@ -176,7 +181,7 @@ Public Class AccountJobTests
     End Class
 
     <Fact>
-    Public Sub LogOutAndLogInAsAnotherUser()
+    Public Sub LogOutThenLogInAsAnotherUser()
         Answer()
         AccountTests.CreateFirstUser("anna", "pw1")
         AddUser("ben", "pw2", "", "", False)
@@ -192,8 +197,13 @@ Public Class AccountJobTests
             main.Show()
             Assert.Equal("ben", UserID)
             Assert.True(main.btnLogout.Enabled)
-            login = New LoginWhenAsked("carl", "pw3")
+            ' Cancelling the login after logging out leaves nobody logged in.
+            login = New LoginWhenAsked(Nothing, Nothing)
             main.btnLogout.PerformClick()
+            Assert.Equal("", UserID)
+            Assert.True(main.btnLogin.Enabled)
+            login = New LoginWhenAsked("carl", "pw3")
+            main.btnLogin.PerformClick()
             Assert.Equal("carl", UserID)
             Assert.Equal("carl", main.lblUserID.Text)
             Assert.Contains("carl", connUserDB.FileName)
