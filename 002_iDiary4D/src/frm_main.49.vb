@@ -395,7 +395,7 @@ Partial Public Class frm_main
         focusProj = TreeViewTopic.SelectedNode.Text
         Dim keyword As String = EditProj.Rows(0).Item("PKeyWord").ToString
         ' The built-in keywords ##00 to ##11 are shown by their names String0436 to String0447.
-        If keyword Like "##[0-9][0-9]" Then keyword = My.Resources.ResourceManager.GetString("String" & (436 + CInt(keyword.Substring(2))).ToString("0000"))
+        If keyword Like "[#][#][0-9][0-9]" Then keyword = My.Resources.ResourceManager.GetString("String" & (436 + CInt(keyword.Substring(2))).ToString("0000"))
 
         frm_AddDialog.Text = My.Resources.String0037
         frm_AddDialog.dtpTimeS.Value = CDate(EditProj.Rows(0).Item("PTime").ToString)
@@ -425,6 +425,94 @@ Partial Public Class frm_main
         DTFile = Nothing
         DrawPointSQL = ""
         showProjectLink()
+    End Sub
+
+    ''' <summary>
+    ''' A theme opens on its file node, as FocusProject does, and the file node lists the theme's
+    ''' files as MyDirClick lists an album's. Track nodes are drawn by a double click or by dragging
+    ''' them onto the map. Nothing is listed while something is dragged over the tree.
+    ''' </summary>
+    Private Sub TreeViewTopic_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeViewTopic.AfterSelect
+        If isDrag Then Exit Sub
+        lblGPSTimeInfo.Visible = False
+        fileSelectStr = ""
+        If e.Node.Level = 0 Then
+            e.Node.Expand()
+            ' The file node is keyed by the theme's PPID.
+            If e.Node.Nodes.ContainsKey(e.Node.Name) Then
+                TreeViewTopic.SelectedNode = e.Node.Nodes(e.Node.Name)
+            Else
+                ' A listing still waiting for its timer would read the cleared rows.
+                TimerListFile.Enabled = False
+                fileList.Clear()
+                DTFile = Nothing
+                DrawPointSQL = ""
+            End If
+        ElseIf e.Node.Level = 1 And e.Node.Name = e.Node.Parent.Name Then
+            ZoomToLayer = True
+            ShowProjFile()
+            ShowFile = True
+            ZTLayer()
+            ResetMap()
+        End If
+    End Sub
+
+    Private Sub TreeViewTopic_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TreeViewTopic.DoubleClick
+        If TreeViewTopic.SelectedNode Is Nothing Then Exit Sub
+        If TreeViewTopic.SelectedNode.Level = 2 Then ts_OpenGPSData_Click(sender, e)
+    End Sub
+
+    ''' <summary>
+    ''' Files of the file list, tracks of the GPS list and track nodes of another theme can be
+    ''' dropped onto a theme.
+    ''' </summary>
+    Private Sub TreeViewTopic_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles TreeViewTopic.DragEnter
+        If e.Data.GetDataPresent("System.Windows.Forms.ListViewItem()") Or e.Data.GetDataPresent(GetType(TreeNode)) Then
+            e.Effect = DragDropEffects.Move
+        Else
+            e.Effect = DragDropEffects.None
+        End If
+    End Sub
+
+    Private Sub TreeViewTopic_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles TreeViewTopic.DragOver
+        isDrag = True
+        TreeViewTopic_DragEnter(sender, e)
+        ' The node under the mouse is selected, and the drop goes to its theme.
+        Dim destination As TreeNode = TreeViewTopic.GetNodeAt(TreeViewTopic.PointToClient(New Point(e.X, e.Y)))
+        If destination Is Nothing Then
+            e.Effect = DragDropEffects.None
+        Else
+            TreeViewTopic.SelectedNode = destination
+        End If
+    End Sub
+
+    Private Sub TreeViewTopic_DragLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TreeViewTopic.DragLeave
+        isDrag = False
+    End Sub
+
+    ''' <summary>
+    ''' Links what was dropped to the theme of the selected node: files as the file menu's
+    ''' "existing theme" item does, tracks as "add to a new theme" does, which also offers to link
+    ''' the files on them.
+    ''' </summary>
+    Private Sub TreeViewTopic_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles TreeViewTopic.DragDrop
+        isDrag = False
+        If TreeViewTopic.SelectedNode Is Nothing Then Exit Sub
+        Dim theme As TreeNode = getRootNode(TreeViewTopic.SelectedNode)
+        If e.Data.GetDataPresent(GetType(TreeNode)) Then
+            Dim track As TreeNode = e.Data.GetData(GetType(TreeNode))
+            UDB_ExecuteSQL("insert into GPSLinkTable(PPID,GPSID) select @p0,@p1 where not exists (select * from GPSLinkTable where PPID=@p0 and GPSID=@p1)", CInt(theme.Name), CInt(track.Name))
+            addLinkFileToProject(theme.Name)
+        ElseIf e.Data.GetDataPresent("System.Windows.Forms.ListViewItem()") Then
+            Dim items() As ListViewItem = e.Data.GetData("System.Windows.Forms.ListViewItem()")
+            If items.Length = 0 Then Exit Sub
+            If items(0).ListView Is ListViewGPSData Then
+                addGPSToProject(theme.Text)
+                addLinkFileToProject(theme.Name)
+            Else
+                addFileToProject(theme.Text)
+            End If
+        End If
     End Sub
 
     ''' <summary>
