@@ -43,7 +43,7 @@ Partial Public Class frm_main
                 fn_fileext = myFile.Substring(myFile.LastIndexOf("\"c) + 1)
                 If fileext <> ".pdf" Then
 
-                    projIcon = Image.FromFile(myFile)
+                    projIcon = Image.FromFile(myFile.Replace("\"c, Path.DirectorySeparatorChar))
 
                 Else
 

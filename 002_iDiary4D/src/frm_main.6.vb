@@ -268,7 +268,7 @@ Partial Public Class frm_main
             If tempDt2.Rows.Count > 0 Then
                 Dim shfi As New SHFILEINFO()
                 ' Stored files live under StartupPath\User\<UserID>\file\<PID>\<FileName>.
-                Dim fn As String = Application.StartupPath & "\User\" & UserID & "\file\" & tempDt2.Rows(0)("PID") & "\" & tempDt2.Rows(0)("FileName")
+                Dim fn As String = Application.StartupPath & "\User\" & UserID & "\File\" & tempDt2.Rows(0)("PID") & "\" & tempDt2.Rows(0)("FileName")
                 ' &H100 is SHGFI_ICON. The returned hIcon is the last-resort thumbnail below.
                 Dim hImg As IntPtr = SHGetFileInfo(fn, 0, shfi, Marshal.SizeOf(shfi), &H100)
                 Dim ext As String
@@ -279,7 +279,7 @@ Partial Public Class frm_main
                     Dim fn2, iconPage, tempfn As String
                     iconPage = fn.Substring(fn.LastIndexOf("\"c) + 1)
                     If ext <> ".pdf" Then
-                        ThumbImg = Image.FromFile(fn)
+                        ThumbImg = Image.FromFile(fn.Replace("\"c, Path.DirectorySeparatorChar))
                     Else
                         ' The PDF is renamed to temppdf.pdf in its own folder for Ghostscript and
                         ' renamed back afterwards. If that name is already taken, the file is read
@@ -346,9 +346,10 @@ Partial Public Class frm_main
                 ThumbImg = My.Resources.bullet_Red
             End If
 
-            ' Removing the key first leaves one image per key even if a PPID repeats.
+            ' Removing the key first leaves one image per key even if a PPID repeats. The list gets
+            ' a copy, as ThumbImg is disposed below.
             ImageList2.Images.RemoveByKey("F" & proj.Rows(index).Item("PPID"))
-            ImageList2.Images.Add("F" & proj.Rows(index).Item("PPID"), ThumbImg)
+            ImageList2.Images.Add("F" & proj.Rows(index).Item("PPID"), New Bitmap(ThumbImg))
 
             TreeViewTopic.Nodes(index).ImageKey = "F" & proj.Rows(index).Item("PPID")
             TreeViewTopic.Nodes(index).SelectedImageKey = "F" & proj.Rows(index).Item("PPID")
