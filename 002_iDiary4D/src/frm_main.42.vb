@@ -104,8 +104,8 @@ Partial Public Class frm_main
                 FoundItemsInTopic = True
                 TreeViewSearch.Nodes.Add("gps", My.Resources.String0171)
                 For i = 0 To DTGPSData.Rows.Count - 1
-                    searchTimeStart = Format(DTGPSData.Rows(i)("starttime"), "yyyy/MM/dd HH:mm:ss")
-                    searchTimeEnd = Format(DTGPSData.Rows(i)("endtime"), "yyyy/MM/dd HH:mm:ss")
+                    searchTimeStart = Format(CDate(DTGPSData.Rows(i)("starttime")), "yyyy/MM/dd HH:mm:ss")
+                    searchTimeEnd = Format(CDate(DTGPSData.Rows(i)("endtime")), "yyyy/MM/dd HH:mm:ss")
                     searchTimeStartR = DTGPSData.Rows(i)("starttime")
                     If intTimeZoneType = 0 Then
                         searchTimeStartR = searchTimeStartR.AddHours(dblLocalTimeZone)

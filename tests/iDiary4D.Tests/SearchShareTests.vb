@@ -1,0 +1,134 @@
+Imports System.Diagnostics
+Imports System.Drawing
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports iDiary4D
+Imports Xunit
+
+''' <summary>Search, sharing an album with another user, points of interest and the slide show.</summary>
+Public Class SearchShareTests
+
+    Private Shared ReadOnly Property Main As frm_main
+        Get
+            Return iDiary4D.My.MyProject.Forms.frm_main
+        End Get
+    End Property
+
+    ' Clicks a button of the main window, which is not shown in the tests, as the button raises it.
+    Friend Shared Sub Click(c As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    End Sub
+
+    ' The main window's field of that name (map centre, search state).
+    Private Shared Function Field(name As String) As Object
+        Return GetType(frm_main).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Main)
+    End Function
+
+    Private Shared Sub SetField(name As String, value As Object)
+        GetType(frm_main).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Main, value)
+    End Sub
+
+    ' A logged-in user on the search tab, the time window set to the year 2024.
+    Private Shared Sub OpenSearch(id As String)
+        ThemeTests.StartAs(id)
+        ' The replay timer that the designer's check box starts would bring up the chart window,
+        ' which Mono's chart control cannot make.
+        Main.Timer1.Enabled = False
+        Main.btnQuery.PerformClick()
+        ' The map's scales and size, as the main window's load sets them.
+        mapWidthInit()
+        SetField("MapWidth", Main.PanelMap.Width)
+        SetField("MapHeight", Main.PanelMap.Height)
+        For Each c In {Main.chkTimeLimitSpace, Main.chkKeywordLimit, Main.chkRangeLimit, Main.chkZ, Main.chkSpeed}
+            c.Checked = False
+        Next
+        Main.txtStartDate.Value = #1/1/2024# : Main.txtStartTime.Value = #1/1/2024#
+        Main.txtEndDate.Value = #12/31/2024# : Main.txtEndTime.Value = #12/31/2024 11:59:59 PM#
+    End Sub
+
+    ' A track of two points of 2024-05-0d, dx degrees east of the map centre, at that altitude
+    ' and speed; gives the key its node in the search result has.
+    Private Shared Function AddTrack(d As Integer, dx As Double, alt As Double, speed As Double) As String
+        If Not GPS_YR.Contains("2024") Then
+            AddGPSTable("2024")
+            GPS_YR &= "2024;"
+        End If
+        Dim t1 = New Date(2024, 5, d, 8, 0, 0), t2 = t1.AddHours(1)
+        ThemeTests.AddTrack(t1.ToString("s"), t2.ToString("s"))
+        For Each t In {t1, t2}
+            UDB_ExecuteSQL("insert into GPSData2024(GPSTime,TimeZone,X,Y,Speed,SeaLevelAltitude) values (@p0,0,@p1,@p2,@p3,@p4)",
+                           t.ToString("s"), CDbl(Field("CenterX")) + dx, CDbl(Field("CenterY")), speed, alt)
+        Next
+        Return t1.ToString("yyyy/MM/dd HH:mm:ss") & "*" & t2.ToString("yyyy/MM/dd HH:mm:ss")
+    End Function
+
+    Private Shared Function Found(group As String) As String()
+        If Not Main.TreeViewSearch.Nodes.ContainsKey(group) Then Return {}
+        Return Main.TreeViewSearch.Nodes(group).Nodes.Cast(Of TreeNode).Select(Function(n) n.Name).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub SearchFindsFilesAndThemesByKeywordAndTime()
+        OpenSearch("sam")
+        Dim lake = ThemeTests.AddFile("Trip", "a.jpg")
+        UDB_ExecuteSQL("update ImportFileRec set Keyword='lake', FileTime='2024-05-01T10:00:00' where FID=@p0", lake)
+        Dim other = ThemeTests.AddFile("Trip", "b.jpg")
+        UDB_ExecuteSQL("update ImportFileRec set Memo='city', FileTime='2023-05-01T10:00:00' where FID=@p0", other)
+        ThemeTests.AddFile("Home", "lake.jpg")
+        Dim ppid = ThemeTests.AddTheme("Lake days")
+        UDB_ExecuteSQL("insert into LinkTable(PPID,FID) values (@p0,@p1)", ppid, lake)
+        UDB_ExecuteSQL("update UserProject set PTime='2024-05-01T00:00:00', PTimeE='2024-05-03T00:00:00'")
+        ' The keyword is looked for in keywords, memos and file names, and in the themes of the
+        ' files found.
+        Main.chkKeywordLimit.Checked = True
+        Main.txtKeyWord.Text = "lake"
+        Click(Main.btnStartSearch)
+        Assert.Equal({"Home", "Trip"}, Found("dir").OrderBy(Function(n) n).ToArray())
+        Assert.Equal("Trip(1)", Main.TreeViewSearch.Nodes("dir").Nodes("Trip").Text)
+        Assert.Equal(1, Main.TreeViewSearch.Nodes("topic").Nodes.Count)
+        Assert.Equal("Lake days", Main.TreeViewSearch.Nodes("topic").Nodes(0).Text)
+        ' The time window alone keeps the files and themes of 2024.
+        Main.chkKeywordLimit.Checked = False
+        Main.chkTimeLimitSpace.Checked = True
+        Click(Main.btnStartSearch)
+        Assert.Equal("Trip(1)", Main.TreeViewSearch.Nodes("dir").Nodes("Trip").Text)
+        Assert.Equal(1, Main.TreeViewSearch.Nodes("topic").Nodes.Count)
+    End Sub
+
+    <Fact>
+    Public Sub SearchFindsTracksByRadiusAltitudeAndSpeedOfTheirPoints()
+        OpenSearch("sam")
+        Dim near = AddTrack(1, 0.001, 100, 5)
+        Dim high = AddTrack(2, 1.0, 3000, 80)
+        ' Within 1 km of the map centre.
+        Main.chkRangeLimit.Checked = True
+        Main.txtRange.Text = "1"
+        Click(Main.btnStartSearch)
+        Assert.Equal({near}, Found("gps"))
+        Main.chkRangeLimit.Checked = False
+        ' At least 2000 m high.
+        Main.chkZ.Checked = True
+        Main.txtZMin.Text = "2000"
+        Click(Main.btnStartSearch)
+        Assert.Equal({high}, Found("gps"))
+        Main.chkZ.Checked = False
+        ' At least 50 fast.
+        Main.chkSpeed.Checked = True
+        Main.txtSpeedMin.Text = "50"
+        Click(Main.btnStartSearch)
+        Assert.Equal({high}, Found("gps"))
+    End Sub
+
+    <Fact>
+    Public Sub SearchWithoutHitsSaysSo()
+        OpenSearch("sam")
+        ThemeTests.AddFile("Trip", "a.jpg")
+        Main.chkKeywordLimit.Checked = True
+        Main.txtKeyWord.Text = "nowhere"
+        Click(Main.btnStartSearch)
+        Assert.Equal(1, Main.TreeViewSearch.Nodes.Count)
+        Assert.Equal(Global.iDiary4D.My.Resources.String0313, Main.TreeViewSearch.Nodes(0).Text)
+        Assert.Equal(0, Main.fileList.Items.Count)
+    End Sub
+End Class
