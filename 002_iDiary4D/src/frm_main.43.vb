@@ -241,7 +241,7 @@ Partial Public Class frm_main
                     End If
 
                     If chkTimeLimitSpace.Checked Then
-                        sqlDir = sqlDir & " and (filetime >='" & Me.txtStartDate.Value.ToString("yyyy-MM-dd") & Me.txtStartTime.Value.ToString("Thh:mm:ss") & "' and filetime <='" & Me.txtEndDate.Value.ToString("yyyy-MM-dd") & Me.txtEndTime.Value.ToString("Thh:mm:ss") & "' and filetime not null)"
+                        sqlDir = sqlDir & " and (filetime >='" & Me.txtStartDate.Value.ToString("yyyy-MM-dd") & Me.txtStartTime.Value.ToString("THH:mm:ss") & "' and filetime <='" & Me.txtEndDate.Value.ToString("yyyy-MM-dd") & Me.txtEndTime.Value.ToString("THH:mm:ss") & "' and filetime not null)"
                     End If
 
                     If chkKeywordLimit.Checked And txtKeyWord.Text <> "" Then

@@ -38,6 +38,7 @@ Public Class SearchShareTests
         Main.btnQuery.PerformClick()
         ' The map's scales and size, as the main window's load sets them.
         mapWidthInit()
+        Assert.NotEqual(IntPtr.Zero, Main.TreeViewSearch.Handle)
         SetField("MapWidth", Main.PanelMap.Width)
         SetField("MapHeight", Main.PanelMap.Height)
         For Each c In {Main.chkTimeLimitSpace, Main.chkKeywordLimit, Main.chkRangeLimit, Main.chkZ, Main.chkSpeed}
@@ -69,12 +70,12 @@ Public Class SearchShareTests
     End Function
 
     <Fact>
-    Public Sub SearchFindsFilesAndThemesByKeywordAndTime()
+    Public Sub SearchFindsFilesAndThemesByKeywordAndTimeAndListsThem()
         OpenSearch("sam")
         Dim lake = ThemeTests.AddFile("Trip", "a.jpg")
-        UDB_ExecuteSQL("update ImportFileRec set Keyword='lake', FileTime='2024-05-01T10:00:00' where FID=@p0", lake)
+        UDB_ExecuteSQL("update ImportFileRec set Keyword='lake', FileTime='2024-05-01T15:00:00' where FID=@p0", lake)
         Dim other = ThemeTests.AddFile("Trip", "b.jpg")
-        UDB_ExecuteSQL("update ImportFileRec set Memo='city', FileTime='2023-05-01T10:00:00' where FID=@p0", other)
+        UDB_ExecuteSQL("update ImportFileRec set Memo='city', FileTime='2024-05-02T10:00:00' where FID=@p0", other)
         ThemeTests.AddFile("Home", "lake.jpg")
         Dim ppid = ThemeTests.AddTheme("Lake days")
         UDB_ExecuteSQL("insert into LinkTable(PPID,FID) values (@p0,@p1)", ppid, lake)
@@ -88,12 +89,16 @@ Public Class SearchShareTests
         Assert.Equal("Trip(1)", Main.TreeViewSearch.Nodes("dir").Nodes("Trip").Text)
         Assert.Equal(1, Main.TreeViewSearch.Nodes("topic").Nodes.Count)
         Assert.Equal("Lake days", Main.TreeViewSearch.Nodes("topic").Nodes(0).Text)
-        ' The time window alone keeps the files and themes of 2024.
+        ' The time window alone: the files of the first of May, up to its last second.
         Main.chkKeywordLimit.Checked = False
         Main.chkTimeLimitSpace.Checked = True
+        Main.txtEndDate.Value = #5/1/2024# : Main.txtEndTime.Value = #5/1/2024 11:59:59 PM#
         Click(Main.btnStartSearch)
         Assert.Equal("Trip(1)", Main.TreeViewSearch.Nodes("dir").Nodes("Trip").Text)
         Assert.Equal(1, Main.TreeViewSearch.Nodes("topic").Nodes.Count)
+        ' Selecting the album found lists the file found in it.
+        Main.TreeViewSearch.SelectedNode = Main.TreeViewSearch.Nodes("dir").Nodes("Trip")
+        Assert.Equal({"a.jpg"}, Main.fileList.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray())
     End Sub
 
     <Fact>
