@@ -370,6 +370,10 @@ Partial Public Class frm_main
         ShareDir()
     End Sub
 
+    Private Sub menu_EndShare_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menu_EndShare.Click
+        EndShare()
+    End Sub
+
     ''' <summary>
     ''' Opens the share dialog for the selected folder unless it is a root folder.
     ''' </summary>

@@ -318,9 +318,10 @@ Partial Public Class frm_main
             OwnerID = TreeViewDir.SelectedNode.Parent.Name
             ShareUserDBConnection(OwnerID)
             DTFile = UDBShare_ExecuteSQL("select * from ImportFileRec as B where B.PID=@p0" & mySort, OwnerID, TreeViewDir.SelectedNode.Name)
-            timerFolderPath = Application.StartupPath & "\User\" & OwnerID & "\file\" & TreeViewDir.SelectedNode.Name
+            timerFolderPath = Application.StartupPath & "\User\" & OwnerID & "\File\" & TreeViewDir.SelectedNode.Name
         Else
-            OwnerID = ""
+            ' OwnerID stays as the copy left it, so files copied from a shared album can be
+            ' pasted into an own album with their records.
             DrawPointSQL = "select * from ImportFileRec as B where B.PID=(select DirName from ImportDir where DID=" & CInt(TreeViewDir.SelectedNode.Name) & ")" & mySort
             DTFile = UDB_ExecuteSQL(DrawPointSQL)
             timerFolderPath = ""

@@ -136,4 +136,73 @@ Public Class SearchShareTests
         Assert.Equal(Global.iDiary4D.My.Resources.String0313, Main.TreeViewSearch.Nodes(0).Text)
         Assert.Equal(0, Main.fileList.Items.Count)
     End Sub
+
+    ' A second local user with folders and database, as the account window makes them, and the
+    ' first user logged in again.
+    Private Shared Sub AddUser(id As String)
+        SDB_ExecuteSQL("insert into UserAccount(UserID,UserPass,UserName,iflogin,UserLevel) values (@p0,'pw',@p0,0,'user')", id)
+        CreateDB(id)
+    End Sub
+
+    ' Logs the user in as frm_MultiUser.CheckLogin does and shows the album tree.
+    Private Shared Sub LogIn(id As String)
+        UserID = id
+        UserDBConnection()
+        Main.showDir()
+    End Sub
+
+    Private Shared Function AlbumNode(name As String) As TreeNode
+        Return Main.TreeViewDir.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).
+            First(Function(n) n.Text = name OrElse n.Text.StartsWith(name & " ("))
+    End Function
+
+    ' ann shares her album Trip (one photo) with bob through the share window.
+    Private Shared Sub ShareTripWithBob()
+        ThemeTests.StartAs("ann")
+        Main.Timer1.Enabled = False
+        Assert.NotEqual(IntPtr.Zero, Main.TreeViewDir.Handle)
+        ThemeTests.AddFile("Trip", "a.jpg")
+        AddUser("bob")
+        Main.showDir()
+        Main.TreeViewDir.SelectedNode = AlbumNode("Trip")
+        Main.ts_FileShare.PerformClick()
+        Dim f = iDiary4D.My.MyProject.Forms.frm_ShareUser
+        Assert.Equal({"bob"}, f.CheckedListBox1.Items.Cast(Of Object).Select(Function(o) o.ToString).ToArray())
+        f.CheckedListBox1.SetItemChecked(0, True)
+        f.btnOK.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub SharedAlbumIsSeenByTheOtherUserWhoPastesFromIt()
+        ShareTripWithBob()
+        Assert.Equal("*bob;", SDB_ExecuteSQL("select ShareUserID from ShareDir where UserID='ann' and DirName='Trip'").Rows(0)(0))
+        Assert.True(CBool(UDB_ExecuteSQL("select ifShare from ImportDir where DirName='Trip'").Rows(0)(0)))
+        ' bob sees it under ann and lists it from her folder and database.
+        LogIn("bob")
+        UDB_ExecuteSQL("insert into ImportDir(DirName,DirTime,DirMemo,DirKeyWord) values ('Mine','2024-05-01T00:00:00','','')")
+        Directory.CreateDirectory(Path.Combine(Application.StartupPath, "User", "bob", "File", "Mine"))
+        Main.showDir()
+        Assert.Equal("ann", AlbumNode("Trip").Parent.Name)
+        Main.TreeViewDir.SelectedNode = AlbumNode("Trip")
+        ThemeTests.Pump(Function() Main.fileList.Items.Count > 0)
+        Assert.Equal("a.jpg", Main.fileList.Items(0).Text)
+        ' Copied there and pasted into his own album: the file and its record.
+        Main.fileList.Items(0).Selected = True
+        Main.f_copy.PerformClick()
+        Main.TreeViewDir.SelectedNode = AlbumNode("Mine")
+        Main.f_paste.PerformClick()
+        Assert.True(File.Exists(Path.Combine(Application.StartupPath, "User", "bob", "File", "Mine", "a.jpg")))
+        Assert.Equal(1, UDB_ExecuteSQL("select * from ImportFileRec where PID='Mine' and Filename='a.jpg'").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub EndingAShareTakesTheAlbumFromTheOtherUser()
+        ShareTripWithBob()
+        Main.TreeViewDir.SelectedNode = AlbumNode("Trip")
+        Main.menu_EndShare.PerformClick()
+        Assert.Equal(0, SDB_ExecuteSQL("select * from ShareDir").Rows.Count)
+        Assert.False(CBool(UDB_ExecuteSQL("select ifShare from ImportDir where DirName='Trip'").Rows(0)(0)))
+        LogIn("bob")
+        Assert.Equal(0, Main.TreeViewDir.Nodes.Count)
+    End Sub
 End Class
