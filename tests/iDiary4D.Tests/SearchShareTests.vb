@@ -41,6 +41,7 @@ Public Class SearchShareTests
         Assert.NotEqual(IntPtr.Zero, Main.TreeViewSearch.Handle)
         SetField("MapWidth", Main.PanelMap.Width)
         SetField("MapHeight", Main.PanelMap.Height)
+        SetField("MapLayer", 15)
         For Each c In {Main.chkTimeLimitSpace, Main.chkKeywordLimit, Main.chkRangeLimit, Main.chkZ, Main.chkSpeed}
             c.Checked = False
         Next
@@ -204,5 +205,58 @@ Public Class SearchShareTests
         Assert.False(CBool(UDB_ExecuteSQL("select ifShare from ImportDir where DirName='Trip'").Rows(0)(0)))
         LogIn("bob")
         Assert.Equal(0, Main.TreeViewDir.Nodes.Count)
+    End Sub
+
+    ' Calls a handler of the main window by name, as its item does; for items the std edition
+    ' disables.
+    Private Shared Sub Handler(name As String)
+        GetType(frm_main).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Main, {Main, EventArgs.Empty})
+    End Sub
+
+    Private Shared Sub Raise(c As Control, eventName As String, e As EventArgs)
+        c.GetType().GetMethod("On" & eventName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
+    End Sub
+
+    ' A category made in the category window, with the first built-in icon.
+    Private Shared Sub AddClass(name As String)
+        Dim f = iDiary4D.My.MyProject.Forms.frm_DIYClassEdit
+        f.Show()
+        Raise(f.LinkLabel1, "LinkClicked", New LinkLabelLinkClickedEventArgs(f.LinkLabel1.Links(0)))
+        Raise(f.R1, "MouseClick", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+        f.txtCName.Text = name
+        f.btnAddClass.PerformClick()
+        f.Close()
+    End Sub
+
+    ' The point editor opened behind the edition gate, the category chosen from its list and
+    ' the text typed; then a click on the map dx pixels right of its centre.
+    Private Shared Sub AddPoint(className As String, text As String, dx As Integer)
+        If Not Main.ToolStripDIY.Visible Then Handler("btnDIY_Click")
+        If Not Main.btnDIYAdd.Checked Then Main.btnDIYAdd.PerformClick()
+        Main.btnDIYClass.DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text.EndsWith(className)).PerformClick()
+        Main.txtDiy.Text = text
+        Dim x = Main.TransparentPictureBox1.Width \ 2 + dx, y = Main.TransparentPictureBox1.Height \ 2
+        Raise(Main.TransparentPictureBox1, "MouseDown", New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
+        Raise(Main.TransparentPictureBox1, "MouseUp", New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
+    End Sub
+
+    <Fact>
+    Public Sub PointsAreAddedOnTheMapInACategory()
+        OpenSearch("pia")
+        AddClass("Huts")
+        Dim cls = UDB_ExecuteSQL("select * from DIYClass where CName='Huts'")
+        Assert.Equal("R1", cls.Rows(0)("IconURL"))
+        AddPoint("Huts", "Old hut", 0)
+        Dim poi = UDB_ExecuteSQL("select * from DIYPOI")
+        Assert.Equal(1, poi.Rows.Count)
+        Assert.Equal(cls.Rows(0)("CID"), poi.Rows(0)("CID"))
+        Assert.Equal("Old hut", poi.Rows(0)("Info"))
+        Assert.Equal(CDbl(Field("CenterX")), CDbl(poi.Rows(0)("X")), 3)
+        Assert.Equal(CDbl(Field("CenterY")), CDbl(poi.Rows(0)("Y")), 3)
+        ' The same text in the same category again is asked about; No keeps one.
+        Answer("No", "OK")
+        AddPoint("Huts", "Old hut", 20)
+        Assert.Equal(2, Shown.Count)
+        Assert.Equal(1, UDB_ExecuteSQL("select * from DIYPOI").Rows.Count)
     End Sub
 End Class
