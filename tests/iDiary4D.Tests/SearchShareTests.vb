@@ -259,4 +259,53 @@ Public Class SearchShareTests
         Assert.Equal(2, Shown.Count)
         Assert.Equal(1, UDB_ExecuteSQL("select * from DIYPOI").Rows.Count)
     End Sub
+
+    <Fact>
+    Public Sub PointListEditsAndDeletesThePoints()
+        OpenSearch("pia")
+        AddClass("Huts")
+        AddClass("Views")
+        AddPoint("Huts", "Old hut", 0)
+        AddPoint("Huts", "Spring", 40)
+        Main.AllToolStripMenuItem1.PerformClick()
+        Dim f = iDiary4D.My.MyProject.Forms.frm_DIYPointList
+        Dim boxes = f.panelDIY.Controls.OfType(Of TextBox)().ToArray()
+        Assert.Equal({"Old hut", "Spring"}, boxes.Select(Function(t) t.Text).ToArray())
+        ' The text typed, the other category chosen, the second point deleted.
+        boxes(0).Text = "New hut"
+        Raise(boxes(0), "KeyUp", New KeyEventArgs(Keys.T))
+        f.panelDIY.Controls.OfType(Of ComboBox)().First().SelectedIndex = 1
+        Raise(f.panelDIY.Controls.OfType(Of Label)().Last(), "MouseClick", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+        Dim poi = UDB_ExecuteSQL("select P.Info, C.CName from DIYPOI P, DIYClass C where P.CID=C.CID")
+        Assert.Equal(1, poi.Rows.Count)
+        Assert.Equal("New hut", poi.Rows(0)("Info"))
+        Assert.Equal("Views", poi.Rows(0)("CName"))
+        Assert.Single(f.panelDIY.Controls.OfType(Of TextBox)())
+        f.Close()
+    End Sub
+
+    ' White label pixels right of the map centre, where a point's text is written.
+    Private Shared Function LabelPixels() As Integer
+        Dim bmp As Bitmap = Main.TransparentPictureBox1.Image
+        Dim n = 0
+        For x = bmp.Width \ 2 + 10 To bmp.Width \ 2 + 60
+            For y = bmp.Height \ 2 - 20 To bmp.Height \ 2 + 20
+                If bmp.GetPixel(x, y).ToArgb() = Color.White.ToArgb() Then n += 1
+            Next
+        Next
+        Return n
+    End Function
+
+    <Fact>
+    Public Sub TextOfThePointsIsShownOnTheMap()
+        OpenSearch("pia")
+        AddClass("Huts")
+        AddPoint("Huts", "Old hut", 0)
+        Assert.Equal(0, LabelPixels())
+        Handler("btnShowDIYTextOnMap_Click")
+        Assert.True(blnShowDIYTextONMap)
+        Assert.True(LabelPixels() > 50)
+        Handler("btnShowDIYTextOnMap_Click")
+        Assert.Equal(0, LabelPixels())
+    End Sub
 End Class
