@@ -308,4 +308,32 @@ Public Class SearchShareTests
         Handler("btnShowDIYTextOnMap_Click")
         Assert.Equal(0, LabelPixels())
     End Sub
+
+    <Fact>
+    Public Sub SlideShowStepsThroughTheAlbumsPhotos()
+        ThemeTests.StartAs("sol")
+        Main.Timer1.Enabled = False
+        Assert.NotEqual(IntPtr.Zero, Main.TreeViewDir.Handle)
+        For Each name In {"a.jpg", "b.jpg", "c.jpg"}
+            ThemeTests.AddFile("Trip", name)
+        Next
+        Main.showDir()
+        Main.TreeViewDir.SelectedNode = AlbumNode("Trip")
+        ThemeTests.Pump(Function() Main.fileList.Items.Count = 3)
+        ' With nothing selected the show takes every photo of the list.
+        Main.ToolStripButton4.PerformClick()
+        Dim f = iDiary4D.My.MyProject.Forms.frm_SlideShow
+        Assert.True(f.Visible)
+        Assert.Equal("1 / 3   a.jpg", f.lblInfo.Text)
+        f.btnNext.PerformClick()
+        Assert.Equal("2 / 3   b.jpg", f.lblInfo.Text)
+        f.btnPrev.PerformClick()
+        f.btnPrev.PerformClick()
+        Assert.Equal("3 / 3   c.jpg", f.lblInfo.Text)
+        ' It goes on by itself.
+        ThemeTests.Pump(Function() f.lblInfo.Text.StartsWith("1 / 3"))
+        Assert.Equal("1 / 3   a.jpg", f.lblInfo.Text)
+        f.btnClose.PerformClick()
+        Assert.False(f.Visible)
+    End Sub
 End Class
