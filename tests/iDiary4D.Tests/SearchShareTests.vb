@@ -36,12 +36,7 @@ Public Class SearchShareTests
         ' which Mono's chart control cannot make.
         Main.Timer1.Enabled = False
         Main.btnQuery.PerformClick()
-        ' The map's scales and size, as the main window's load sets them.
-        mapWidthInit()
         Assert.NotEqual(IntPtr.Zero, Main.TreeViewSearch.Handle)
-        SetField("MapWidth", Main.PanelMap.Width)
-        SetField("MapHeight", Main.PanelMap.Height)
-        SetField("MapLayer", 15)
         For Each c In {Main.chkTimeLimitSpace, Main.chkKeywordLimit, Main.chkRangeLimit, Main.chkZ, Main.chkSpeed}
             c.Checked = False
         Next

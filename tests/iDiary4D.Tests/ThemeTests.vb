@@ -1,3 +1,4 @@
+Imports System.Data
 Imports System.Diagnostics
 Imports System.Drawing
 Imports System.IO
@@ -20,6 +21,18 @@ Public Class ThemeTests
         Answer()
         AccountTests.CreateFirstUser(id, "pw")
         Main.TabDataCtrl.SelectedIndex = 0
+        ' What the logout clears of the last user's tracks and files, as another test may have
+        ' left them.
+        GPS_YR = ""
+        For Each f In {"dtTrack", "dtTimeLimit", "DTFile"}
+            GetType(frm_main).GetField(f, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Main, Nothing)
+        Next
+        GPSQueryStr = ""
+        ' The map's scales, size and zoom, as the main window's load sets them.
+        mapWidthInit()
+        For Each f In {"MapWidth", "MapHeight", "MapLayer"}
+            GetType(frm_main).GetField(f, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Main, If(f = "MapWidth", Main.PanelMap.Width, If(f = "MapHeight", Main.PanelMap.Height, 15)))
+        Next
         ' The lists keep a selection once they have their windows, as on the shown main window.
         Assert.NotEqual(IntPtr.Zero, Main.fileList.Handle)
         Assert.NotEqual(IntPtr.Zero, Main.TreeViewTopic.Handle)
@@ -169,7 +182,19 @@ Public Class ThemeTests
         Pump(Function() Main.fileList.Items.Count > 0)
         Assert.Equal(1, Main.fileList.Items.Count)
         Assert.EndsWith("a.jpg", Main.fileList.Items(0).Name)
-        Assert.True(Main.TreeViewTopic.Nodes(ppid.ToString).Nodes(Global.iDiary4D.My.Resources.String0162).Nodes.ContainsKey(gpsid.ToString))
+        Dim track = Main.TreeViewTopic.Nodes(ppid.ToString).Nodes(Global.iDiary4D.My.Resources.String0162).Nodes(gpsid.ToString)
+        Assert.NotNull(track)
+        ' A double click on the track loads its points for the map.
+        AddGPSTable("2024")
+        GPS_YR = "2024;"
+        For Each t In {"2024-05-01T08:00:00", "2024-05-01T09:00:00", "2024-05-01T13:00:00"}
+            UDB_ExecuteSQL("insert into GPSData2024(GPSTime,TimeZone,X,Y) values (@p0,8,121.5,25.0)", t)
+        Next
+        Main.Timer1.Enabled = False
+        Main.TreeViewTopic.SelectedNode = track
+        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Main.TreeViewTopic, {EventArgs.Empty})
+        Dim points As DataTable = GetType(frm_main).GetField("dtTrack", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Main)
+        Assert.Equal(2, points.Rows.Count)
     End Sub
 
     <Fact>
