@@ -25,16 +25,9 @@ Public Class SearchShareTests
         Return GetType(frm_main).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Main)
     End Function
 
-    Private Shared Sub SetField(name As String, value As Object)
-        GetType(frm_main).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Main, value)
-    End Sub
-
     ' A logged-in user on the search tab, the time window set to the year 2024.
     Private Shared Sub OpenSearch(id As String)
         ThemeTests.StartAs(id)
-        ' The replay timer that the designer's check box starts would bring up the chart window,
-        ' which Mono's chart control cannot make.
-        Main.Timer1.Enabled = False
         Main.btnQuery.PerformClick()
         Assert.NotEqual(IntPtr.Zero, Main.TreeViewSearch.Handle)
         For Each c In {Main.chkTimeLimitSpace, Main.chkKeywordLimit, Main.chkRangeLimit, Main.chkZ, Main.chkSpeed}
@@ -155,7 +148,6 @@ Public Class SearchShareTests
     ' ann shares her album Trip (one photo) with bob through the share window.
     Private Shared Sub ShareTripWithBob()
         ThemeTests.StartAs("ann")
-        Main.Timer1.Enabled = False
         Assert.NotEqual(IntPtr.Zero, Main.TreeViewDir.Handle)
         ThemeTests.AddFile("Trip", "a.jpg")
         AddUser("bob")
@@ -307,7 +299,6 @@ Public Class SearchShareTests
     <Fact>
     Public Sub SlideShowStepsThroughTheAlbumsPhotos()
         ThemeTests.StartAs("sol")
-        Main.Timer1.Enabled = False
         Assert.NotEqual(IntPtr.Zero, Main.TreeViewDir.Handle)
         For Each name In {"a.jpg", "b.jpg", "c.jpg"}
             ThemeTests.AddFile("Trip", name)

@@ -16,6 +16,10 @@ Public Class ThemeTests
         End Get
     End Property
 
+    Friend Shared Sub SetField(name As String, value As Object)
+        GetType(frm_main).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Main, value)
+    End Sub
+
     ' A logged-in user with the main window's theme tree built.
     Friend Shared Sub StartAs(id As String)
         Answer()
@@ -24,15 +28,15 @@ Public Class ThemeTests
         ' What the logout clears of the last user's tracks and files, as another test may have
         ' left them.
         GPS_YR = ""
-        For Each f In {"dtTrack", "dtTimeLimit", "DTFile"}
-            GetType(frm_main).GetField(f, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Main, Nothing)
-        Next
         GPSQueryStr = ""
+        For Each f In {"dtTrack", "dtTimeLimit", "DTFile"}
+            SetField(f, Nothing)
+        Next
         ' The map's scales, size and zoom, as the main window's load sets them.
         mapWidthInit()
-        For Each f In {"MapWidth", "MapHeight", "MapLayer"}
-            GetType(frm_main).GetField(f, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Main, If(f = "MapWidth", Main.PanelMap.Width, If(f = "MapHeight", Main.PanelMap.Height, 15)))
-        Next
+        SetField("MapWidth", Main.PanelMap.Width)
+        SetField("MapHeight", Main.PanelMap.Height)
+        SetField("MapLayer", 15)
         ' The lists keep a selection once they have their windows, as on the shown main window.
         Assert.NotEqual(IntPtr.Zero, Main.fileList.Handle)
         Assert.NotEqual(IntPtr.Zero, Main.TreeViewTopic.Handle)
@@ -44,8 +48,8 @@ Public Class ThemeTests
         Dim dir = Path.Combine(Application.StartupPath, "User", UserID, "File", album)
         Directory.CreateDirectory(dir)
         If make Is Nothing Then
-            Using b As New Bitmap(40, 30)
-                Graphics.FromImage(b).Clear(Color.Orange)
+            Using b As New Bitmap(40, 30), g = Graphics.FromImage(b)
+                g.Clear(Color.Orange)
                 b.Save(Path.Combine(dir, name), Imaging.ImageFormat.Jpeg)
             End Using
         Else
@@ -190,7 +194,6 @@ Public Class ThemeTests
         For Each t In {"2024-05-01T08:00:00", "2024-05-01T09:00:00", "2024-05-01T13:00:00"}
             UDB_ExecuteSQL("insert into GPSData2024(GPSTime,TimeZone,X,Y) values (@p0,8,121.5,25.0)", t)
         Next
-        Main.Timer1.Enabled = False
         Main.TreeViewTopic.SelectedNode = track
         GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Main.TreeViewTopic, {EventArgs.Empty})
         Dim points As DataTable = GetType(frm_main).GetField("dtTrack", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Main)
