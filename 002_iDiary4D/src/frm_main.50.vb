@@ -93,54 +93,6 @@ Partial Public Class frm_main
     End Sub
 #End Region
 
-#Region "Themes"
-    ''' <summary>
-    ''' A track of a theme is drawn, and the files node of a theme lists its files, as a folder of
-    ''' the album tree does. Nothing is listed while files are dragged over the tree.
-    ''' </summary>
-    Private Sub TreeViewTopic_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeViewTopic.AfterSelect
-        If isDrag Then Exit Sub
-        focusProj = getRootNode(e.Node).Text
-        lblGPSTimeInfo.Visible = False
-        If e.Node.Level = 2 Then
-            TrackSelect.Checked = True
-            OpenGPSData()
-        ElseIf e.Node.Level = 1 And e.Node.Name <> My.Resources.String0162 Then
-            fileSelectStr = ""
-            ZoomToLayer = True
-            ShowProjFile()
-            ShowFile = True
-            ZTLayer()
-            ResetMap()
-        End If
-    End Sub
-
-    ''' <summary>
-    ''' Files dragged from the file list may be dropped on a theme; the theme under the pointer is
-    ''' selected, and isDrag keeps its files from being listed meanwhile.
-    ''' </summary>
-    Private Sub TreeViewTopic_DragOver(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles TreeViewTopic.DragEnter, TreeViewTopic.DragOver
-        Dim node As TreeNode = TreeViewTopic.GetNodeAt(TreeViewTopic.PointToClient(New Point(e.X, e.Y)))
-        e.Effect = DragDropEffects.None
-        If node Is Nothing Or Not e.Data.GetDataPresent("System.Windows.Forms.ListViewItem()") Then Exit Sub
-        isDrag = True
-        TreeViewTopic.SelectedNode = node
-        e.Effect = DragDropEffects.Move
-    End Sub
-
-    Private Sub TreeViewTopic_DragLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TreeViewTopic.DragLeave
-        isDrag = False
-    End Sub
-
-    ''' <summary>
-    ''' The dropped files (the selection of the file list) are linked to the theme.
-    ''' </summary>
-    Private Sub TreeViewTopic_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles TreeViewTopic.DragDrop
-        isDrag = False
-        If TreeViewTopic.SelectedNode Is Nothing Then Exit Sub
-        addFileToProject(getRootNode(TreeViewTopic.SelectedNode).Text)
-    End Sub
-#End Region
 
 #Region "File list"
     Private Sub fileList_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles fileList.MouseDoubleClick
