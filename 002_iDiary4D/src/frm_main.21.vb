@@ -194,17 +194,17 @@ Partial Public Class frm_main
                         If GPSDataTable.Rows(GPSFile).Item("IfGPSModify") = True Then
                             modifyFile = 2
                         Else
-                            If GPSDataTable.Rows(GPSFile).Item("ImportFileRec.X") IsNot DBNull.Value And _
-                               GPSDataTable.Rows(GPSFile).Item("ImportFileRec.Y") IsNot DBNull.Value Then
-                                If GPSDataTable.Rows(GPSFile).Item("ImportFileRec.X") <> 0 And _
-                                   GPSDataTable.Rows(GPSFile).Item("ImportFileRec.Y") <> 0 Then modifyFile = 1
+                            If GPSDataTable.Rows(GPSFile).Item("X1") IsNot DBNull.Value And _
+                               GPSDataTable.Rows(GPSFile).Item("Y1") IsNot DBNull.Value Then
+                                If GPSDataTable.Rows(GPSFile).Item("X1") <> 0 And _
+                                   GPSDataTable.Rows(GPSFile).Item("Y1") <> 0 Then modifyFile = 1
                             End If
                         End If
 
-                        If GPSDataTable.Rows(GPSFile).Item("ImportFileRec.IfTimeModify") = True Then
+                        If GPSDataTable.Rows(GPSFile).Item("IfTimeModify") = True Then
                             TimeFile = 2
                         Else
-                            If GPSDataTable.Rows(GPSFile).Item("ImportFileRec.FileTime") IsNot DBNull.Value Then TimeFile = 1
+                            If GPSDataTable.Rows(GPSFile).Item("FileTime") IsNot DBNull.Value Then TimeFile = 1
                         End If
 
                         If Not GPSDataTable.Rows(GPSFile).Item("myOwnFile") = True Then
@@ -216,10 +216,10 @@ Partial Public Class frm_main
                             ifGPSLdFile = 1
                         End If
 
-                        fileName = Application.StartupPath & "\User\" & UserID & "\File\" & GPSDataTable.Rows(GPSFile).Item("ImportFileRec.PID") & "\" & GPSDataTable.Rows(GPSFile).Item("ImportFileRec.FileName")
+                        fileName = Application.StartupPath & "\User\" & UserID & "\File\" & GPSDataTable.Rows(GPSFile).Item("PID") & "\" & GPSDataTable.Rows(GPSFile).Item("FileName")
                         IconsBig.Images.RemoveByKey(fileName)
                         AddImages(fileName, modifyFile, TimeFile, myOwnFile, ifGPSLdFile)
-                        Me.fileList.Items.Item(fileName).ImageKey = fileName
+                        If Me.fileList.Items.ContainsKey(fileName) Then Me.fileList.Items.Item(fileName).ImageKey = fileName
                     Next
                     sql2 = "delete from GPSData" + StartDay & " where GPSTime>='" + StartTime.ToString("s") & "' and GPSTime<='" + EndTime.ToString("s") & "';" & vbCrLf
                     If StartDay <> EndDay Then sql2 += sql2.Replace("GPSData" + StartDay, "GPSData" + EndDay)

@@ -1,0 +1,137 @@
+Imports System.IO
+Imports System.Text
+Imports System.Windows.Forms
+Imports iDiary4D
+Imports Xunit
+
+Public Class TrackTests
+
+    Friend Shared Function Main() As frm_main
+        Return iDiary4D.My.MyProject.Forms.frm_main
+    End Function
+
+    ' A user with one or more tracks imported from a plain (not encoded) logger text log, as
+    ' frm_ImportGPS does it for a picked file.
+    Friend Shared Sub ImportLog(ParamArray lines() As String)
+        Dim f = Path.Combine(Path.GetTempPath(), "track_" & Guid.NewGuid.ToString("N") & ".txt")
+        File.WriteAllLines(f, lines, Encoding.GetEncoding(950))
+        Main.ts_Encode.Checked = False
+        Main.ts_NotEncode.Checked = True
+        DoAll = 0
+        TrackDataList.Clear()
+        ReadGPSData(f)
+        ProcessGPSData(iDiary4D.My.MyProject.Forms.frm_ImportGPS)
+        CopyGPSTempToGPSData()
+        File.Delete(f)
+    End Sub
+
+    ' Log lines of one track: n points 10 s apart from the given UTC time on, moving east.
+    Friend Shared Function Track(startUtc As Date, n As Integer) As String()
+        Dim l As New List(Of String)
+        For i = 0 To n - 1
+            Dim t = startUtc.AddSeconds(10 * i)
+            Dim st = If(i = 0, "開始記錄", If(i = n - 1, "停止記錄", ""))
+            l.Add(String.Format("{0:0.0000},25.0300,{1:yyyy/MM/dd HH:mm:ss},3,90,0,8,{2:yyyy/MM/dd HH:mm:ss},{1:yyyy/MM/dd HH:mm:ss},0,{3},35",
+                                121.5 + i * 0.0001, t, t.AddHours(8), st))
+        Next
+        Return l.ToArray
+    End Function
+
+    ' Calls a private member of a form as the form's own event or menu code does.
+    Friend Shared Function Run(o As Object, name As String, ParamArray args() As Object) As Object
+        Dim m = o.GetType.GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance)
+        Try
+            Return m.Invoke(o, args)
+        Catch ex As Reflection.TargetInvocationException
+            Throw ex.InnerException
+        End Try
+    End Function
+
+    ' A logged-in user with two tracks: 2012-05-01 02:00 and 2012-05-01 04:00 UTC, six points each.
+    Friend Shared Sub UserWithTracks(id As String)
+        Answer()
+        AccountTests.CreateFirstUser(id, "pw")
+        ImportLog(Track(#5/1/2012 2:00:00 AM#, 6))
+        ImportLog(Track(#5/1/2012 4:00:00 AM#, 6))
+        Main.rdoTimeZoneHome.Checked = True
+        intTimeZoneType = 0
+        Main.showGPSHistory()
+    End Sub
+
+    Private Shared Sub SelectTracks(ParamArray index() As Integer)
+        ' Mono keeps a list view's selection only once the list has its window.
+        Dim h = Main.ListViewGPSData.Handle
+        Main.ListViewGPSData.SelectedItems.Clear()
+        For Each i In index
+            Main.ListViewGPSData.Items(i).Selected = True
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub TrackListShowsEachTrackInTheHomeOrItsOwnZone()
+        UserWithTracks("tl")
+        Dim items = Main.ListViewGPSData.Items
+        Assert.Equal(2, items.Count)
+        Assert.Equal(Format(#5/1/2012 2:00:00 AM#.AddHours(CurrentTimeZone), "yy/MM/dd HH:mm:ss"), items(0).SubItems(1).Text)
+        Assert.Equal(Format(#5/1/2012 2:00:50 AM#.AddHours(CurrentTimeZone), "yy/MM/dd HH:mm:ss"), items(0).SubItems(2).Text)
+        ' A track recorded in another zone shows in that zone only when "local" is chosen.
+        UDB_ExecuteSQL("update GPSHistory set TimeZone=9, TimeZoneName='Tokyo' where GPSID=@p0", CInt(items(1).Name))
+        Main.rdoTimeZoneLocal.Checked = True
+        Run(Main, "rdoTimeZoneLocal_Click", Nothing, EventArgs.Empty)
+        Assert.Equal("12/05/01 13:00:00", Main.ListViewGPSData.Items(1).SubItems(1).Text)
+        Main.rdoTimeZoneHome.Checked = True
+        Run(Main, "rdoTimeZoneHome_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(Format(#5/1/2012 4:00:00 AM#.AddHours(CurrentTimeZone), "yy/MM/dd HH:mm:ss"), Main.ListViewGPSData.Items(1).SubItems(1).Text)
+        Assert.Equal("0", GetINIKey(UserID, "TimeZoneType", "", PLRSPath))
+    End Sub
+
+    <Fact>
+    Public Sub SettingATracksTimeZoneChangesItsPointsAndHistoryOnly()
+        UserWithTracks("tz")
+        Run(Main, "listTimeZone")
+        SelectTracks(1)
+        Dim tokyo = Main.g_setTimeZone.DropDownItems.Cast(Of ToolStripItem).First(Function(m) m.Text.EndsWith("Asia/Tokyo"))
+        tokyo.PerformClick()
+        Dim h = UDB_ExecuteSQL("select * from GPSHistory order by StartTime")
+        Assert.Equal(0.0, CDbl(h.Rows(0)("TimeZone")), 3)
+        Assert.Equal(9.0, CDbl(h.Rows(1)("TimeZone")), 3)
+        Assert.Equal(tokyo.Text, h.Rows(1)("TimeZoneName"))
+        Assert.Equal("Asia/Tokyo", h.Rows(1)("TZStdName"))
+        Assert.Equal(6, UDB_ExecuteSQL("select * from GPSData2012 where TimeZone=9").Rows.Count)
+        ' The list turns to local time: the track's start shown in Tokyo time.
+        Assert.True(Main.rdoTimeZoneLocal.Checked)
+        Assert.Equal("12/05/01 13:00:00", Main.ListViewGPSData.Items(1).SubItems(1).Text)
+    End Sub
+
+    <Fact>
+    Public Sub DeletingTracksRemovesPointsHistoryAndFileLinks()
+        UserWithTracks("del")
+        UDB_ExecuteSQL("insert into ImportFileRec(PID,FileName,FileTime,myOwnFile,X,Y,GPSID,ifGPSLink,MergeLevel) values('a','p.jpg','2012-05-01T02:00:20',1,121.5,25.03,1,1,1)")
+        UDB_ExecuteSQL("update GPSData2012 set FileName='p.jpg', PID='a' where GPSTime='2012-05-01T02:00:20'")
+        SelectTracks(0)
+        Answer("Yes")
+        Main.ts_DelGPSData.PerformClick()
+        Assert.Equal(1, UDB_ExecuteSQL("select * from GPSHistory").Rows.Count)
+        Assert.Equal(6, UDB_ExecuteSQL("select * from GPSData2012").Rows.Count)
+        Assert.Equal(0, UDB_ExecuteSQL("select * from GPSData2012 where GPSTime<'2012-05-01T03:00:00'").Rows.Count)
+        Dim f = UDB_ExecuteSQL("select * from ImportFileRec").Rows(0)
+        Assert.Equal(DBNull.Value, f("GPSID"))
+        Assert.False(CBool(f("ifGPSLink")))
+        Assert.Equal(1, Main.ListViewGPSData.Items.Count)
+    End Sub
+
+    <Fact>
+    Public Sub DeletingTracksApartFromEachOtherKeepsTheTrackBetween()
+        UserWithTracks("del2")
+        ImportLog(Track(#5/1/2012 6:00:00 AM#, 6))
+        Main.showGPSHistory()
+        UDB_ExecuteSQL("insert into ImportFileRec(PID,FileName,FileTime,myOwnFile,X,Y,GPSID,ifGPSLink,MergeLevel) values('a','p.jpg','2012-05-01T06:00:20',1,121.5,25.03,3,1,1)")
+        UDB_ExecuteSQL("update GPSData2012 set FileName='p.jpg', PID='a' where GPSTime='2012-05-01T06:00:20'")
+        SelectTracks(0, 2)
+        Answer("Yes")
+        Main.ts_DelGPSData.PerformClick()
+        Assert.Equal(2, CInt(UDB_ExecuteSQL("select GPSID from GPSHistory").Rows(0)(0)))
+        Assert.Equal(6, UDB_ExecuteSQL("select * from GPSData2012").Rows.Count)
+        Assert.Equal(1, Main.ListViewGPSData.Items.Count)
+    End Sub
+End Class
