@@ -180,7 +180,7 @@ Partial Public Class frm_main
                 ts = (CDate(ts)).AddHours(-dc)
                 te = (CDate(te)).AddHours(-dc)
 
-                sq = "select * from GPSHistory where GPSID=" & ListViewGPSData.SelectedItems(datanum).SubItems(0).Name
+                sq = "select * from GPSHistory where GPSID=" & ListViewGPSData.SelectedItems(datanum).Name
 
                 rs2 = UDB_ExecuteSQL(sq)
 

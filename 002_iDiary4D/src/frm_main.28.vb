@@ -304,10 +304,10 @@ Partial Public Class frm_main
             BtnZoomIn.Enabled = True
         End If
         TrackbarZoom.Enabled = True
-        If frm_TimeAltitudeChart.Visible Then
+        If IsOpen("frm_TimeAltitudeChart") Then
             frm_TimeAltitudeChart.ShowPoint(-1)
         End If
-        If frm_TimeSpeedChart.Visible Then
+        If IsOpen("frm_TimeSpeedChart") Then
             frm_TimeSpeedChart.ShowPoint(-1)
         End If
     End Sub

@@ -47,6 +47,10 @@ Public Class TrackTests
         End Try
     End Function
 
+    Friend Shared Function Field(o As Object, name As String) As Object
+        Return o.GetType.GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(o)
+    End Function
+
     ' A logged-in user with two tracks: 2012-05-01 02:00 and 2012-05-01 04:00 UTC, six points each.
     Friend Shared Sub UserWithTracks(id As String)
         Answer()
@@ -133,5 +137,21 @@ Public Class TrackTests
         Assert.Equal(2, CInt(UDB_ExecuteSQL("select GPSID from GPSHistory").Rows(0)(0)))
         Assert.Equal(6, UDB_ExecuteSQL("select * from GPSData2012").Rows.Count)
         Assert.Equal(1, Main.ListViewGPSData.Items.Count)
+    End Sub
+    <Fact>
+    Public Sub OpeningTracksDrawsOneTrackAtMostInStd()
+        UserWithTracks("open")
+        Main.TabDataCtrl.SelectedIndex = 2
+        SelectTracks(0, 1)
+        Answer("OK")
+        Main.ts_OpenGPSData.PerformClick()
+        Assert.Single(Shown)
+        Assert.Contains(Global.iDiary4D.My.Resources.String0245 & 1, Shown(0))
+        SelectTracks(1)
+        Main.ts_OpenGPSData.PerformClick()
+        Dim dt As DataTable = Field(Main, "dtTrack")
+        Assert.Equal(6, dt.Rows.Count)
+        Assert.Equal(#5/1/2012 4:00:00 AM#, CDate(dt.Rows(0)("GPSTime")))
+        Assert.Equal("2;", focusGPSID)
     End Sub
 End Class
