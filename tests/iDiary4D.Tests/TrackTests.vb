@@ -51,6 +51,10 @@ Public Class TrackTests
         Return o.GetType.GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(o)
     End Function
 
+    Friend Shared Sub SetField(o As Object, name As String, value As Object)
+        o.GetType.GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).SetValue(o, value)
+    End Sub
+
     ' A logged-in user with two tracks: 2012-05-01 02:00 and 2012-05-01 04:00 UTC, six points each.
     Friend Shared Sub UserWithTracks(id As String)
         Answer()
@@ -153,5 +157,72 @@ Public Class TrackTests
         Assert.Equal(6, dt.Rows.Count)
         Assert.Equal(#5/1/2012 4:00:00 AM#, CDate(dt.Rows(0)("GPSTime")))
         Assert.Equal("2;", focusGPSID)
+    End Sub
+    Private Shared Function Points(where As String) As Integer
+        Return UDB_ExecuteSQL("select * from GPSData2012 where " & where).Rows.Count
+    End Function
+
+    ' Opens the first track in the main window and starts editing it in mode 6 (delete points).
+    Private Shared Sub EditFirstTrack()
+        UserWithTracks("edit")
+        Main.TabDataCtrl.SelectedIndex = 2
+        SelectTracks(0)
+        Main.ts_OpenGPSData.PerformClick()
+        Run(Main, "btnEdit_Click", Nothing, EventArgs.Empty)
+        Main.editmode_6.PerformClick()
+    End Sub
+
+    ' The box of a mouse drag over the map, as the mouse handlers leave it for the release.
+    Private Shared Sub DragBox(x1 As Integer, x2 As Integer)
+        ' The map at level 18 (0.00512 degrees per 1024 pixels) around the track: point i lies at
+        ' pixel x = 450 + 20 i, y = 500.
+        mapWidthInit()
+        SetField(Main, "MapComp", "map")
+        SetField(Main, "MapLayer", 18)
+        SetField(Main, "CenterX", 121.50025)
+        SetField(Main, "CenterY", 25.03)
+        SetField(Main, "MapWidth", 1000)
+        SetField(Main, "MapHeight", 1000)
+        SetField(Main, "SelectMinX", x1)
+        SetField(Main, "SelectMaxX", x2)
+        SetField(Main, "SelectMinY", 490)
+        SetField(Main, "SelectMaxY", 510)
+    End Sub
+
+    <Fact>
+    Public Sub DeletingPointsOfATrackCanBeUndoneRedoneAndRestored()
+        EditFirstTrack()
+        DragBox(484, 516)
+        Answer("Yes")
+        Run(Main, "mouseUP_Mode6")
+        Dim track = "GPSTime<'2012-05-01T03:00:00'"
+        Assert.Equal(4, Points(track))
+        Assert.Equal(0, Points("GPSTime in ('2012-05-01T02:00:20','2012-05-01T02:00:30')"))
+        Assert.Equal(1L, UDB_ExecuteSQL("select Status from GPSHistory where GPSID=1").Rows(0)(0))
+        Main.btn_undo.PerformClick()
+        Assert.Equal(6, Points(track))
+        Main.btn_redo.PerformClick()
+        Assert.Equal(4, Points(track))
+        ' A second step, then restoring the original track brings back every point.
+        DragBox(444, 476)
+        Run(Main, "mouseUP_Mode6")
+        Assert.Equal(2, Points(track))
+        Answer("Yes")
+        Main.btn_restore.PerformClick()
+        Assert.Equal(6, Points(track))
+        Assert.Equal(0L, UDB_ExecuteSQL("select Status from GPSHistory where GPSID=1").Rows(0)(0))
+        Assert.Equal(12, Points("1=1"))
+    End Sub
+    <Fact>
+    Public Sub LeavingAnEditedTrackMarksItSaved()
+        EditFirstTrack()
+        DragBox(484, 516)
+        Answer("Yes")
+        Run(Main, "mouseUP_Mode6")
+        Answer("Yes")
+        SelectTracks(1)
+        Main.ts_OpenGPSData.PerformClick()
+        Assert.Contains(Global.iDiary4D.My.Resources.String0329, Shown(0))
+        Assert.Equal(2L, UDB_ExecuteSQL("select Status from GPSHistory where GPSID=1").Rows(0)(0))
     End Sub
 End Class
