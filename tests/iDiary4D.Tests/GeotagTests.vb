@@ -1,0 +1,130 @@
+Imports System.Diagnostics
+Imports System.Drawing
+Imports System.IO
+Imports System.Windows.Forms
+Imports iDiary4D
+Imports Xunit
+
+Public Class GeotagTests
+
+    Private Shared Function Main() As frm_main
+        Return TrackTests.Main()
+    End Function
+
+    ' A photo of the album with its capture time in EXIF (DateTimeOriginal and CreateDate) and in
+    ' ImportFileRec, as an import leaves it. Returns the path the program uses for it.
+    Friend Shared Function Photo(album As String, name As String, taken As Date) As String
+        Dim dir = Path.Combine(Application.StartupPath, "User", UserID, "File", album)
+        Directory.CreateDirectory(dir)
+        Dim f = Path.Combine(dir, name)
+        Using b As New Bitmap(8, 8)
+            b.Save(f, Imaging.ImageFormat.Jpeg)
+        End Using
+        Dim t = taken.ToString("yyyy:MM:dd HH:mm:ss")
+        Process.Start(New ProcessStartInfo("/usr/bin/exiftool", "-q -overwrite_original -DateTimeOriginal=""" & t & """ -CreateDate=""" & t & """ " & f) With {.UseShellExecute = False}).WaitForExit()
+        UDB_ExecuteSQL("insert into ImportFileRec(PID,FileName,FileTime,origTime,myOwnFile) values(@p0,@p1,@p2,@p2,1)", album, name, taken.ToString("s"))
+        Return Application.StartupPath & "\User\" & UserID & "\File\" & album & "\" & name
+    End Function
+
+    Friend Shared Function FileRec(name As String) As DataRow
+        Return UDB_ExecuteSQL("select * from ImportFileRec where FileName=@p0", name).Rows(0)
+    End Function
+
+    ' Geotags the files as the end of an import does: frm_MergeProcess with the camera's zone
+    ' chosen (a zone name of the list, or "" for home), then its start button.
+    Private Shared Function Geotag(zone As String, ParamArray files() As String) As frm_MergeProcess
+        filelistall = files
+        filecountall = files.Length
+        Pname = "trip"
+        ' The default instance, which frm_mergeAlert and frm_main read.
+        Dim m = iDiary4D.My.MyProject.Forms.frm_MergeProcess
+        m.WriteGPSChoice = 0
+        m.Show()
+        Application.DoEvents()
+        If zone <> "" Then
+            m.RBOthers.Checked = True
+            m.cboTimeZoneList.Text = zone
+        Else
+            m.RBHome.Checked = True
+        End If
+        m.Button1.PerformClick()
+        Return m
+    End Function
+
+    ' A user with one track, 2012-05-01 02:00:00 to 02:00:50 UTC, a point every 10 s moving east
+    ' from 121.5 by 0.0001 degrees.
+    Private Shared Sub UserWithTrack(id As String)
+        Answer()
+        AccountTests.CreateFirstUser(id, "pw")
+        TrackTests.ImportLog(TrackTests.Track(#5/1/2012 2:00:00 AM#, 6))
+        Main.ts_MergeAuto.Checked = True
+        Main.ts_MergeSelect.Checked = False
+    End Sub
+
+    <Fact>
+    Public Sub GeotaggingGivesFilesInTheTrackThePositionOfTheirTime()
+        UserWithTrack("geo")
+        Dim home = CurrentTimeZone
+        Dim m = Geotag("", Photo("trip", "a.jpg", #5/1/2012 2:00:20 AM#.AddHours(home)),
+                       Photo("trip", "b.jpg", #5/1/2012 2:00:25 AM#.AddHours(home)),
+                       Photo("trip", "c.jpg", #5/1/2012 5:00:00 AM#.AddHours(home)))
+        Dim a = FileRec("a.jpg")
+        Assert.Equal(121.5002, CDbl(a("X")), 6)
+        Assert.Equal(25.03, CDbl(a("Y")), 6)
+        Assert.True(CBool(a("ifGPSLink")))
+        Assert.Equal(1L, CLng(a("GPSID")))
+        Assert.Equal(1L, CLng(a("MergeLevel")))
+        ' Between two points the position lies between them; the file gets its own point.
+        Dim b = FileRec("b.jpg")
+        Assert.InRange(CDbl(b("X")), 121.5002, 121.5003)
+        Assert.Equal(0L, CLng(b("MergeLevel")))
+        Assert.Equal(1, UDB_ExecuteSQL("select * from GPSData2012 where FileName='b.jpg' and PID='trip'").Rows.Count)
+        ' A file taken outside the track stays without a position.
+        Dim c = FileRec("c.jpg")
+        Assert.Equal(DBNull.Value, c("X"))
+        Assert.False(CBool(c("ifGPSLink")))
+        Assert.Equal(Global.iDiary4D.My.Resources.String0338, m.lvwBooks.Items(2).SubItems(3).Text)
+        m.Dispose()
+    End Sub
+    <Fact>
+    Public Sub TheCamerasTimeZoneShiftsTheTimeMatchedWithTheTrack()
+        UserWithTrack("geotz")
+        ' A camera set to UTC+1: its 03:00:20 is 02:00:20 UTC.
+        Dim zone = TimeZoneInformation.EnumZones.First(Function(z) z.StandardName = "Africa/Lagos").ToString
+        Dim m = Geotag(zone, Photo("trip", "a.jpg", #5/1/2012 3:00:20 AM#))
+        Assert.Equal(1.0, Main.TimeZoneForFile, 3)
+        Dim a = FileRec("a.jpg")
+        Assert.Equal(121.5002, CDbl(a("X")), 6)
+        Assert.Equal(#5/1/2012 2:00:20 AM#, CDate(a("GPSTime")))
+        m.Dispose()
+    End Sub
+
+    ' Clicks a button of the question window when it comes up (it is shown modally).
+    Private Shared WithEvents answerer As Timer
+    Private Shared answerButton As String
+    Private Shared Sub answerer_Tick(sender As Object, e As EventArgs) Handles answerer.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+            If TypeOf f Is frm_mergeAlert AndAlso f.Visible Then
+                answerer.Stop()
+                CType(f.Controls.Find(answerButton, True)(0), Button).PerformClick()
+            End If
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub AFileWithItsOwnPositionKeepsItWhenTheUserSaysSo()
+        UserWithTrack("geokeep")
+        Dim f = Photo("trip", "a.jpg", #5/1/2012 2:00:20 AM#.AddHours(CurrentTimeZone))
+        UDB_ExecuteSQL("update ImportFileRec set X=120.1, Y=23.5, MergeLevel=2 where FileName='a.jpg'")
+        answerButton = "btnKeep"
+        answerer = New Timer With {.Interval = 200}
+        answerer.Start()
+        Dim m = Geotag("", f)
+        Dim a = FileRec("a.jpg")
+        Assert.Equal(120.1, CDbl(a("X")), 6)
+        Assert.Equal(2L, CLng(a("MergeLevel")))
+        Assert.True(CBool(a("ifGPSLink")))
+        Assert.Equal(120.1, CDbl(UDB_ExecuteSQL("select X from GPSData2012 where FileName='a.jpg'").Rows(0)(0)), 6)
+        m.Dispose()
+    End Sub
+End Class
