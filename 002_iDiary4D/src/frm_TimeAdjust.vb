@@ -57,7 +57,7 @@ Public Class frm_TimeAdjust
             Path_PID = Microsoft.VisualBasic.Left(Path_PID, Path_PID.LastIndexOf("\"))
             'get the parent folder name only
             Path_PID = Path_PID.Substring(Path_PID.LastIndexOf("\") + 1)
-            sql1 = "update ImportFileRec set FileTime=DateAdd('s'," & ShiftSec & ",FileTime)" & _
+            sql1 = "update ImportFileRec set FileTime=strftime('%Y-%m-%dT%H:%M:%S',FileTime,'" & ShiftSec & " seconds')" & _
                 " where Filename='" & Replace(fileName, "'", "''") & "' and PID='" & Replace(Path_PID, "'", "''") & "'"
             DT1 = UDB_ExecuteSQL(sql1)
             ' Reads the stored value back so the file metadata matches what the database now

@@ -127,4 +127,38 @@ Public Class GeotagTests
         Assert.Equal(120.1, CDbl(UDB_ExecuteSQL("select X from GPSData2012 where FileName='a.jpg'").Rows(0)(0)), 6)
         m.Dispose()
     End Sub
+    ' The files shown and selected in the main window's file list, keyed by path as the program lists them.
+    Private Shared Sub SelectFiles(ParamArray paths() As String)
+        Dim h = Main.fileList.Handle
+        Main.fileList.Items.Clear()
+        For Each f In paths
+            Main.fileList.Items.Add(f, f.Substring(f.LastIndexOf("\"c) + 1), "").Selected = True
+        Next
+    End Sub
+
+    Friend Shared Function ExifTime(path As String) As String
+        Dim p = Process.Start(New ProcessStartInfo("/usr/bin/exiftool", "-s3 -DateTimeOriginal " & path.Replace("\", "/")) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim t = p.StandardOutput.ReadToEnd.Trim
+        p.WaitForExit()
+        Return t
+    End Function
+
+    <Fact>
+    Public Sub ShiftingTheTimeOfSelectedFilesMovesThemAllByTheSameOffset()
+        UserWithTrack("shift")
+        Dim a = Photo("trip", "a.jpg", #5/1/2012 3:00:20 AM#)
+        Dim b = Photo("trip", "b.jpg", #5/1/2012 3:05:00 AM#)
+        SelectFiles(a, b)
+        Dim t = iDiary4D.My.MyProject.Forms.frm_TimeAdjust
+        t.Show()
+        ' The earliest file becomes 02:00:20: every file moves an hour back.
+        t.DTP1.Value = #5/1/2012#
+        t.DTP2.Value = #5/1/2012 2:00:20 AM#
+        Answer("OK")
+        t.Button1.PerformClick()
+        Assert.Equal(#5/1/2012 2:00:20 AM#, CDate(FileRec("a.jpg")("FileTime")))
+        Assert.Equal(#5/1/2012 2:05:00 AM#, CDate(FileRec("b.jpg")("FileTime")))
+        Assert.Equal("2012:05:01 02:05:00", ExifTime(b))
+        Assert.False(File.Exists(b.Replace("\", "/") & "_original"))
+    End Sub
 End Class
