@@ -20,7 +20,7 @@ Partial Public Class frm_FileTimeFix
     End Sub
 
     Private Sub frm_FileTimeFix_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
-        Me.Dispose()
+        If Not IsDisposed Then Me.Dispose()
         frm_main.Focus()
     End Sub
 

@@ -219,7 +219,7 @@ Partial Public Class frm_FileTimeFix
                 Me.dtFileList = UDB_ExecuteSQL(Me.sql1)
                 ' Rows(0) throws when there is no record, and the outer handler logs it.
                 ' Formatting and reparsing drops everything below seconds.
-                FileTime = Format(Me.dtFileList.Rows(0).Item("FileTime"), "yyyy/MM/dd HH:mm:ss")
+                FileTime = Format(CDate(Me.dtFileList.Rows(0).Item("FileTime")), "yyyy/MM/dd HH:mm:ss")
                 Me.lblFileTime.Text = FileTime
                 Me.txtSDate.Value = CDate(FileTime)
                 ' This keeps the recorded time so the chosen track time can be compared with it.

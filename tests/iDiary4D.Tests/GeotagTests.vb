@@ -161,4 +161,44 @@ Public Class GeotagTests
         Assert.Equal("2012:05:01 02:05:00", ExifTime(b))
         Assert.False(File.Exists(b.Replace("\", "/") & "_original"))
     End Sub
+    ' The file time window with the files chosen in the main window, the first one clicked.
+    Private Shared Function FileTimeFix(ParamArray paths() As String) As frm_FileTimeFix
+        SelectFiles(paths)
+        Dim w = iDiary4D.My.MyProject.Forms.frm_FileTimeFix
+        w.filelist.Items.Clear()
+        For Each f In paths
+            w.filelist.Items.Add(f, f.Substring(f.LastIndexOf("\"c) + 1), "")
+        Next
+        w.Show()
+        Application.DoEvents()
+        Dim h = w.filelist.Handle
+        w.filelist.Items(0).Selected = True
+        TrackTests.Run(w, "ListView1_MouseClick", w.filelist, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+        Return w
+    End Function
+
+    <Fact>
+    Public Sub FixingCaptureTimesMovesTheFilesAndUnlinksThemFromTheirOldPoints()
+        UserWithTrack("fix")
+        Dim a = Photo("trip", "a.jpg", #5/1/2012 3:00:20 AM#)
+        Dim b = Photo("trip", "b.jpg", #5/1/2012 3:00:30 AM#)
+        UDB_ExecuteSQL("update ImportFileRec set X=121.4, Y=25.0, MergeLevel=1, GPSID=1, ifGPSLink=1, GPSTime='2012-05-01T02:00:20' where FileName='a.jpg'")
+        UDB_ExecuteSQL("update GPSData2012 set FileName='a.jpg', PID='trip' where GPSTime='2012-05-01T02:00:20'")
+        Dim w = FileTimeFix(a, b)
+        Assert.Equal("2012/05/01 03:00:20", w.lblFileTime.Text)
+        ' The camera was an hour fast: the shown file goes back to 02:00:20 and the other with it.
+        w.txtSDate.Value = #5/1/2012 2:00:20 AM#
+        Answer("No")
+        w.btnAdjust.PerformClick()
+        Dim ra = FileRec("a.jpg")
+        Assert.Equal(#5/1/2012 2:00:20 AM#, CDate(ra("FileTime")))
+        Assert.True(CBool(ra("IfTimeModify")))
+        Assert.Equal(DBNull.Value, ra("MergeLevel"))
+        Assert.Equal(DBNull.Value, ra("X"))
+        Assert.Equal(#5/1/2012 2:00:30 AM#, CDate(FileRec("b.jpg")("FileTime")))
+        Assert.Equal(0, UDB_ExecuteSQL("select * from GPSData2012 where FileName='a.jpg'").Rows.Count)
+        ' The capture time in the files stays; the original time is kept for a restore.
+        Assert.Equal("2012:05:01 03:00:20", ExifTime(a))
+        Assert.Equal(#5/1/2012 3:00:20 AM#, CDate(ra("origTime")))
+    End Sub
 End Class
