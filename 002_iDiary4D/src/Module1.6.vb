@@ -209,7 +209,7 @@ Partial Module Module1
         backS = ""
 
         Try
-            Pi = Image.FromFile(JpgFile)
+            Pi = Image.FromFile(JpgFile.Replace("\"c, IO.Path.DirectorySeparatorChar))
             Dim J() As Byte
             ' EXIF tag 36868 is DateTimeDigitized.
             J = Pi.GetPropertyItem(36868).Value

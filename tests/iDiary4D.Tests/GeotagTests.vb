@@ -201,4 +201,21 @@ Public Class GeotagTests
         Assert.Equal("2012:05:01 03:00:20", ExifTime(a))
         Assert.Equal(#5/1/2012 3:00:20 AM#, CDate(ra("origTime")))
     End Sub
+    <Fact>
+    Public Sub RestoringOriginalTimesPutsBackTheTimeTheCameraRecorded()
+        UserWithTrack("restore")
+        Dim a = Photo("trip", "a.jpg", #5/1/2012 3:00:20 AM#)
+        ' An earlier shift wrote 02:00:20 into the file and the record.
+        Process.Start(New ProcessStartInfo("/usr/bin/exiftool", "-q -overwrite_original -DateTimeOriginal=""2012:05:01 02:00:20"" " & a.Replace("\", "/")) With {.UseShellExecute = False}).WaitForExit()
+        UDB_ExecuteSQL("update ImportFileRec set FileTime='2012-05-01T02:00:20', IfTimeModify=1 where FileName='a.jpg'")
+        Dim w = FileTimeFix(a)
+        Answer("Yes", "OK")
+        w.btnUndoOrig.PerformClick()
+        Dim ra = FileRec("a.jpg")
+        Assert.Equal(#5/1/2012 3:00:20 AM#, CDate(ra("FileTime")))
+        Assert.False(CBool(ra("IfTimeModify")))
+        Assert.Equal("2012:05:01 03:00:20", ExifTime(a))
+        Assert.Equal("2012/05/01 03:00:20", w.lblFileTime.Text)
+        w.Dispose()
+    End Sub
 End Class
