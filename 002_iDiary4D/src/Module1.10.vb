@@ -113,6 +113,11 @@ Partial Module Module1
         Dim dt As DataTable
         Dim i As Integer
         Dim YR As String
+        ' The track window (frm_GPSTrack) writes through the view: its triggers pass each row on to
+        ' the yearly table of its time. Columns an insert leaves out get the tables' default 0.
+        Dim cols As String = "GPSTime,TimeZone,X,Y,Speed,SeaLevelAltitude,Ang,SCount,WriteTime,updateTime,flag,source,IfModify,FileName,PID,recCycle,ignoreCount,recStatus,orgX,orgY,orgSource,Orgicount"
+        Dim newCols As String = ("NEW." & cols.Replace(",", ",NEW.")).Replace("NEW.updateTime", "ifnull(NEW.updateTime,0)").Replace("NEW.recCycle", "ifnull(NEW.recCycle,0)").Replace("NEW.ignoreCount", "ifnull(NEW.ignoreCount,0)").Replace("NEW.Orgicount", "ifnull(NEW.Orgicount,0)")
+        Dim onInsert As String = "", onUpdate As String = "", onDelete As String = ""
 
         ' LIKE is case-insensitive for ASCII in SQLite, so this matches "GPSData2010". The view
         ' itself is type 'view' and is not listed.
@@ -130,6 +135,9 @@ Partial Module Module1
                 YR = dt.Rows(i).Item("name").ToString.Substring(7, 4)
 
                 sqlstr = sqlstr & "select * from GPSData" & YR
+                onInsert &= "insert into GPSData" & YR & "(" & cols & ") select " & newCols & " where substr(NEW.GPSTime,1,4)='" & YR & "';"
+                onUpdate &= "update GPSData" & YR & " set (" & cols & ")=(select " & newCols & ") where GPSTime=OLD.GPSTime;"
+                onDelete &= "delete from GPSData" & YR & " where GPSTime=OLD.GPSTime;"
 
                 If i < dt.Rows.Count - 1 Then
                     ' UNION, not UNION ALL, so rows that are identical across yearly tables appear
@@ -138,6 +146,9 @@ Partial Module Module1
                 End If
 
             Next i
+            sqlstr &= ";" & vbCrLf & "create trigger GPSData_insert instead of insert on GPSData begin " & onInsert & " end;" & _
+                "create trigger GPSData_update instead of update on GPSData begin " & onUpdate & " end;" & _
+                "create trigger GPSData_delete instead of delete on GPSData begin " & onDelete & " end;"
             ' With no yearly tables nothing is executed, so any existing view is left as it was.
             UDB_ExecuteSQL(sqlstr)
         End If

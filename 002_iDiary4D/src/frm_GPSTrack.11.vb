@@ -175,10 +175,10 @@ Partial Public Class frm_GPSTrack
         WebToPicturebox()
 
 
-        frm_TimeAltitudeChart.DT = DT
-        frm_TimeAltitudeChart.Chart1_DataLoad()
-        frm_TimeSpeedChart.DT = DT
-        frm_TimeSpeedChart.Chart1_DataLoad()
+        If IsOpen("frm_TimeAltitudeChart") Then frm_TimeAltitudeChart.DT = DT
+        If IsOpen("frm_TimeAltitudeChart") Then frm_TimeAltitudeChart.Chart1_DataLoad()
+        If IsOpen("frm_TimeSpeedChart") Then frm_TimeSpeedChart.DT = DT
+        If IsOpen("frm_TimeSpeedChart") Then frm_TimeSpeedChart.Chart1_DataLoad()
         ' A collapsed range leaves the pickers as they are.
         If RangeBar1.RangeMinimum = RangeBar1.RangeMaximum Then
             Exit Sub
@@ -241,10 +241,10 @@ Partial Public Class frm_GPSTrack
         WebToPicturebox()
 
 
-        frm_TimeAltitudeChart.DT = DT
-        frm_TimeAltitudeChart.Chart1_DataLoad()
-        frm_TimeSpeedChart.DT = DT
-        frm_TimeSpeedChart.Chart1_DataLoad()
+        If IsOpen("frm_TimeAltitudeChart") Then frm_TimeAltitudeChart.DT = DT
+        If IsOpen("frm_TimeAltitudeChart") Then frm_TimeAltitudeChart.Chart1_DataLoad()
+        If IsOpen("frm_TimeSpeedChart") Then frm_TimeSpeedChart.DT = DT
+        If IsOpen("frm_TimeSpeedChart") Then frm_TimeSpeedChart.Chart1_DataLoad()
 
         If RangeBar2.RangeMinimum = RangeBar2.RangeMaximum Then
             Exit Sub

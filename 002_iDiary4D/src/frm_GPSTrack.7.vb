@@ -4,8 +4,8 @@ Partial Public Class frm_GPSTrack
     Private Sub TransparentPictureBox1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TransparentPictureBox1.MouseMove
         ' Chart marks are cleared on every move and set again only when a point is found under the
         ' cursor.
-        frm_TimeAltitudeChart.Chart1_Mark_Data(Nothing)
-        frm_TimeSpeedChart.Chart1_Mark_Data(Nothing)
+        If IsOpen("frm_TimeAltitudeChart") Then frm_TimeAltitudeChart.Chart1_Mark_Data(Nothing)
+        If IsOpen("frm_TimeSpeedChart") Then frm_TimeSpeedChart.Chart1_Mark_Data(Nothing)
         If m_MouseIsDrag = True Then
             ' Ends a drag once the grab point, shifted by the control's offset, comes within 5
             ' pixels of an edge. All layers snap back to 0,0, and the maps are recentred on the
@@ -126,8 +126,8 @@ Partial Public Class frm_GPSTrack
                             TPIC0.Left = TempX
                             TPIC0.Visible = True
                             Dim tempDate As Date
-                            frm_TimeAltitudeChart.Chart1_Mark_Data(PICFile(0)("GPSTime"))
-                            frm_TimeSpeedChart.Chart1_Mark_Data(PICFile(0)("GPSTime"))
+                            If IsOpen("frm_TimeAltitudeChart") Then frm_TimeAltitudeChart.Chart1_Mark_Data(PICFile(0)("GPSTime"))
+                            If IsOpen("frm_TimeSpeedChart") Then frm_TimeSpeedChart.Chart1_Mark_Data(PICFile(0)("GPSTime"))
                             ' Any failure while filling the label is swallowed, leaving the label
                             ' as it was before.
                             Try

@@ -28,8 +28,8 @@ Partial Public Class frm_main
         ' Outside Run mode the chart marks are cleared on every move. They are set again below if
         ' a track point is under the cursor.
         If MapMode <> "Run" Then
-            If frm_TimeAltitudeChart.Visible Then frm_TimeAltitudeChart.Chart1_Mark_Data(Nothing)
-            If frm_TimeSpeedChart.Visible Then frm_TimeSpeedChart.Chart1_Mark_Data(Nothing)
+            If IsOpen("frm_TimeAltitudeChart") Then frm_TimeAltitudeChart.Chart1_Mark_Data(Nothing)
+            If IsOpen("frm_TimeSpeedChart") Then frm_TimeSpeedChart.Chart1_Mark_Data(Nothing)
         End If
 
         If m_MouseIsDrag = True Then
@@ -196,8 +196,8 @@ Partial Public Class frm_main
                                     TPIC0.Top = iTempY
                                     TPIC0.Left = iTempX
                                     TPIC0.Visible = True
-                                    If frm_TimeAltitudeChart.Visible Then frm_TimeAltitudeChart.Chart1_Mark_Data(drFindTrack(0)("GPSTime"))
-                                    If frm_TimeSpeedChart.Visible Then frm_TimeSpeedChart.Chart1_Mark_Data(drFindTrack(0)("GPSTime"))
+                                    If IsOpen("frm_TimeAltitudeChart") Then frm_TimeAltitudeChart.Chart1_Mark_Data(drFindTrack(0)("GPSTime"))
+                                    If IsOpen("frm_TimeSpeedChart") Then frm_TimeSpeedChart.Chart1_Mark_Data(drFindTrack(0)("GPSTime"))
                                     Try
                                         lblGPSTimeInfo.AutoSize = True
                                         ' Within 120 px of the right edge the label flips to the

@@ -521,11 +521,11 @@ Partial Public Class frm_main
         DrawRoute()
 
         'Chart
-        If frm_TimeAltitudeChart.Visible Then
+        If IsOpen("frm_TimeAltitudeChart") Then
             frm_TimeAltitudeChart.DT = dtTimeLimit
             frm_TimeAltitudeChart.Chart1_DataLoad()
         End If
-        If frm_TimeSpeedChart.Visible Then
+        If IsOpen("frm_TimeSpeedChart") Then
             frm_TimeSpeedChart.DT = dtTimeLimit
             frm_TimeSpeedChart.Chart1_DataLoad()
         End If

@@ -302,12 +302,12 @@ Partial Public Class frm_main
         WebToPicturebox()
 
         ' Only visible charts get the new table. A hidden chart keeps its older DT.
-        If frm_TimeAltitudeChart.Visible Then
+        If IsOpen("frm_TimeAltitudeChart") Then
             frm_TimeAltitudeChart.DT = dtTimeLimit
             frm_TimeAltitudeChart.Chart1_DataLoad()
         End If
 
-        If frm_TimeSpeedChart.Visible Then
+        If IsOpen("frm_TimeSpeedChart") Then
             frm_TimeSpeedChart.DT = dtTimeLimit
             frm_TimeSpeedChart.Chart1_DataLoad()
         End If
@@ -430,12 +430,12 @@ Partial Public Class frm_main
         DrawRoute()
         WebToPicturebox()
 
-        If frm_TimeAltitudeChart.Visible Then
+        If IsOpen("frm_TimeAltitudeChart") Then
             frm_TimeAltitudeChart.DT = dtTimeLimit
             frm_TimeAltitudeChart.Chart1_DataLoad()
         End If
 
-        If frm_TimeSpeedChart.Visible Then
+        If IsOpen("frm_TimeSpeedChart") Then
             frm_TimeSpeedChart.DT = dtTimeLimit
             frm_TimeSpeedChart.Chart1_DataLoad()
         End If

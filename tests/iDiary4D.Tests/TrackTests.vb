@@ -225,4 +225,30 @@ Public Class TrackTests
         Assert.Contains(Global.iDiary4D.My.Resources.String0329, Shown(0))
         Assert.Equal(2L, UDB_ExecuteSQL("select Status from GPSHistory where GPSID=1").Rows(0)(0))
     End Sub
+    <Fact>
+    Public Sub TheTrackWindowEditsTheTrackThroughTheGPSDataView()
+        UserWithTracks("win")
+        Main.TabDataCtrl.SelectedIndex = 2
+        SelectTracks(0)
+        Main.ts_OpenGPSData.PerformClick()
+        ' A double click on the list opens the drawn track in its window.
+        callForm(iDiary4D.My.MyProject.Forms.frm_GPSTrack, Main)
+        Dim w = iDiary4D.My.MyProject.Forms.frm_GPSTrack
+        Assert.Equal(6, CType(Field(w, "DT"), DataTable).Rows.Count)
+        ' Mode 6: the box around the third and fourth points, as the mouse leaves it, then OK.
+        SetField(w, "DT_PicDel", UDB_ExecuteSQL("select * from GPSData where GPSTime in ('2012-05-01T02:00:20','2012-05-01T02:00:30')"))
+        w.PanelDelPic.Visible = True
+        w.btnDelPicOK.PerformClick()
+        Dim track = "GPSTime<'2012-05-01T03:00:00'"
+        Assert.Equal(4, Points(track))
+        w.btn_undo.PerformClick()
+        Assert.Equal(6, Points(track))
+        w.btn_redo.PerformClick()
+        Assert.Equal(4, Points(track))
+        Answer("Yes")
+        w.btn_restore.PerformClick()
+        Assert.Equal(6, Points(track))
+        Assert.Equal(0.0, CDbl(UDB_ExecuteSQL("select sum(ignoreCount) from GPSData2012").Rows(0)(0)))
+        w.Dispose()
+    End Sub
 End Class
