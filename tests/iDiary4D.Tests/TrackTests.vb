@@ -251,4 +251,25 @@ Public Class TrackTests
         Assert.Equal(0.0, CDbl(UDB_ExecuteSQL("select sum(ignoreCount) from GPSData2012").Rows(0)(0)))
         w.Dispose()
     End Sub
+    <Fact>
+    Public Sub TheDateFilterFindsTracksByTheirDayInTheHomeOrTheirOwnZone()
+        UserWithTracks("filter")
+        ' A track recorded at 20:00 UTC on May 2nd in Tokyo, where it was already May 3rd.
+        ImportLog(Track(#5/2/2012 8:00:00 PM#, 6))
+        UDB_ExecuteSQL("update GPSHistory set TimeZone=9 where StartTime='2012-05-02T20:00:00'")
+        Main.dtStartGPSHistory.Value = #5/3/2012#
+        Main.dtEndGPSHistory.Value = #5/3/2012#
+        Main.rdoTimeZoneLocal.Checked = True
+        intTimeZoneType = 1
+        Run(Main, "btnSearchHistory_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(1, Main.ListViewGPSData.Items.Count)
+        Assert.Equal("12/05/03 05:00:00", Main.ListViewGPSData.Items(0).SubItems(1).Text)
+        Main.rdoTimeZoneHome.Checked = True
+        intTimeZoneType = 0
+        dblLocalTimeZone = CurrentTimeZone
+        Run(Main, "btnSearchHistory_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(If(CurrentTimeZone >= 4, 1, 0), Main.ListViewGPSData.Items.Count)
+        Run(Main, "btnAllHistory_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(3, Main.ListViewGPSData.Items.Count)
+    End Sub
 End Class
