@@ -90,11 +90,11 @@ Partial Public Class frm_main
 
 
             ' The charts advance only for tracks under 2500 points.
-            If frm_TimeAltitudeChart.Visible And RunPOI.Length < 2500 Then
+            If IsOpen("frm_TimeAltitudeChart") And RunPOI.Length < 2500 Then
                 frm_TimeAltitudeChart.ShowPoint(RunIndex)
             End If
 
-            If frm_TimeSpeedChart.Visible And RunPOI.Length < 2500 Then
+            If IsOpen("frm_TimeSpeedChart") And RunPOI.Length < 2500 Then
                 frm_TimeSpeedChart.ShowPoint(RunIndex)
             End If
 
@@ -171,7 +171,7 @@ Partial Public Class frm_main
                         FileType = getFileType(Path)
                         If FileType = "pic" Then
                             ' Image.FromFile keeps Path2 open until the image is disposed.
-                            f_infoWindowGPS.PictureBoxInfo.Image = Image.FromFile(Path2)
+                            f_infoWindowGPS.PictureBoxInfo.Image = Image.FromFile(Path2.Replace("\"c, IO.Path.DirectorySeparatorChar))
                             f_infoWindowGPS.PictureBoxInfo.BringToFront()
                             f_infoWindowGPS.PictureBoxInfo.Visible = True
 

@@ -74,10 +74,10 @@ Partial Public Class frm_main
                     ' 100 to 110, 3 s into a 10 s segment gives 103. Two points with equal GPSTime
                     ' give a zero divisor; the result cannot become the Integer CurrentX, and the
                     ' exception goes to the main_083 handler.
-                    fsX = RunPOI(RunIndex - 1)("x") + (RunPOI(RunIndex)("x") - RunPOI(RunIndex - 1)("x")) * ((timeForTimeBar.Subtract(RunPOI(RunIndex - 1)("GPSTime")).TotalSeconds) / (RunPOI(RunIndex)("GPSTime").Subtract(RunPOI(RunIndex - 1)("GPSTime")).TotalSeconds))
+                    fsX = RunPOI(RunIndex - 1)("x") + (RunPOI(RunIndex)("x") - RunPOI(RunIndex - 1)("x")) * ((timeForTimeBar.Subtract(CDate(RunPOI(RunIndex - 1)("GPSTime"))).TotalSeconds) / (CDate(RunPOI(RunIndex)("GPSTime")).Subtract(CDate(RunPOI(RunIndex - 1)("GPSTime"))).TotalSeconds))
 
                     Dim fsY As Double
-                    fsY = RunPOI(RunIndex - 1)("y") + (RunPOI(RunIndex)("y") - RunPOI(RunIndex - 1)("y")) * ((timeForTimeBar.Subtract(RunPOI(RunIndex - 1)("GPSTime")).TotalSeconds) / (RunPOI(RunIndex)("GPSTime").Subtract(RunPOI(RunIndex - 1)("GPSTime")).TotalSeconds))
+                    fsY = RunPOI(RunIndex - 1)("y") + (RunPOI(RunIndex)("y") - RunPOI(RunIndex - 1)("y")) * ((timeForTimeBar.Subtract(CDate(RunPOI(RunIndex - 1)("GPSTime"))).TotalSeconds) / (CDate(RunPOI(RunIndex)("GPSTime")).Subtract(CDate(RunPOI(RunIndex - 1)("GPSTime"))).TotalSeconds))
 
                     Dim CurrentX, CurrentY As Integer '(Add 150622 for X, Y values in Map Photo and GPS layer : Google Map) MAP 
                     Dim dScorePowerSmooth As Double

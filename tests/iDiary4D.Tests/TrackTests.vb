@@ -63,6 +63,8 @@ Public Class TrackTests
         ImportLog(Track(#5/1/2012 4:00:00 AM#, 6))
         Main.rdoTimeZoneHome.Checked = True
         intTimeZoneType = 0
+        ' The map scales, as the main window's Load sets them.
+        mapWidthInit()
         Main.showGPSHistory()
     End Sub
 
@@ -176,7 +178,6 @@ Public Class TrackTests
     Private Shared Sub DragBox(x1 As Integer, x2 As Integer)
         ' The map at level 18 (0.00512 degrees per 1024 pixels) around the track: point i lies at
         ' pixel x = 450 + 20 i, y = 500.
-        mapWidthInit()
         SetField(Main, "MapComp", "map")
         SetField(Main, "MapLayer", 18)
         SetField(Main, "CenterX", 121.50025)
@@ -271,5 +272,26 @@ Public Class TrackTests
         Assert.Equal(If(CurrentTimeZone >= 4, 1, 0), Main.ListViewGPSData.Items.Count)
         Run(Main, "btnAllHistory_Click", Nothing, EventArgs.Empty)
         Assert.Equal(3, Main.ListViewGPSData.Items.Count)
+    End Sub
+    <Fact>
+    Public Sub ReplayingATrackShowsThePhotoTakenAtAPoint()
+        UserWithTracks("play")
+        GeotagTests.Photo("trip", "a.jpg", #5/1/2012 2:00:20 AM#)
+        UDB_ExecuteSQL("update GPSData2012 set FileName='a.jpg', PID='trip' where GPSTime='2012-05-01T02:00:20'")
+        Main.TabDataCtrl.SelectedIndex = 2
+        SelectTracks(0)
+        Main.ts_OpenGPSData.PerformClick()
+        Run(Main, "btnPlay_Click", Main.btnPlay, EventArgs.Empty)
+        Dim info = iDiary4D.My.MyProject.Forms.f_infoWindowGPS
+        Dim until = Now.AddSeconds(30)
+        Do While info.LabInfo3.Text <> "a.jpg" And Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+        Assert.Equal("a.jpg", info.LabInfo3.Text)
+        Assert.NotNull(info.PictureBoxInfo.Image)
+        Assert.False(Main.btnPlay.Enabled)
+        Run(Main, "btnStop_Click", Main.btnStop, EventArgs.Empty)
+        Assert.True(Main.btnPlay.Enabled)
     End Sub
 End Class
