@@ -99,13 +99,20 @@ Public Class GeotagTests
         m.Dispose()
     End Sub
 
-    ' Clicks a button of the question window when it comes up (it is shown modally).
+    ' Answers a question window of the geotagging when it comes up (shown modally): checks the
+    ' named option, if any, then clicks the named button.
     Private Shared WithEvents answerer As Timer
-    Private Shared answerButton As String
+    Private Shared answerForm, answerOption, answerButton As String
+    Private Shared Sub AnswerWindow(form As String, opt As String, button As String)
+        answerForm = form : answerOption = opt : answerButton = button
+        answerer = New Timer With {.Interval = 200}
+        answerer.Start()
+    End Sub
     Private Shared Sub answerer_Tick(sender As Object, e As EventArgs) Handles answerer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-            If TypeOf f Is frm_mergeAlert AndAlso f.Visible Then
+            If f.Name = answerForm AndAlso f.Visible Then
                 answerer.Stop()
+                If answerOption <> "" Then CType(f.Controls.Find(answerOption, True)(0), RadioButton).Checked = True
                 CType(f.Controls.Find(answerButton, True)(0), Button).PerformClick()
             End If
         Next
@@ -116,9 +123,7 @@ Public Class GeotagTests
         UserWithTrack("geokeep")
         Dim f = Photo("trip", "a.jpg", #5/1/2012 2:00:20 AM#.AddHours(CurrentTimeZone))
         UDB_ExecuteSQL("update ImportFileRec set X=120.1, Y=23.5, MergeLevel=2 where FileName='a.jpg'")
-        answerButton = "btnKeep"
-        answerer = New Timer With {.Interval = 200}
-        answerer.Start()
+        AnswerWindow("frm_mergeAlert", "", "btnKeep")
         Dim m = Geotag("", f)
         Dim a = FileRec("a.jpg")
         Assert.Equal(120.1, CDbl(a("X")), 6)
@@ -217,5 +222,22 @@ Public Class GeotagTests
         Assert.Equal("2012:05:01 03:00:20", ExifTime(a))
         Assert.Equal("2012/05/01 03:00:20", w.lblFileTime.Text)
         w.Dispose()
+    End Sub
+    <Fact>
+    Public Sub InSelectModeAFileAfterTheTrackIsAddedToItsEndWhenTheUserSaysSo()
+        UserWithTrack("geosel")
+        Main.ts_MergeAuto.Checked = False
+        Main.ts_MergeSelect.Checked = True
+        Dim f = Photo("trip", "a.jpg", #5/1/2012 2:05:00 AM#.AddHours(CurrentTimeZone))
+        AnswerWindow("frm_SelectGPSHistoryAuto", "rbBefore", "Button1")
+        Dim m = Geotag("", f)
+        Dim a = FileRec("a.jpg")
+        Assert.True(CBool(a("ifGPSLink")))
+        Assert.Equal(1L, CLng(a("GPSID")))
+        Assert.Equal(121.5005, CDbl(a("X")), 6)
+        Dim h = UDB_ExecuteSQL("select * from GPSHistory").Rows(0)
+        Assert.Equal(#5/1/2012 2:05:00 AM#, CDate(h("EndTime")))
+        Assert.Equal(2L, CLng(h("Status")))
+        m.Dispose()
     End Sub
 End Class
