@@ -87,7 +87,7 @@ Partial Public Class frm_FileTimeFix
     ''' so a later change to UserID does not change it. It ends in a backslash so a file name can be
     ''' appended directly.
     ''' </summary>
-    Dim FolderPath As String = Application.StartupPath & "\User\" & UserID & "\file\"
+    Dim FolderPath As String = Application.StartupPath & "\User\" & UserID & "\File\"
     Dim FileNameList As String()
     Dim FilePathList As String()
     Dim FileTimeList As String()

@@ -169,7 +169,7 @@ Partial Public Class frm_main
                 tmp3 = Microsoft.VisualBasic.Left(tmp3, tmp3.LastIndexOf("\"c))
                 tmp3 = tmp3.Substring(tmp3.LastIndexOf("\"c) + 1)
                 filename = Microsoft.VisualBasic.Right(fileList.SelectedItems.Item(j).Name, fileList.SelectedItems.Item(j).Name.Length - fileList.SelectedItems.Item(j).Name.LastIndexOf("\") - 1)
-                basedir = Application.StartupPath & "\User\" & UserID & "\file\" & tmp3 & "\"
+                basedir = Application.StartupPath & "\User\" & UserID & "\File\" & tmp3 & "\"
                 inifile = basedir & "\plrs.ini"
 
                 SetINIKey(filename, "lng", lng, inifile)

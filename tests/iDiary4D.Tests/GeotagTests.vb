@@ -240,4 +240,21 @@ Public Class GeotagTests
         Assert.Equal(2L, CLng(h("Status")))
         m.Dispose()
     End Sub
+    <Fact>
+    Public Sub APositionReportedByTheMapIsWrittenIntoTheSelectedJpeg()
+        UserWithTrack("mark")
+        Dim f = Photo("trip", "a.jpg", #5/1/2012 6:00:00 AM#)
+        SelectFiles(f)
+        ' The map page reports the clicked place (lat, lng) for the selected files.
+        TrackTests.Run(Main, "saveMarkPos", "25.04", "121.51")
+        Dim p = Process.Start(New ProcessStartInfo("/usr/bin/exiftool", "-s3 -n -GPSLatitude -GPSLongitude " & f.Replace("\", "/")) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim exif = p.StandardOutput.ReadToEnd.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        p.WaitForExit()
+        Assert.Equal("25.04", exif(0).Trim)
+        Assert.Equal("121.51", exif(1).Trim)
+        Dim a = FileRec("a.jpg")
+        Assert.Equal(121.51, CDbl(a("X")), 6)
+        Assert.Equal(25.04, CDbl(a("Y")), 6)
+        Assert.Equal(1, UDB_ExecuteSQL("select * from GPSData2012 where source=1 and X=121.51").Rows.Count)
+    End Sub
 End Class
