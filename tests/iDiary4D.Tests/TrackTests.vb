@@ -294,4 +294,32 @@ Public Class TrackTests
         Run(Main, "btnStop_Click", Main.btnStop, EventArgs.Empty)
         Assert.True(Main.btnPlay.Enabled)
     End Sub
+    <Fact>
+    Public Sub AFlagMarkOfATrackGetsItsNote()
+        Answer()
+        AccountTests.CreateFirstUser("flag", "pw")
+        ' The logger's flag key was pressed at the fourth point.
+        Dim log = Track(#5/1/2012 2:00:00 AM#, 6)
+        log(3) = log(3).Replace(",0,,35", ",0,L,35")
+        ImportLog(log)
+        intTimeZoneType = 0
+        mapWidthInit()
+        Main.showGPSHistory()
+        Main.TabDataCtrl.SelectedIndex = 2
+        SelectTracks(0)
+        Main.ts_OpenGPSData.PerformClick()
+        Run(Main, "btnEdit_Click", Nothing, EventArgs.Empty)
+        Main.editmode_7.PerformClick()
+        ' Mode 7: a click on the flag point opens its note.
+        Dim dt As DataTable = Field(Main, "dtTrack")
+        Run(Main, "showFlagMarkContent", New Object() {dt.Select("flag='L'")})
+        Dim w = iDiary4D.My.MyProject.Forms.frm_EditFlagMark
+        Assert.Equal(2, w.panelFlagMark.Controls.Count)
+        w.panelFlagMark.Controls(1).Text = "Lunch"
+        w.btnSave.PerformClick()
+        Dim f = UDB_ExecuteSQL("select * from FlagMark")
+        Assert.Equal(1, f.Rows.Count)
+        Assert.Equal(#5/1/2012 2:00:30 AM#, CDate(f.Rows(0)("GPSTime")))
+        Assert.Equal("Lunch", f.Rows(0)("Content"))
+    End Sub
 End Class
