@@ -616,7 +616,7 @@ Partial Public Class frm_main
     ''' have a point are skipped. The step goes on the undo list.
     ''' </summary>
     Private Sub UpdateAddPICBySec(ByVal ST As Date, ByVal ET As Date)
-        Dim drS() As DataRow = dtTrack.Select("GPSTime='" & Format(ST, "yyyy/MM/dd HH:mm:ss") & "' or GPSTime='" & Format(ET, "yyyy/MM/dd HH:mm:ss") & "'", "GPSTime")
+        Dim drS() As DataRow = dtTrack.Select("GPSTime='" & ST.ToString("s") & "' or GPSTime='" & ET.ToString("s") & "'", "GPSTime")
         If drS.Length < 2 Then Exit Sub
         IsProcessing()
         LastSelectTime = Nothing
@@ -632,7 +632,7 @@ Partial Public Class frm_main
         For i As Integer = 1 To CInt(span) \ stepSec
             share = stepSec * i / span
             pointTime = pointTime.AddSeconds(stepSec)
-            If dtTrack.Select("GPSTime='" & Format(pointTime, "yyyy/MM/dd HH:mm:ss") & "'").Length = 0 Then
+            If dtTrack.Select("GPSTime='" & pointTime.ToString("s") & "'").Length = 0 Then
                 tbl = "GPSData" & pointTime.ToString("s").Substring(0, 4)
                 Dim X As Double = drS(0)("X") + (drS(1)("X") - drS(0)("X")) * share
                 Dim Y As Double = drS(0)("Y") + (drS(1)("Y") - drS(0)("Y")) * share

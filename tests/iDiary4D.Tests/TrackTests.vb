@@ -322,4 +322,22 @@ Public Class TrackTests
         Assert.Equal(#5/1/2012 2:00:30 AM#, CDate(f.Rows(0)("GPSTime")))
         Assert.Equal("Lunch", f.Rows(0)("Content"))
     End Sub
+    <Fact>
+    Public Sub PointsAddedEveryFewSecondsBetweenTwoPointsCanBeUndone()
+        EditFirstTrack()
+        ' Mode 5 (off in std, its handler reached directly): the box around the second and third
+        ' points, 10 s apart, then a point every 3 s.
+        Run(Main, "editmode_5ToolStripMenuItem_Click", Nothing, EventArgs.Empty)
+        DragBox(464, 496)
+        Run(Main, "mouseUP_mode5")
+        Main.NUDAddPicBySec.Value = 3
+        Run(Main, "btnAddPicBySec_Click", Main.btnAddPicBySec, EventArgs.Empty)
+        Dim added = UDB_ExecuteSQL("select * from GPSData2012 where source=99 order by GPSTime")
+        Assert.Equal(3, added.Rows.Count)
+        Assert.Equal(#5/1/2012 2:00:13 AM#, CDate(added.Rows(0)("GPSTime")))
+        Assert.Equal(121.5001 + 0.0001 * 0.3, CDbl(added.Rows(0)("X")), 7)
+        Assert.Equal(1L, UDB_ExecuteSQL("select Status from GPSHistory where GPSID=1").Rows(0)(0))
+        Main.btn_undo.PerformClick()
+        Assert.Equal(0, Points("source=99"))
+    End Sub
 End Class
