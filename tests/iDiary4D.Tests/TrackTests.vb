@@ -340,4 +340,22 @@ Public Class TrackTests
         Main.btn_undo.PerformClick()
         Assert.Equal(0, Points("source=99"))
     End Sub
+    <Fact>
+    Public Sub APointAddedAtAChosenTimeExtendsTheTrack()
+        EditFirstTrack()
+        Main.editmode_4.PerformClick()
+        ' Mode 4: a click at the middle of the map, for 5 s after the track's last point.
+        DragBox(0, 0)
+        SetField(Main, "CenterX", 121.5006)
+        Main.DTPAP2.Value = #5/1/2012 2:00:55 AM#.AddHours(CurrentTimeZone)
+        dblLocalTimeZone = CurrentTimeZone
+        Dim map = Main.TransparentPictureBox1
+        Run(Main, "mouseUP_mode4", map, New MouseEventArgs(MouseButtons.Left, 1, map.Width \ 2, map.Height \ 2, 0))
+        Dim p = UDB_ExecuteSQL("select * from GPSData2012 where GPSTime='2012-05-01T02:00:55'")
+        Assert.Equal(1, p.Rows.Count)
+        Assert.Equal(121.5006, CDbl(p.Rows(0)("X")), 3)
+        Assert.Equal(#5/1/2012 2:00:55 AM#, CDate(UDB_ExecuteSQL("select EndTime from GPSHistory where GPSID=1").Rows(0)(0)))
+        Main.btn_undo.PerformClick()
+        Assert.Equal(0, Points("GPSTime='2012-05-01T02:00:55'"))
+    End Sub
 End Class
