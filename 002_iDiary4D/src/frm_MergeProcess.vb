@@ -86,9 +86,10 @@ Public Class frm_MergeProcess
     Private Sub MergeProcess_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim i As Integer
         Me.lvwBooks.Items.Clear()
-        If Me.Tag = "Main" Then
-            ' Tag "Main" copies the selection of frm_main.fileList into filelistall; any other Tag
-            ' expects the caller to have filled filelistall and filecountall. Each item's Name
+        If Me.Tag = "Main" Or Me.Tag = "FileTimeFix" Then
+            ' Tag "Main", and "FileTimeFix" whose files are that same selection, copies the
+            ' selection of frm_main.fileList into filelistall; any other Tag expects the caller
+            ' to have filled filelistall and filecountall. Each item's Name
             ' serves as both the file path and the thumbnail key.
             ReDim Preserve filelistall(frm_main.fileList.SelectedItems.Count - 1)
             filecountall = frm_main.fileList.SelectedItems.Count

@@ -257,4 +257,35 @@ Public Class GeotagTests
         Assert.Equal(25.04, CDbl(a("Y")), 6)
         Assert.Equal(1, UDB_ExecuteSQL("select * from GPSData2012 where source=1 and X=121.51").Rows.Count)
     End Sub
+    ' Runs the geotagging window shown modally after a time fix: start (home zone), then close.
+    Private Shared WithEvents merger As Timer
+    Private Shared Sub merger_Tick(sender As Object, e As EventArgs) Handles merger.Tick
+        For Each f In Application.OpenForms.OfType(Of frm_MergeProcess).ToArray()
+            If Not f.Visible Then Continue For
+            If f.Button1.Text = Global.iDiary4D.My.Resources.String0333 Then
+                f.RBHome.Checked = True
+                f.Button1.PerformClick()
+            ElseIf f.Button1.Text = Global.iDiary4D.My.Resources.String0314 Then
+                merger.Stop()
+                f.Button1.PerformClick()
+            End If
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub AFixedCaptureTimeIsGeotaggedRightAway()
+        UserWithTrack("fixgeo")
+        ' The camera was an hour fast: 03:00:20 on it was 02:00:20 on the track.
+        Dim a = Photo("trip", "a.jpg", #5/1/2012 3:00:20 AM#.AddHours(CurrentTimeZone))
+        Dim w = FileTimeFix(a)
+        w.txtSDate.Value = #5/1/2012 2:00:20 AM#.AddHours(CurrentTimeZone)
+        Answer("Yes")
+        merger = New Timer With {.Interval = 200}
+        merger.Start()
+        w.btnAdjust.PerformClick()
+        Dim ra = FileRec("a.jpg")
+        Assert.Equal(#5/1/2012 2:00:20 AM#.AddHours(CurrentTimeZone), CDate(ra("FileTime")))
+        Assert.True(CBool(ra("ifGPSLink")))
+        Assert.Equal(121.5002, CDbl(ra("X")), 6)
+    End Sub
 End Class
