@@ -431,7 +431,7 @@ Partial Public Class frm_GPSTrack
                 tp = tp.AddHours(RunPOI(RunIndex).Item("TimeZone"))
             End If
             LabInfo4.Text = DTInfo.Rows(PIC_Index + 1).Item("Filename") & "　" & Format(tp, "yyyy/MM/dd HH:mm:ss")
-            PictureBoxInfo.Image = Image.FromFile(Application.StartupPath & "\User\" & UserID & "\File\" & DTInfo.Rows(PIC_Index + 1).Item("PID") & "\" & DTInfo.Rows(PIC_Index + 1).Item("Filename"))
+            PictureBoxInfo.Image = Image.FromFile((Application.StartupPath & "\User\" & UserID & "\File\" & DTInfo.Rows(PIC_Index + 1).Item("PID") & "\" & DTInfo.Rows(PIC_Index + 1).Item("Filename")).Replace("\"c, IO.Path.DirectorySeparatorChar))
 
             PIC_Index = PIC_Index + 1
             If PIC_Index + 1 = DTInfo.Rows.Count Then

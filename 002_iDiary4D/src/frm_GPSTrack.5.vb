@@ -213,7 +213,7 @@ Partial Public Class frm_GPSTrack
                         f_infoWindowGPS.PictureBoxInfo.Visible = False
                         Select Case getFileType(sFileNameOnly)
                             Case "pic"
-                                f_infoWindowGPS.PictureBoxInfo.Image = Image.FromFile(sFullFileName)
+                                f_infoWindowGPS.PictureBoxInfo.Image = Image.FromFile(sFullFileName.Replace("\"c, IO.Path.DirectorySeparatorChar))
                                 f_infoWindowGPS.PictureBoxInfo.BringToFront()
                                 f_infoWindowGPS.PictureBoxInfo.Visible = True
 

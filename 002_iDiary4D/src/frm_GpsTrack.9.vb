@@ -271,7 +271,7 @@ Partial Public Class frm_GPSTrack
             ' leaving the final condition. The replace is case-sensitive. Without a lowercase
             ' "where", LastIndexOf returns -1 and the whole string is kept.
             GPSQueryStr2 = Replace(GPSQueryStr, "where", "@", 1, , CompareMethod.Binary)
-            GPSQueryStr2 = GPSQueryStr2.Substring(GPSQueryStr2.LastIndexOf("@") + 1)
+            GPSQueryStr2 = GPSQueryStr2.Substring(GPSQueryStr2.LastIndexOf("@") + 1).Replace("not x is null", "not GPSData.X is null")
             Dim temp As String = ""
 
             If Me.Tag = "Topic" Then

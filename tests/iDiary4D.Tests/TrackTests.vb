@@ -358,4 +358,30 @@ Public Class TrackTests
         Main.btn_undo.PerformClick()
         Assert.Equal(0, Points("GPSTime='2012-05-01T02:00:55'"))
     End Sub
+    <Fact>
+    Public Sub TheTrackWindowReplaysTheTrackWithItsPhoto()
+        UserWithTracks("winplay")
+        GeotagTests.Photo("trip", "a.jpg", #5/1/2012 2:00:20 AM#)
+        UDB_ExecuteSQL("update GPSData2012 set FileName='a.jpg', PID='trip' where GPSTime='2012-05-01T02:00:20'")
+        Main.TabDataCtrl.SelectedIndex = 2
+        SelectTracks(0)
+        Main.ts_OpenGPSData.PerformClick()
+        callForm(iDiary4D.My.MyProject.Forms.frm_GPSTrack, Main)
+        Dim w = iDiary4D.My.MyProject.Forms.frm_GPSTrack
+        Run(w, "btnPlay_Click", w.btnPlay, EventArgs.Empty)
+        Dim info = iDiary4D.My.MyProject.Forms.f_infoWindowGPS
+        Dim until = Now.AddSeconds(30)
+        Do While info.LabInfo3.Text <> "a.jpg" And Now < until
+            ' The map page reports "Done" whenever it has moved (a browser does; this machine has
+            ' none), which ends the wait the window keeps while the map loads.
+            If CBool(Field(w, "IfProcessing")) Then w.EndProcessing()
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+        Assert.Equal("a.jpg", info.LabInfo3.Text)
+        Assert.NotNull(info.PictureBoxInfo.Image)
+        Run(w, "btnStop_Click", w.btnStop, EventArgs.Empty)
+        Assert.True(w.btnPlay.Enabled)
+        w.Dispose()
+    End Sub
 End Class
