@@ -250,7 +250,14 @@ Public Class TrackTests
         w.btn_restore.PerformClick()
         Assert.Equal(6, Points(track))
         Assert.Equal(0.0, CDbl(UDB_ExecuteSQL("select sum(ignoreCount) from GPSData2012").Rows(0)(0)))
-        w.Dispose()
+        Assert.Equal(0L, UDB_ExecuteSQL("select Status from GPSHistory where GPSID=1").Rows(0)(0))
+        ' Another edit, then closing the window marks the track's edit done.
+        SetField(w, "DT_PicDel", UDB_ExecuteSQL("select * from GPSData where GPSTime='2012-05-01T02:00:20'"))
+        w.PanelDelPic.Visible = True
+        w.btnDelPicOK.PerformClick()
+        Answer("Yes")
+        w.Close()
+        Assert.Equal(2L, UDB_ExecuteSQL("select Status from GPSHistory where GPSID=1").Rows(0)(0))
     End Sub
     <Fact>
     Public Sub TheDateFilterFindsTracksByTheirDayInTheHomeOrTheirOwnZone()
