@@ -31,7 +31,8 @@ Public Class GeotagTests
     End Function
 
     ' Geotags the files as the end of an import does: frm_MergeProcess with the camera's zone
-    ' chosen (a zone name of the list, or "" for home), then its start button.
+    ' chosen (a zone name of the list, "local" for the track's own zone, or "" for home), then its
+    ' start button.
     Private Shared Function Geotag(zone As String, ParamArray files() As String) As frm_MergeProcess
         filelistall = files
         filecountall = files.Length
@@ -41,7 +42,9 @@ Public Class GeotagTests
         m.WriteGPSChoice = 0
         m.Show()
         Application.DoEvents()
-        If zone <> "" Then
+        If zone = "local" Then
+            m.RBLocal1.Checked = True
+        ElseIf zone <> "" Then
             m.RBOthers.Checked = True
             m.cboTimeZoneList.Text = zone
         Else
@@ -287,5 +290,29 @@ Public Class GeotagTests
         Assert.Equal(#5/1/2012 2:00:20 AM#.AddHours(CurrentTimeZone), CDate(ra("FileTime")))
         Assert.True(CBool(ra("ifGPSLink")))
         Assert.Equal(121.5002, CDbl(ra("X")), 6)
+    End Sub
+    <Fact>
+    Public Sub TheTracksOwnZoneIsOfferedForTheCameraAndMatchesItsLocalTime()
+        UserWithTrack("geolocal")
+        UDB_ExecuteSQL("update GPSHistory set TimeZone=9, TimeZoneName='(UTC+09:00) Asia/Tokyo'")
+        ' The camera showed Tokyo time: 11:00:20 there is 02:00:20 UTC.
+        Dim m = Geotag("local", Photo("trip", "a.jpg", #5/1/2012 11:00:20 AM#))
+        Assert.EndsWith("Asia/Tokyo", m.RBLocal1.Text)
+        Assert.Equal(9.0, Main.TimeZoneForFile, 3)
+        Assert.Equal(121.5002, CDbl(FileRec("a.jpg")("X")), 6)
+        m.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub ATrackPointTakesOneFileOnly()
+        UserWithTrack("geoone")
+        Dim t = #5/1/2012 2:00:20 AM#.AddHours(CurrentTimeZone)
+        Answer("OK")
+        Dim m = Geotag("", Photo("trip", "a.jpg", t), Photo("trip", "b.jpg", t))
+        Assert.True(CBool(FileRec("a.jpg")("ifGPSLink")))
+        Assert.False(CBool(FileRec("b.jpg")("ifGPSLink")))
+        Assert.Contains("a.jpg", Shown.Single())
+        Assert.Equal(Global.iDiary4D.My.Resources.String0338, m.lvwBooks.Items(1).SubItems(3).Text)
+        m.Dispose()
     End Sub
 End Class
