@@ -20,7 +20,6 @@ Partial Public Class frm_FileTimeFix
     End Sub
 
     Private Sub frm_FileTimeFix_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
-        If Not IsDisposed Then Me.Dispose()
         frm_main.Focus()
     End Sub
 
