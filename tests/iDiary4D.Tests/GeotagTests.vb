@@ -169,7 +169,8 @@ Public Class GeotagTests
         Assert.Equal("2012:05:01 02:05:00", ExifTime(b))
         Assert.False(File.Exists(b.Replace("\", "/") & "_original"))
     End Sub
-    ' The file time window with the files chosen in the main window, the first one clicked.
+    ' The file time window with the files chosen in the main window, the first one clicked. Its
+    ' tabs are off in std, so the tests reach their buttons' handlers directly.
     Private Shared Function FileTimeFix(ParamArray paths() As String) As frm_FileTimeFix
         SelectFiles(paths)
         Dim w = iDiary4D.My.MyProject.Forms.frm_FileTimeFix
@@ -195,9 +196,10 @@ Public Class GeotagTests
         Dim w = FileTimeFix(a, b)
         Assert.Equal("2012/05/01 03:00:20", w.lblFileTime.Text)
         ' The camera was an hour fast: the shown file goes back to 02:00:20 and the other with it.
+        w.txtSDate.Focus()
         w.txtSDate.Value = #5/1/2012 2:00:20 AM#
         Answer("No")
-        w.btnAdjust.PerformClick()
+        TrackTests.Run(w, "btnAdjust_Click", w.btnAdjust, EventArgs.Empty)
         Dim ra = FileRec("a.jpg")
         Assert.Equal(#5/1/2012 2:00:20 AM#, CDate(ra("FileTime")))
         Assert.True(CBool(ra("IfTimeModify")))
@@ -218,7 +220,7 @@ Public Class GeotagTests
         UDB_ExecuteSQL("update ImportFileRec set FileTime='2012-05-01T02:00:20', IfTimeModify=1 where FileName='a.jpg'")
         Dim w = FileTimeFix(a)
         Answer("Yes", "OK")
-        w.btnUndoOrig.PerformClick()
+        TrackTests.Run(w, "btnUndoOrig_Click", w.btnUndoOrig, EventArgs.Empty)
         Dim ra = FileRec("a.jpg")
         Assert.Equal(#5/1/2012 3:00:20 AM#, CDate(ra("FileTime")))
         Assert.False(CBool(ra("IfTimeModify")))
@@ -281,11 +283,12 @@ Public Class GeotagTests
         ' The camera was an hour fast: 03:00:20 on it was 02:00:20 on the track.
         Dim a = Photo("trip", "a.jpg", #5/1/2012 3:00:20 AM#.AddHours(CurrentTimeZone))
         Dim w = FileTimeFix(a)
+        w.txtSDate.Focus()
         w.txtSDate.Value = #5/1/2012 2:00:20 AM#.AddHours(CurrentTimeZone)
         Answer("Yes")
         merger = New Timer With {.Interval = 200}
         merger.Start()
-        w.btnAdjust.PerformClick()
+        TrackTests.Run(w, "btnAdjust_Click", w.btnAdjust, EventArgs.Empty)
         Dim ra = FileRec("a.jpg")
         Assert.Equal(#5/1/2012 2:00:20 AM#.AddHours(CurrentTimeZone), CDate(ra("FileTime")))
         Assert.True(CBool(ra("ifGPSLink")))
@@ -314,5 +317,20 @@ Public Class GeotagTests
         Assert.Contains("a.jpg", Shown.Single())
         Assert.Equal(Global.iDiary4D.My.Resources.String0338, m.lvwBooks.Items(1).SubItems(3).Text)
         m.Dispose()
+    End Sub
+    <Fact>
+    Public Sub ClearingTheGPSDataOfFilesUnlinksThemFromTheTrack()
+        UserWithTrack("clear")
+        Dim f = Photo("trip", "a.jpg", #5/1/2012 2:00:25 AM#.AddHours(CurrentTimeZone))
+        Geotag("", f).Dispose()
+        Assert.Equal(1, UDB_ExecuteSQL("select * from GPSData2012 where FileName='a.jpg'").Rows.Count)
+        SelectFiles(f)
+        ' The clear command's handler, called by name as its menu item calls it.
+        TrackTests.Run(Main, "ts_ClearGPS_Click", Main.ts_ClearGPS, EventArgs.Empty)
+        Dim a = FileRec("a.jpg")
+        Assert.Equal(DBNull.Value, a("X"))
+        Assert.Equal(DBNull.Value, a("GPSID"))
+        Assert.False(CBool(a("ifGPSLink")))
+        Assert.Equal(0, UDB_ExecuteSQL("select * from GPSData2012 where FileName='a.jpg'").Rows.Count)
     End Sub
 End Class

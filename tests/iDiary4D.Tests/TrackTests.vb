@@ -40,6 +40,7 @@ Public Class TrackTests
     ' Calls a private member of a form as the form's own event or menu code does.
     Friend Shared Function Run(o As Object, name As String, ParamArray args() As Object) As Object
         Dim m = o.GetType.GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance)
+        If m Is Nothing Then Throw New MissingMethodException(o.GetType.Name, name)
         Try
             Return m.Invoke(o, args)
         Catch ex As Reflection.TargetInvocationException
@@ -390,5 +391,45 @@ Public Class TrackTests
         Run(w, "btnStop_Click", w.btnStop, EventArgs.Empty)
         Assert.True(w.btnPlay.Enabled)
         w.Dispose()
+    End Sub
+    ' The merge, split and clear commands: their handlers are called by name, as the menu items
+    ' and buttons they are joined to call them.
+    <Fact>
+    Public Sub MergingTracksJoinsThemIntoTheFirstWithTheirFiles()
+        UserWithTracks("merge")
+        UDB_ExecuteSQL("insert into ImportFileRec(PID,FileName,FileTime,myOwnFile,X,Y,GPSID,ifGPSLink,GPSTime) values('a','p.jpg','2012-05-01T04:00:20',1,121.5002,25.03,2,1,'2012-05-01T04:00:20')")
+        SelectTracks(0, 1)
+        Run(Main, "ts_MergeGPSData_Click", Main.ts_MergeGPSData, EventArgs.Empty)
+        Dim h = UDB_ExecuteSQL("select * from GPSHistory")
+        Assert.Equal(1, h.Rows.Count)
+        Assert.Equal(1L, CLng(h.Rows(0)("GPSID")))
+        Assert.Equal(#5/1/2012 2:00:00 AM#, CDate(h.Rows(0)("StartTime")))
+        Assert.Equal(#5/1/2012 4:00:50 AM#, CDate(h.Rows(0)("EndTime")))
+        Assert.Equal(1L, CLng(UDB_ExecuteSQL("select GPSID from ImportFileRec").Rows(0)(0)))
+        Assert.Equal(12, Points("1=1"))
+        Assert.Equal(1, Main.ListViewGPSData.Items.Count)
+    End Sub
+
+    <Fact>
+    Public Sub SplittingATrackCutsItWhereTheChosenSectionStarts()
+        UserWithTracks("split")
+        UDB_ExecuteSQL("insert into ImportFileRec(PID,FileName,FileTime,myOwnFile,X,Y,GPSID,ifGPSLink,GPSTime) values('a','p.jpg','2012-05-01T02:00:40',1,121.5004,25.03,1,1,'2012-05-01T02:00:40')")
+        Main.TabDataCtrl.SelectedIndex = 2
+        SelectTracks(0)
+        Main.ts_OpenGPSData.PerformClick()
+        ' The section's start at its first point is no cut: nothing changes.
+        Run(Main, "ts_SeperateGPS_Click", Main.ts_SeperateGPS, EventArgs.Empty)
+        Assert.Equal(2, UDB_ExecuteSQL("select * from GPSHistory").Rows.Count)
+        ' The time bars moved the section's start to the fourth point.
+        SelectTracks(0)
+        Main.lblStartTime.Text = Format(#5/1/2012 2:00:30 AM#.AddHours(CurrentTimeZone), "yyyy/MM/dd HH:mm:ss")
+        Run(Main, "ts_SeperateGPS_Click", Main.ts_SeperateGPS, EventArgs.Empty)
+        Dim h = UDB_ExecuteSQL("select * from GPSHistory order by StartTime")
+        Assert.Equal(3, h.Rows.Count)
+        Assert.Equal(#5/1/2012 2:00:20 AM#, CDate(h.Rows(0)("EndTime")))
+        Assert.Equal(#5/1/2012 2:00:30 AM#, CDate(h.Rows(1)("StartTime")))
+        Assert.Equal(#5/1/2012 2:00:50 AM#, CDate(h.Rows(1)("EndTime")))
+        Assert.Equal(CLng(h.Rows(1)("GPSID")), CLng(UDB_ExecuteSQL("select GPSID from ImportFileRec").Rows(0)(0)))
+        Assert.Equal(3, Main.ListViewGPSData.Items.Count)
     End Sub
 End Class
