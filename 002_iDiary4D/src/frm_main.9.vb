@@ -196,18 +196,18 @@ Partial Public Class frm_main
                     ' The year is the first four characters of the sortable "s" format, so
                     ' 2015-03-04T10:00:00 selects table GPSData2015.
                     tmpyear = tmptime.ToString("s").Substring(0, 4)
-                    sql2 = "select * from GPSData" & tmpyear & " where (not x is null) and GPSTime='" + Format(tmptime, "yyyy/MM/dd HH:mm:ss") + "'"
+                    sql2 = "select * from GPSData" & tmpyear & " where (not x is null) and GPSTime='" + tmptime.ToString("s") + "'"
                     gdt = Module1.UDB_ExecuteSQL(sql2)
                     ' If no GPS point exists at this second, a manual one is inserted with
                     ' source=1 and the original position also in orgX/orgY. Otherwise only a row
                     ' with source=1 is moved, so logger points are left untouched.
                     If gdt.Rows.Count = 0 Then
                         sql3 = "insert into GPSdata" & tmpyear & " (GPSTime,X,Y,WriteTime,source,orgX,orgY) values ("
-                        sql3 = sql3 + "'" & Format(tmptime, "yyyy/MM/dd HH:mm:ss") & "'," & lng & "," & lat & ",'" & Now & "',1," & lng & "," & lat & ")"
+                        sql3 = sql3 + "'" & tmptime.ToString("s") & "'," & lng & "," & lat & ",'" & Now.ToString("s") & "',1," & lng & "," & lat & ")"
 
                     Else
-                        sql3 = "update GPSdata" & tmpyear & " set X=" & lng & ",Y=" & lat & ",WriteTime='" & Now & "'"
-                        sql3 = sql3 + " where GPSTime='" & Format(tmptime, "yyyy/MM/dd HH:mm:ss") & "' and source=1"
+                        sql3 = "update GPSdata" & tmpyear & " set X=" & lng & ",Y=" & lat & ",WriteTime='" & Now.ToString("s") & "'"
+                        sql3 = sql3 + " where GPSTime='" & tmptime.ToString("s") & "' and source=1"
                     End If
 
                     fdt = Module1.UDB_ExecuteSQL(sql3)

@@ -260,7 +260,8 @@ Public Class GeotagTests
         Dim a = FileRec("a.jpg")
         Assert.Equal(121.51, CDbl(a("X")), 6)
         Assert.Equal(25.04, CDbl(a("Y")), 6)
-        Assert.Equal(1, UDB_ExecuteSQL("select * from GPSData2012 where source=1 and X=121.51").Rows.Count)
+        ' The file's point, stored in the form the track points have.
+        Assert.Equal(1, UDB_ExecuteSQL("select * from GPSData2012 where source=1 and X=121.51 and GPSTime='2012-05-01T06:00:00'").Rows.Count)
     End Sub
     ' Runs the geotagging window shown modally after a time fix: start (home zone), then close.
     Private Shared WithEvents merger As Timer
