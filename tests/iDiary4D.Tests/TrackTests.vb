@@ -392,8 +392,8 @@ Public Class TrackTests
         Assert.True(w.btnPlay.Enabled)
         w.Dispose()
     End Sub
-    ' The merge, split and clear commands: their handlers are called by name, as the menu items
-    ' and buttons they are joined to call them.
+    ' Merge and split are off in std: their handlers are called by name, as the menu items and
+    ' buttons they are joined to would call them.
     <Fact>
     Public Sub MergingTracksJoinsThemIntoTheFirstWithTheirFiles()
         UserWithTracks("merge")
