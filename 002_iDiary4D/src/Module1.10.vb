@@ -12,12 +12,17 @@ Partial Module Module1
         ExifDTDigitized = &H9004 ' 數位化日期和時間
     End Enum
     Public Function GetHardDriveCode(ByVal DrvIdx As Byte) As String
-        Dim oWMI As Object = GetObject("winmgmts:")
         Dim vEntity As String = "Win32_PhysicalMedia"
         ' Backslashes are doubled as WMI object-path escaping.
         Dim vKey As String = vEntity & ".Tag=""\\\\.\\PHYSICALDRIVE" & CStr(DrvIdx) & """"
-
-        Return (oWMI.InstancesOf(vEntity)(vKey).SerialNumber.ToString.Trim)
+        Try
+            Dim oWMI As Object = GetObject("winmgmts:")
+            Return (oWMI.InstancesOf(vEntity)(vKey).SerialNumber.ToString.Trim)
+        Catch ex As Exception
+            ' Where WMI does not answer (as under Mono) the error is logged and no serial is sent.
+            collectErr(ex.StackTrace & vbCrLf, ex.Message, "Module1_044")
+            Return ""
+        End Try
     End Function
     Public Function getKeyCode(ByVal regCode As String, ByVal mbCode As String, ByVal hdCode As String) As String
         Dim tempText As String = "1,2,3,4,5,6,7,8,9,0,a,b,c,d,e,f,g,h,i,j,k,l,m,n,o,p,q,r,s,t,u,v,w,x,y,z"

@@ -506,12 +506,17 @@ Partial Module Module1
     End Function
     Public Function GetMotherBoardCode() As String '' 取出機板序號-MotherBoard sercial number
         '' 用-Win32_BaseBoard 這個CLASS可以取得資訊-GetObject("winmgmts:")
-        Dim objs As Object = GetObject("winmgmts:")
         Dim devCls As String = "Win32_BaseBoard"
-        ' Late-bound WMI lookup of the Win32_BaseBoard instance whose key Tag is "Base Board"; it
-        ' throws if WMI or that instance cannot be reached.
+        ' Late-bound WMI lookup of the Win32_BaseBoard instance whose key Tag is "Base Board".
         Dim dev As String = devCls & ".Tag=""Base Board"""
-        Dim sn As String = objs.InstancesOf(devCls)(dev).SerialNumber.ToString().Trim
+        Dim sn As String = ""
+        Try
+            Dim objs As Object = GetObject("winmgmts:")
+            sn = objs.InstancesOf(devCls)(dev).SerialNumber.ToString().Trim
+        Catch ex As Exception
+            ' Where WMI does not answer (as under Mono) the error is logged and no serial is sent.
+            collectErr(ex.StackTrace & vbCrLf, ex.Message, "Module1_043")
+        End Try
         Return sn
     End Function
     ''' <summary>

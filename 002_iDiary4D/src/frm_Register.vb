@@ -64,6 +64,7 @@ Public Class frm_Register
             Dim postresponse As WebResponse = postReq.GetResponse()
             Dim postreqreader As StreamReader = New StreamReader(postresponse.GetResponseStream(), System.Text.Encoding.UTF8)
             strResponse = postreqreader.ReadToEnd
+            postresponse.Close()
             Dim msgResult() As String = Split(strResponse, ",")
 
             Select Case msgResult(0)
@@ -132,7 +133,6 @@ Public Class frm_Register
                         Exit Sub
                     End If
             End Select
-            postresponse.Close()
             postReq = Nothing
         Catch ex As Exception
             If InStr(ex.Message, "license-host.example") < 1 Then

@@ -343,6 +343,7 @@ ShowManual:
             myResponse = myResponse2.GetResponseStream
             Dim sr As New System.IO.StreamReader(myResponse, System.Text.Encoding.UTF8)
             Response = sr.ReadToEnd
+            myResponse2.Close()
         Catch ex As Exception
             Dim msg As String = ex.StackTrace & vbCrLf
             Dim Message As String = ex.Message
@@ -367,6 +368,7 @@ ShowManual:
             Dim myResponseStream As System.IO.Stream = myResponse.GetResponseStream
             Dim sr As New System.IO.StreamReader(myResponseStream, System.Text.Encoding.UTF8)
             Gkey = sr.ReadToEnd
+            myResponse.Close()
         Catch ex As Exception
             Timer_GetGKey.Interval = 2000
             Timer_GetGKey.Enabled = True

@@ -1,0 +1,156 @@
+Imports System.Diagnostics
+Imports System.Drawing
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports iDiary4D
+Imports Xunit
+
+''' <summary>
+''' The jobs that talk to the vendor's servers (map key, manual, updates, registration, error report
+''' mail, upload to the web diary), run against the stand-ins that stubs/servers/start.sh starts;
+''' and the licence text and the about window.
+''' </summary>
+Public Class WebTests
+
+    Private Shared ReadOnly Property Main As frm_main
+        Get
+            Return iDiary4D.My.MyProject.Forms.frm_main
+        End Get
+    End Property
+
+    ' What the stand-in servers received (start.sh's SERVERS_DATA, by default beside it).
+    Private Shared ReadOnly Property Data As String
+        Get
+            Return If(Environment.GetEnvironmentVariable("SERVERS_DATA"),
+                      Path.GetFullPath(Path.Combine(Application.StartupPath, "..", "..", "..", "..", "..", "stubs", "servers", "data")))
+        End Get
+    End Property
+
+    Private Shared ReadOnly Property Ini As String
+        Get
+            Return Path.Combine(Application.StartupPath, "GARVOVIA.ini")
+        End Get
+    End Property
+
+    ' A logged-in administrator and no GARVOVIA.ini yet.
+    Private Shared Sub StartAs(id As String)
+        Answer()
+        AccountTests.CreateFirstUser(id, "pw")
+        If File.Exists(Ini) Then File.SetAttributes(Ini, FileAttributes.Normal) : File.Delete(Ini)
+    End Sub
+
+    ' Runs a private handler of the main window as its menu item or timer does.
+    Private Shared Sub Run(handler As String)
+        GetType(frm_main).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Main, {Main, EventArgs.Empty})
+    End Sub
+
+    Private Shared Sub Pump(done As Func(Of Boolean), Optional ms As Integer = 20000)
+        Dim sw = Stopwatch.StartNew()
+        Do Until done() OrElse sw.ElapsedMilliseconds > ms
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
+    Private Shared Function IsOpen(name As String) As Boolean
+        Return Application.OpenForms.Cast(Of Form).Any(Function(f) f.Name = name AndAlso f.Visible)
+    End Function
+
+    ' Acts on each of the given modal windows once, when it is shown.
+    Private Shared Sub WhenShown(ParamArray steps() As KeyValuePair(Of String, Action(Of Form)))
+        Dim todo As New List(Of KeyValuePair(Of String, Action(Of Form)))(steps)
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               If todo.Count = 0 Then t.Stop() : Return
+                               Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Name = todo(0).Key AndAlso x.Visible)
+                               If f Is Nothing Then Return
+                               Dim act = todo(0).Value
+                               todo.RemoveAt(0)
+                               act(f)
+                           End Sub
+        t.Start()
+    End Sub
+
+    Private Shared Function [Step](name As String, act As Action(Of Form)) As KeyValuePair(Of String, Action(Of Form))
+        Return New KeyValuePair(Of String, Action(Of Form))(name, act)
+    End Function
+
+    ' The messages the stand-in mail server kept, newest last.
+    Private Shared Function Mails() As List(Of String)
+        Return Directory.GetFiles(Path.Combine(Data, "mail", "new")).OrderBy(Function(f) File.GetLastWriteTimeUtc(f)).Select(Function(f) File.ReadAllText(f)).ToList()
+    End Function
+
+    <Fact>
+    Public Sub MapKeyIsDownloadedIntoGarvoviaIni()
+        StartAs("kate")
+        Run("Timer_GetGKey_Tick")
+        Assert.Equal("NOT-A-REAL-KEY-test-only-0000", GetINIKey("GARVOVIA", "GKey", "", Ini))
+        Assert.False(Main.Timer_GetGKey.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub ManualIsDownloadedWithProgressAndItsVersionKept()
+        StartAs("kate")
+        Dim pdf = Path.Combine(Application.UserAppDataPath, "Manual_en.pdf")
+        If File.Exists(pdf) Then File.Delete(pdf)
+        Answer("Yes")                      ' not downloaded yet: download it now?
+        Main.ts_Manual.PerformClick()
+        Assert.True(IsOpen("frm_Download"))
+        Pump(Function() Not IsOpen("frm_Download"))
+        Assert.Contains(Global.iDiary4D.My.Resources.String0487, Shown(0))
+        Assert.StartsWith("%PDF", File.ReadAllText(pdf))
+        Assert.Equal("1.0.0", GetINIKey("GARVOVIA", "Manual_enVer", "", Ini))
+    End Sub
+
+    <Fact>
+    Public Sub LicenceTextIsShownAsText()
+        Dim htm = Path.Combine(Application.StartupPath, "LA_en.htm")
+        File.WriteAllText(htm, "<html><head><title>x</title></head><body><h1>Licence</h1><p>First &amp; only<br>rule</p></body></html>")
+        Main.ts_Lincense.PerformClick()
+        Dim doc = iDiary4D.My.MyProject.Forms.frm_ShowDoc
+        Assert.Equal("Licence" & vbCrLf & vbCrLf & "First & only" & vbCrLf & "rule", doc.RichTextBox1.Text.Replace(vbLf, vbCrLf).Replace(vbCr & vbCrLf, vbCrLf))
+        doc.Close()
+        File.Delete(htm)
+    End Sub
+
+    <Fact>
+    Public Sub AboutLeadsToRegistrationWhichTheLicenceServerRefuses()
+        StartAs("kate")
+        Main.ts_AboutPLRS.PerformClick()
+        Dim about = iDiary4D.My.MyProject.Forms.frm_AboutPLRS
+        Assert.Contains(Global.iDiary4D.My.Resources.String0431, about.lblProductCode.Text)
+        about.btnRegister.PerformClick()
+        Dim reg = iDiary4D.My.MyProject.Forms.frm_Register
+        Assert.True(reg.Visible)
+        reg.txtRegCode.Text = "ABCD-1234-LOOP"
+        reg.txtRegEmail.Text = "kate@example.org"
+        Answer("No")
+        reg.btnRegister.PerformClick()
+        Assert.Single(Shown)
+        Assert.Contains(Global.iDiary4D.My.Resources.String0502, Shown(0))
+        Assert.False(reg.Visible)
+        Assert.Equal("", GetINIKey("GARVOVIA", "keyCode", "", Ini))
+        Assert.Contains("regCode=abcd-1234-100p", File.ReadAllLines(Path.Combine(Data, "licence.txt")).Last())
+    End Sub
+
+    <Fact>
+    Public Sub UpdateIsDownloadedThenInstalledOnExit()
+        StartAs("kate")
+        Dim upd = Path.Combine(Application.StartupPath, "update")
+        If Directory.Exists(upd) Then Directory.Delete(upd, True)
+        Answer("Yes", "No")                ' download the new version; install it later
+        Main.ts_CheckUpdate.PerformClick()
+        Pump(Function() Not IsOpen("frm_Download"))
+        Assert.Contains(Global.iDiary4D.My.Resources.String0523, Shown(0))
+        Assert.True(File.Exists(Path.Combine(upd, "Minor.zip")))
+        Assert.Equal("200000001", GetINIKey("GARVOVIA", "APDownLoaded", "", Ini))
+        Assert.False(StartUpdate)
+        Answer("Yes")                      ' downloaded already: install now?
+        Main.ts_CheckUpdate.PerformClick()
+        Assert.Contains(Global.iDiary4D.My.Resources.String0534, Shown(0))
+        Assert.True(StartUpdate)
+        StartUpdate = False
+    End Sub
+
+End Class
