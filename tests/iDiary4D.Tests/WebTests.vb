@@ -1,5 +1,4 @@
 Imports System.Diagnostics
-Imports System.Drawing
 Imports System.IO
 Imports System.Reflection
 Imports System.Windows.Forms
@@ -67,7 +66,7 @@ Public Class WebTests
                                If f Is Nothing Then Return
                                Dim act = todo(0).Value
                                todo.RemoveAt(0)
-                               act(f)
+                               f.BeginInvoke(act, f)    ' not within the tick: Mono fires no timer again during its own tick
                            End Sub
         t.Start()
     End Sub
@@ -151,6 +150,58 @@ Public Class WebTests
         Assert.Contains(Global.iDiary4D.My.Resources.String0534, Shown(0))
         Assert.True(StartUpdate)
         StartUpdate = False
+    End Sub
+
+    ' Help with an error log: the report dialog offers it, the mail goes out with the log attached
+    ' and the log is put aside as .bak.
+    <Fact>
+    Public Sub ErrorReportIsMailedWithTheLog()
+        StartAs("kate")
+        Dim log = Path.Combine(Application.StartupPath, "forGARVOVIA.txt")
+        File.WriteAllText(log, "Reason: test entry")
+        Dim before = Mails().Count
+        WhenShown([Step]("ErrReport", Sub(f) CType(f, ErrReport).ButtonOK.PerformClick()),
+                  [Step]("eMail", Sub(f)
+                                      Dim m = CType(f, eMail)
+                                      m.txtFrom.Text = "kate@example.org"
+                                      m.txtSubject.Text = "It stopped"
+                                      m.txtBody.Text = "After the import."
+                                      m.btnSend.PerformClick()
+                                  End Sub))
+        Answer("OK")
+        Main.ts_Help.PerformClick()
+        Assert.Equal(Global.iDiary4D.My.Resources.String0553, Shown.Single().Split("|"c)(1))
+        Dim mail = Mails().Last()
+        Assert.Equal(before + 1, Mails().Count)
+        Assert.Contains("From: kate@example.org", mail)
+        Assert.Contains("To: ErrorReport@mail.vendor.example", mail)
+        Assert.Contains("It stopped", mail)
+        Assert.Contains("forGARVOVIA.txt", mail)
+        Assert.Contains(Convert.ToBase64String(System.Text.Encoding.ASCII.GetBytes("Reason: test entry")), mail)
+        Assert.False(File.Exists(log))
+        Assert.True(File.Exists(Path.ChangeExtension(log, ".bak")))
+    End Sub
+
+    ' Help without a log opens the mail window; an empty sender and text still go out, from the user.
+    <Fact>
+    Public Sub MailWithEmptySenderAndTextGoesOutFromTheUser()
+        StartAs("kate")
+        Dim log = Path.Combine(Application.StartupPath, "forGARVOVIA.txt")
+        If File.Exists(log) Then File.Delete(log)
+        Dim before = Mails().Count
+        WhenShown([Step]("eMail", Sub(f)
+                                      Dim m = CType(f, eMail)
+                                      m.txtFrom.Text = ""
+                                      m.txtSubject.Text = ""
+                                      m.txtBody.Text = ""
+                                      m.btnSend.PerformClick()
+                                  End Sub))
+        Answer("OK")
+        Main.ts_Help.PerformClick()
+        Assert.Equal(before + 1, Mails().Count)
+        Dim mail = Mails().Last()
+        Assert.Contains("From: kate@mail.sender.example", mail)
+        Assert.DoesNotContain("forGARVOVIA", mail)
     End Sub
 
 End Class
