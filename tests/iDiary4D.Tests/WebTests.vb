@@ -204,4 +204,84 @@ Public Class WebTests
         Assert.DoesNotContain("forGARVOVIA", mail)
     End Sub
 
+    ' A theme "Harbour walk" with two photos of the album "Harbour" and one track of three points,
+    ' selected in the main window's theme tree.
+    Private Shared Sub SelectThemeWithTwoPhotosAndATrack()
+        Dim dir = Path.Combine(Application.StartupPath, "User", UserID, "File", "Harbour")
+        Directory.CreateDirectory(dir)
+        UDB_ExecuteSQL("insert into ImportDir(DirName,DirTime,DirMemo,DirKeyWord) values ('Harbour','2024-05-01T00:00:00','','')")
+        UDB_ExecuteSQL("insert into UserProject(PName,PTime,PTimeE,PMemo,PKeyWord) values ('Harbour walk','2024-05-01T00:00:00','2024-05-01T00:00:00','A morning by the sea','')")
+        Dim ppid = UDB_ExecuteSQL("select max(PPID) as m from UserProject").Rows(0)("m")
+        For Each name In {"a.jpg", "b.jpg"}
+            Using b As New Drawing.Bitmap(40, 30)
+                Drawing.Graphics.FromImage(b).Clear(If(name = "a.jpg", Drawing.Color.Orange, Drawing.Color.Teal))
+                b.Save(Path.Combine(dir, name), Drawing.Imaging.ImageFormat.Jpeg)
+            End Using
+            UDB_ExecuteSQL("insert into ImportFileRec(PID,Filename,FileTime,X,Y,myOwnFile) values ('Harbour',@p0,'2024-05-01T01:00:00',121.5,25.1,1)", name)
+            UDB_ExecuteSQL("insert into LinkTable(PPID,FID) values (@p0,(select max(FID) from ImportFileRec))", ppid)
+        Next
+        UDB_ExecuteSQL("insert into GPSHistory(StartTime,EndTime,TimeZone) values ('2024-05-01T00:00:00','2024-05-01T02:00:00',8)")
+        UDB_ExecuteSQL("insert into GPSLinkTable(PPID,GPSID) values (@p0,(select max(GPSID) from GPSHistory))", ppid)
+        AddGPSTable("2024")
+        ResetView()
+        For i = 0 To 2
+            UDB_ExecuteSQL("insert into GPSData2024(GPSTime,TimeZone,X,Y) values (@p0,8,@p1,25.1)", "2024-05-01T0" & i & ":00:00", 121.5 + i / 100)
+        Next
+        ' The theme tree keys each theme's node by its PPID (showProjectLink); the tree keeps a selection
+        ' once it has its window.
+        Assert.NotEqual(IntPtr.Zero, Main.TreeViewTopic.Handle)
+        Main.TreeViewTopic.Nodes.Clear()
+        Main.TreeViewTopic.SelectedNode = Main.TreeViewTopic.Nodes.Add(ppid.ToString, "Harbour walk")
+    End Sub
+
+    Private Shared Function Upload(pass As String) As i4DLife
+        Main.btnUpload.PerformClick()
+        Dim f = iDiary4D.My.MyProject.Forms.i4DLife
+        f.txtID.Text = "demo"
+        f.txtPass.Text = pass
+        f.btnLogin.PerformClick()
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub ThemeIsUploadedToTheWebDiary()
+        StartAs("kate")
+        SelectThemeWithTwoPhotosAndATrack()
+        Dim f = Upload("demo1234")
+        Assert.Equal("Harbour walk", f.lblTheme.Text)
+        Assert.Equal("Travel", f.cboClass.Text)
+        f.cboClass.SelectedIndex = 1
+        Answer("No")                       ' uploaded: open the web diary page now?
+        f.btnUpload.PerformClick()
+        Assert.Single(Shown)
+        Dim entries = Path.Combine(Data, "web", "entries")
+        Dim subId = Directory.GetDirectories(entries).Select(Function(d) CInt(Path.GetFileName(d))).Max().ToString()
+        Dim entry As New DataTable
+        entry.ReadXml(Path.Combine(entries, subId, "entry.xml"))
+        Assert.Equal("Harbour walk|A morning by the sea|2|1|demo", String.Join("|", {"SubName", "SubMemo", "SubKind", "State", "UserID"}.Select(Function(c) entry.Rows(0)(c).ToString)))
+        Dim files As New DataTable
+        files.ReadXml(Path.Combine(entries, subId, "files.xml"))
+        Assert.Equal(2, files.Rows.Count)
+        Dim trip = Directory.GetDirectories(Path.Combine(Data, "web", "trips")).Single(Function(d) File.ReadAllText(Path.Combine(d, "trip.xml")).Contains("<SubID>" & subId & "</SubID>"))
+        Dim gps As New DataTable
+        gps.ReadXml(Path.Combine(trip, "gps.xml"))
+        Assert.Equal(3, gps.Rows.Count)
+        For Each name In {"a.jpg", "b.jpg"}
+            Assert.Equal(File.ReadAllBytes(Path.Combine(Application.StartupPath, "User", "kate", "File", "Harbour", name)),
+                         File.ReadAllBytes(Path.Combine(Data, "ftp", "demo", subId, "Harbour", name)))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub UploadRefusesAWrongPassword()
+        StartAs("kate")
+        SelectThemeWithTwoPhotosAndATrack()
+        Answer("OK")
+        Dim f = Upload("wrong")
+        Assert.Contains("wrong", Shown.Single())
+        Assert.False(f.btnUpload.Enabled)
+        Assert.Equal("", f.txtPass.Text)
+        f.Close()
+    End Sub
+
 End Class
