@@ -152,15 +152,21 @@ Public Class WebTests
         StartUpdate = False
     End Sub
 
-    ' Help with an error log: the report dialog offers it, the mail goes out with the log attached
-    ' and the log is put aside as .bak.
+    ' Help with an error log: the report dialog offers it and shows it, the mail goes out with the
+    ' log attached and the log is put aside as .bak.
     <Fact>
     Public Sub ErrorReportIsMailedWithTheLog()
         StartAs("kate")
         Dim log = Path.Combine(Application.StartupPath, "forGARVOVIA.txt")
         File.WriteAllText(log, "Reason: test entry")
         Dim before = Mails().Count
-        WhenShown([Step]("ErrReport", Sub(f) CType(f, ErrReport).ButtonOK.PerformClick()),
+        Dim logShown = ""
+        WhenShown([Step]("ErrReport", Sub(f) CType(f, ErrReport).ButtonRPT.PerformClick()),
+                  [Step]("MsgBox1", Sub(f)
+                                        logShown = CType(f, MsgBox1).TextBox1.Text
+                                        f.Close()
+                                    End Sub),
+                  [Step]("ErrReport", Sub(f) CType(f, ErrReport).ButtonOK.PerformClick()),
                   [Step]("eMail", Sub(f)
                                       Dim m = CType(f, eMail)
                                       m.txtFrom.Text = "kate@example.org"
@@ -171,6 +177,7 @@ Public Class WebTests
         Answer("OK")
         Main.ts_Help.PerformClick()
         Assert.Equal(Global.iDiary4D.My.Resources.String0553, Shown.Single().Split("|"c)(1))
+        Assert.Equal("Reason: test entry", logShown)
         Dim mail = Mails().Last()
         Assert.Equal(before + 1, Mails().Count)
         Assert.Contains("From: kate@example.org", mail)
