@@ -11,6 +11,15 @@ Imports Xunit
 ''' and the licence text and the about window.
 ''' </summary>
 Public Class WebTests
+    Implements IDisposable
+
+    ' The windows a test used go while the test run is still up, not in the finalizers at its end,
+    ' where Mono's drawing objects are already gone.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        iDiary4D.My.MyProject.Forms.eMail = Nothing
+        iDiary4D.My.MyProject.Forms.ErrReport = Nothing
+        iDiary4D.My.MyProject.Forms.frm_main = Nothing
+    End Sub
 
     Private Shared ReadOnly Property Main As frm_main
         Get
