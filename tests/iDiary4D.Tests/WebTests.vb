@@ -300,4 +300,21 @@ Public Class WebTests
         f.Close()
     End Sub
 
+    ' A file that cannot be read stops the upload halfway: what was sent is removed again.
+    <Fact>
+    Public Sub FailedUploadRemovesWhatWasSent()
+        StartAs("kate")
+        SelectThemeWithTwoPhotosAndATrack()
+        File.Delete(Path.Combine(Application.StartupPath, "User", "kate", "File", "Harbour", "b.jpg"))
+        Dim kept = Function() String.Join("|", {"web/entries", "web/trips", "ftp/demo"}.Select(Function(d) If(Directory.Exists(Path.Combine(Data, d)), Directory.GetDirectories(Path.Combine(Data, d)).Length, 0)))
+        Dim before = kept()
+        Dim f = Upload("demo1234")
+        Answer("OK")
+        f.btnUpload.PerformClick()
+        Assert.Contains("The upload failed", Shown.Single())
+        Assert.Equal(before, kept())
+        Assert.True(f.btnUpload.Enabled)
+        f.Close()
+    End Sub
+
 End Class
