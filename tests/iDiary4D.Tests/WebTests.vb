@@ -161,6 +161,26 @@ Public Class WebTests
         StartUpdate = False
     End Sub
 
+    ' The administrator's login checks the version list too and offers the newer version.
+    <Fact>
+    Public Sub LoginOffersTheNewVersionToTheAdministrator()
+        StartAs("kate")
+        File.WriteAllText(Path.Combine(Application.StartupPath, "User", "kate", "plrs.ini"), "")   ' not the first login
+        UserID = ""
+        WhenShown([Step]("frm_MultiUser", Sub(f)
+                                              Dim login = CType(f, frm_MultiUser)
+                                              login.UserNameList.Text = "kate"
+                                              login.txtPass.Text = "pw"
+                                              login.btnLogin.PerformClick()
+                                          End Sub))
+        Answer("No")                       ' a new version: download it now?
+        Main.listUserID()
+        Assert.Equal("kate", UserID)
+        Assert.Contains(Global.iDiary4D.My.Resources.String0523, Shown.Single())
+        Assert.False(IsOpen("frm_Download"))
+        iDiary4D.My.MyProject.Forms.frm_MultiUser = Nothing
+    End Sub
+
     ' Help with an error log: the report dialog offers it and shows it, the mail goes out with the
     ' log attached and the log is put aside as .bak.
     <Fact>
