@@ -127,7 +127,7 @@ Public Class WebTests
         StartAs("kate")
         Main.ts_AboutPLRS.PerformClick()
         Dim about = iDiary4D.My.MyProject.Forms.frm_AboutPLRS
-        Assert.Contains(Global.iDiary4D.My.Resources.String0431, about.lblProductCode.Text)
+        Assert.Equal("Version v2.0 (2.0.0)", about.lblVersion.Text)
         about.btnRegister.PerformClick()
         Dim reg = iDiary4D.My.MyProject.Forms.frm_Register
         Assert.True(reg.Visible)
@@ -143,7 +143,7 @@ Public Class WebTests
     End Sub
 
     <Fact>
-    Public Sub UpdateIsDownloadedThenInstalledOnExit()
+    Public Sub UpdateIsDownloadedThenSetToInstallOnExit()
         StartAs("kate")
         Dim upd = Path.Combine(Application.StartupPath, "update")
         If Directory.Exists(upd) Then Directory.Delete(upd, True)
