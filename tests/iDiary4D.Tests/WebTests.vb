@@ -13,9 +13,14 @@ Imports Xunit
 Public Class WebTests
     Implements IDisposable
 
+    ' The stand-in's version list names the program's own version (2.0.0), so a login finds no update;
+    ' the update tests run an older installed version.
+    Private Shared ReadOnly Installed As String = DesignVersion
+
     ' The windows a test used go while the test run is still up, not in the finalizers at its end,
     ' where Mono's drawing objects are already gone.
     Public Sub Dispose() Implements IDisposable.Dispose
+        DesignVersion = Installed
         iDiary4D.My.MyProject.Forms.eMail = Nothing
         iDiary4D.My.MyProject.Forms.ErrReport = Nothing
         iDiary4D.My.MyProject.Forms.frm_main = Nothing
@@ -147,12 +152,13 @@ Public Class WebTests
         StartAs("kate")
         Dim upd = Path.Combine(Application.StartupPath, "update")
         If Directory.Exists(upd) Then Directory.Delete(upd, True)
+        DesignVersion = "1.9.9"
         Answer("Yes", "No")                ' download the new version; install it later
         Main.ts_CheckUpdate.PerformClick()
         Pump(Function() Not IsOpen("frm_Download"))
         Assert.Contains(Global.iDiary4D.My.Resources.String0523, Shown(0))
-        Assert.True(File.Exists(Path.Combine(upd, "Minor.zip")))
-        Assert.Equal("200000001", GetINIKey("GARVOVIA", "APDownLoaded", "", Ini))
+        Assert.True(File.Exists(Path.Combine(upd, "iDiary4D.zip")))       ' the full package, from 1.9.9
+        Assert.Equal("200000000", GetINIKey("GARVOVIA", "APDownLoaded", "", Ini))
         Assert.False(StartUpdate)
         Answer("Yes")                      ' downloaded already: install now?
         Main.ts_CheckUpdate.PerformClick()
@@ -161,11 +167,8 @@ Public Class WebTests
         StartUpdate = False
     End Sub
 
-    ' The administrator's login checks the version list too and offers the newer version.
-    <Fact>
-    Public Sub LoginOffersTheNewVersionToTheAdministrator()
-        StartAs("kate")
-        File.WriteAllText(Path.Combine(Application.StartupPath, "User", "kate", "plrs.ini"), "")   ' not the first login
+    ' Logs kate in again through the login window, as the main window does at start.
+    Private Shared Sub LogIn()
         UserID = ""
         WhenShown([Step]("frm_MultiUser", Sub(f)
                                               Dim login = CType(f, frm_MultiUser)
@@ -173,12 +176,24 @@ Public Class WebTests
                                               login.txtPass.Text = "pw"
                                               login.btnLogin.PerformClick()
                                           End Sub))
-        Answer("No")                       ' a new version: download it now?
         Main.listUserID()
+        iDiary4D.My.MyProject.Forms.frm_MultiUser = Nothing
         Assert.Equal("kate", UserID)
+    End Sub
+
+    ' The administrator's login checks the version list too and offers a newer version.
+    <Fact>
+    Public Sub LoginOffersANewerVersionToTheAdministrator()
+        StartAs("kate")
+        File.WriteAllText(Path.Combine(Application.StartupPath, "User", "kate", "plrs.ini"), "")   ' not the first login
+        Answer()
+        LogIn()
+        Assert.Empty(Shown)                ' the version the program has
+        DesignVersion = "1.9.9"
+        Answer("No")                       ' a new version: download it now?
+        LogIn()
         Assert.Contains(Global.iDiary4D.My.Resources.String0523, Shown.Single())
         Assert.False(IsOpen("frm_Download"))
-        iDiary4D.My.MyProject.Forms.frm_MultiUser = Nothing
     End Sub
 
     ' Help with an error log: the report dialog offers it and shows it, the mail goes out with the
