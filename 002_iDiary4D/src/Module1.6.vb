@@ -160,7 +160,7 @@ Partial Module Module1
         Dim J() As Byte
         backS = ""
         Try
-            Pi = Image.FromFile(JpgFile)
+            Pi = Image.FromFile(JpgFile.Replace("\"c, IO.Path.DirectorySeparatorChar))
             J = Pi.GetPropertyItem(271).Value
             For inx = 0 To UBound(J) - 1
                 backS = backS & Chr(J(inx))
@@ -184,7 +184,7 @@ Partial Module Module1
         Dim backS As String
         backS = ""
         Try
-            Pi = Image.FromFile(JpgFile)
+            Pi = Image.FromFile(JpgFile.Replace("\"c, IO.Path.DirectorySeparatorChar))
             Dim J() As Byte
             J = Pi.GetPropertyItem(36867).Value
             For inx = 0 To UBound(J) - 1
@@ -209,7 +209,7 @@ Partial Module Module1
         backS = ""
 
         Try
-            Pi = Image.FromFile(JpgFile)
+            Pi = Image.FromFile(JpgFile.Replace("\"c, IO.Path.DirectorySeparatorChar))
             Dim J() As Byte
             ' EXIF tag 36868 is DateTimeDigitized.
             J = Pi.GetPropertyItem(36868).Value
@@ -229,7 +229,7 @@ Partial Module Module1
         Dim backS As Integer
         backS = 1
         Try
-            Pi = Image.FromFile(JpgFile)
+            Pi = Image.FromFile(JpgFile.Replace("\"c, IO.Path.DirectorySeparatorChar))
             Dim J() As Byte
             ' EXIF tag 274 is Orientation, with values 1 to 8, so its first byte is taken. A
             ' missing tag or failure gives 1, the upright default.

@@ -197,7 +197,7 @@ Partial Module Module1
     Public Function _GPSLat(ByVal JpgFile As String) As Double
         Dim lat As Double
         Try
-            Dim Img As Image = Image.FromFile(JpgFile)
+            Dim Img As Image = Image.FromFile(JpgFile.Replace("\"c, IO.Path.DirectorySeparatorChar))
             lat = MakeLat(Img.GetPropertyItem(2).Value)
             Dim b() As Byte = Img.GetPropertyItem(1).Value
             ' A reference byte "S" makes the result negative. Any failure returns lat as it
@@ -215,7 +215,7 @@ Partial Module Module1
     Public Function _GPSLon(ByVal JpgFile As String) As Double
         Dim lon As Double
         Try
-            Dim Img As Image = Image.FromFile(JpgFile)
+            Dim Img As Image = Image.FromFile(JpgFile.Replace("\"c, IO.Path.DirectorySeparatorChar))
             lon = MakeLon(Img.GetPropertyItem(4).Value)
             Dim b() As Byte = Img.GetPropertyItem(3).Value
             ' A reference byte "W" makes the result negative. Failures return lon as it stands, as

@@ -24,7 +24,7 @@ Public Class frm_ImportFile
         If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
             ' filelist holds only this pick. filelistall accumulates every file chosen since the
             ' form loaded.
-            Global.iDiary4D.Module1.filelist = OpenFileDialog1.FileNames
+            Global.iDiary4D.Module1.filelist = Array.ConvertAll(OpenFileDialog1.FileNames, Function(f) f.Replace(IO.Path.DirectorySeparatorChar, "\"c))
             Global.iDiary4D.Module1.filecount = OpenFileDialog1.FileNames.Length
 
             ' Stores the folder with its trailing backslash. Example: "C:\a\b.jpg" gives "C:\a\".
