@@ -234,8 +234,8 @@ Err:
         End If
         'showprojkeyworditem
         showprojkeyworditem()
-        If txtProjKeyword.Text = "" Then
-            ' Items(0) requires at least one keyword row, or this throws.
+        ' A user with no album yet has no folder keyword to offer.
+        If txtProjKeyword.Text = "" And txtProjKeyword.Items.Count > 0 Then
             txtProjKeyword.Text = txtProjKeyword.Items(0)
         End If
     End Sub

@@ -382,13 +382,17 @@ Partial Public Class frm_main
 
     Private Sub ts_DirAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ts_DirAdd.Click, btnDirAdd.Click
         Dim AddDir As New DataTable
-        If TreeViewDir.SelectedNode.Level = 0 Then
-            sql1 = "select * from ImportDir where DirKeyWord=" & TreeViewDir.SelectedNode.Name
-        Else
-            sql1 = "select * from ImportDir where DID=" & TreeViewDir.SelectedNode.Name
+        ' With no album yet nothing is selected, and the dialog starts without a keyword.
+        If TreeViewDir.SelectedNode IsNot Nothing Then
+            If TreeViewDir.SelectedNode.Level = 0 Then
+                ' A year node is keyed by its keyword followed by String0163.
+                AddDir = UDB_ExecuteSQL("select * from ImportDir where DirKeyWord=@p0", TreeViewDir.SelectedNode.Name.Replace(My.Resources.String0163, ""))
+            Else
+                sql1 = "select * from ImportDir where DID=" & TreeViewDir.SelectedNode.Name
+                AddDir = UDB_ExecuteSQL(sql1)
+            End If
+            frm_AddDialog.txtProjKeyword.Text = AddDir.Rows(0).Item("DirKeyWord").ToString
         End If
-        AddDir = UDB_ExecuteSQL(sql1)
-        frm_AddDialog.txtProjKeyword.Text = AddDir.Rows(0).Item("DirKeyWord").ToString
 
         frm_AddDialog.Text = My.Resources.String0035
         callForm(frm_AddDialog, Me)

@@ -94,6 +94,101 @@ Public Class AlbumTests
         Return Path.Combine(Application.StartupPath, "User", id, "File", album)
     End Function
 
+    ' Imports the files into the named new album through frm_ImportFile and frm_ImportAlert, as
+    ' the user's own files, without geotagging.
+    Friend Shared Sub ImportInto(album As String, ParamArray files() As String)
+        Forms.frm_main.ts_ImportFile.PerformClick()
+        PickFiles(files)
+        Forms.frm_ImportFile.btnAddFile.PerformClick()
+        Forms.frm_ImportFile.btnImportFile.PerformClick()
+        Forms.frm_ImportAlert.RadioAddDir.Checked = True
+        Forms.frm_ImportAlert.TextAddDir.Text = album
+        Answer("Yes", "No")
+        Forms.frm_ImportAlert.Button2.PerformClick()
+    End Sub
+
+    ' The album node of the tree (its text is "name (count)").
+    Private Shared Function AlbumNode(album As String) As TreeNode
+        For Each year As TreeNode In Forms.frm_main.TreeViewDir.Nodes
+            For Each n As TreeNode In year.Nodes
+                If n.Text.StartsWith(album & " (") Then Return n
+            Next
+        Next
+        Return Nothing
+    End Function
+
+    ' Opens frm_AddDialog for a new album from the main window, types the name and saves.
+    Private Shared Sub AddAlbum(name As String)
+        Forms.frm_main.ts_DirAdd.PerformClick()
+        Forms.frm_AddDialog.txtProjName.Text = name
+        Forms.frm_AddDialog.Button2.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub AddAlbumMakesTheRowTheFolderAndTheNode()
+        StartMain("add")
+        AddAlbum("Trip")
+        Dim dir = UDB_ExecuteSQL("select * from ImportDir")
+        Assert.Equal(1, dir.Rows.Count)
+        Assert.Equal("Trip", dir.Rows(0)("DirName"))
+        Assert.True(Directory.Exists(AlbumDir("add", "Trip")))
+        Assert.NotNull(AlbumNode("Trip"))
+    End Sub
+
+    <Fact>
+    Public Sub AddAlbumRefusesAnEmptyNameAndAnExistingName()
+        StartMain("add2")
+        AddAlbum("Trip")
+        Forms.frm_main.TreeViewDir.SelectedNode = AlbumNode("Trip")
+        Answer("OK", "OK")
+        Forms.frm_main.ts_DirAdd.PerformClick()
+        Forms.frm_AddDialog.txtProjName.Text = ""
+        Forms.frm_AddDialog.Button2.PerformClick()
+        Forms.frm_AddDialog.txtProjName.Text = "Trip"
+        Forms.frm_AddDialog.Button2.PerformClick()
+        Assert.Equal(2, Shown.Count)
+        Assert.Contains(Global.iDiary4D.My.Resources.String0033, Shown(0))
+        Assert.Contains(Global.iDiary4D.My.Resources.String0036, Shown(1))
+        Assert.Equal(1, UDB_ExecuteSQL("select * from ImportDir").Rows.Count)
+        Forms.frm_AddDialog.Button1.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub RenameAlbumMovesTheFolderAndItsFiles()
+        StartMain("ren")
+        ImportInto("Trip", MakeJpg(TempDir(), "a.jpg", "-DateTimeOriginal=2019:05:06 07:08:09"))
+        Forms.frm_main.TreeViewDir.SelectedNode = AlbumNode("Trip")
+        Forms.frm_main.ts_DirEdit.PerformClick()
+        Assert.Equal("Trip", Forms.frm_AddDialog.txtProjName.Text)
+        Forms.frm_AddDialog.txtProjName.Text = "Journey"
+        Forms.frm_AddDialog.Button2.PerformClick()
+        Assert.Equal("Journey", UDB_ExecuteSQL("select * from ImportDir").Rows(0)("DirName"))
+        Assert.Equal("Journey", UDB_ExecuteSQL("select * from ImportFileRec").Rows(0)("PID"))
+        Assert.False(Directory.Exists(AlbumDir("ren", "Trip")))
+        Assert.True(File.Exists(Path.Combine(AlbumDir("ren", "Journey"), "a.jpg")))
+        Assert.NotNull(AlbumNode("Journey"))
+    End Sub
+
+    <Fact>
+    Public Sub DeleteAlbumRemovesItsFilesRecordsAndLinks()
+        StartMain("del")
+        ImportInto("Trip", MakeJpg(TempDir(), "a.jpg", "-DateTimeOriginal=2019:05:06 07:08:09"))
+        ImportInto("Other", MakeJpg(TempDir(), "b.jpg", "-DateTimeOriginal=2019:05:07 07:08:09"))
+        Dim fid = UDB_ExecuteSQL("select FID from ImportFileRec where PID='Trip'").Rows(0)(0)
+        UDB_ExecuteSQL("insert into UserProject(PName,PTime,PTimeE,PMemo,PKeyWord) values ('T','2019-05-01T00:00:00','2019-05-09T00:00:00','','')")
+        UDB_ExecuteSQL("insert into LinkTable(PPID,FID) values ((select max(PPID) from UserProject), @p0)", fid)
+        Forms.frm_main.TreeViewDir.SelectedNode = AlbumNode("Trip")
+        Answer("Yes")
+        Forms.frm_main.ts_DirDel.PerformClick()
+        Assert.Single(Shown)
+        Assert.False(Directory.Exists(AlbumDir("del", "Trip")))
+        Assert.Equal(0, UDB_ExecuteSQL("select * from ImportFileRec where PID='Trip'").Rows.Count)
+        Assert.Equal(0, UDB_ExecuteSQL("select * from LinkTable").Rows.Count)
+        Assert.Equal(1, UDB_ExecuteSQL("select * from ImportDir").Rows.Count)
+        Assert.Null(AlbumNode("Trip"))
+        Assert.NotNull(AlbumNode("Other"))
+    End Sub
+
     <Fact>
     Public Sub ImportCopiesFilesIntoANewAlbumWithTheirCaptureTimes()
         StartMain("imp")
