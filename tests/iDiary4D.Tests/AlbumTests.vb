@@ -1,3 +1,4 @@
+Imports System.Data
 Imports System.Drawing
 Imports System.Drawing.Imaging
 Imports System.IO
@@ -17,11 +18,11 @@ Public Class AlbumTests
     End Property
 
     Private Shared WithEvents formWatcher As Timer
-    Private Shared ReadOnly pending As New Queue(Of KeyValuePair(Of String, Action(Of Form)))
+    Private Shared ReadOnly pending As New List(Of KeyValuePair(Of String, Action(Of Form)))
 
     ''' <summary>Runs act on the next form of that type name that shows (dialogs included).</summary>
     Private Shared Sub WhenShown(typeName As String, act As Action(Of Form))
-        pending.Enqueue(New KeyValuePair(Of String, Action(Of Form))(typeName, act))
+        pending.Add(New KeyValuePair(Of String, Action(Of Form))(typeName, act))
         If formWatcher Is Nothing Then
             formWatcher = New Timer With {.Interval = 100}
             formWatcher.Start()
@@ -29,10 +30,12 @@ Public Class AlbumTests
     End Sub
 
     Private Shared Sub formWatcher_Tick(sender As Object, e As EventArgs) Handles formWatcher.Tick
-        If pending.Count = 0 Then Exit Sub
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-            If f.Visible AndAlso f.GetType.Name = pending.Peek().Key Then
-                pending.Dequeue().Value.Invoke(f)
+            Dim i = pending.FindIndex(Function(p) p.Key = f.GetType.Name)
+            If f.Visible AndAlso i >= 0 Then
+                Dim act = pending(i).Value
+                pending.RemoveAt(i)
+                act(f)
                 Exit Sub
             End If
         Next
@@ -58,6 +61,9 @@ Public Class AlbumTests
 
     ' Picks files in the OpenFileDialog of Forms.frm_ImportFile.
     Private Shared Sub PickFiles(ParamArray files() As String)
+        ' The dialog opens in the folder kept as the last one; an empty one has no thumbnails to
+        ' make while the dialog closes.
+        recordOpenFileDir(TempDir())
         WhenShown("DialogForm", Sub(f)
                                     Dim dlg = Forms.frm_ImportFile.OpenFileDialog1
                                     Dim combo = DirectCast(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg), ComboBox)
@@ -78,9 +84,25 @@ Public Class AlbumTests
             b.Save(file, ImageFormat.Jpeg)
         End Using
         If tags.Length > 0 Then
-            Dim info As New ProcessStartInfo("exiftool", String.Join(" ", tags.Select(Function(t) """" & t & """")) & " -q -overwrite_original """ & file & """") With {.UseShellExecute = False}
+            ' A little-endian EXIF block, as cameras write it.
+            Dim info As New ProcessStartInfo("exiftool", "-ExifByteOrder=II " & String.Join(" ", tags.Select(Function(t) """" & t & """")) & " -q -overwrite_original """ & file & """") With {.UseShellExecute = False}
             Process.Start(info).WaitForExit()
         End If
+        Return file
+    End Function
+
+    ' A short AVI whose second video chunk carries a DV time code pack ("b" ... "c", BCD day,
+    ' month, year, second, minute, hour), which is where camcorders keep the recording time.
+    Private Shared Function MakeAvi(dir As String, name As String, stamp As Date) As String
+        Dim b(40 + 600) As Byte
+        Dim put = Sub(at As Integer, s As String) System.Text.Encoding.ASCII.GetBytes(s).CopyTo(b, at)
+        Dim bcd = Function(v As Integer) CByte((v \ 10) * 16 + v Mod 10)
+        put(0, "RIFF") : put(8, "AVI ") : put(12, "LIST") : put(20, "movi")
+        put(24, "00dc") : b(28) = 4 : put(36, "00dc") : b(40) = 200
+        put(40 + 462, "b") : b(40 + 464) = bcd(stamp.Day) : b(40 + 465) = bcd(stamp.Month) : b(40 + 466) = bcd(stamp.Year Mod 100)
+        put(40 + 467, "c") : b(40 + 469) = bcd(stamp.Second) : b(40 + 470) = bcd(stamp.Minute) : b(40 + 471) = bcd(stamp.Hour)
+        Dim file = Path.Combine(dir, name)
+        IO.File.WriteAllBytes(file, b)
         Return file
     End Function
 
@@ -122,6 +144,65 @@ Public Class AlbumTests
         Forms.frm_main.ts_DirAdd.PerformClick()
         Forms.frm_AddDialog.txtProjName.Text = name
         Forms.frm_AddDialog.Button2.PerformClick()
+    End Sub
+
+    ' A second pick with a file of a name already in the list asks frm_ImportSame; "replace" puts
+    ' the new file in the place of the listed one.
+    <Fact>
+    Public Sub PickingASameNamedFileAsksAndReplacesTheListedOne()
+        StartMain("same")
+        Dim first = MakeJpg(TempDir(), "a.jpg")
+        Dim second = MakeJpg(TempDir(), "a.jpg")
+        Forms.frm_main.ts_ImportFile.PerformClick()
+        PickFiles(first)
+        Forms.frm_ImportFile.btnAddFile.PerformClick()
+        Dim asked As String = Nothing
+        WhenShown("frm_ImportSame", Sub(f)
+                                        asked = DirectCast(f, frm_ImportSame).Label1.Text
+                                        DirectCast(f, frm_ImportSame).btnReplace.PerformClick()
+                                    End Sub)
+        PickFiles(second)
+        Forms.frm_ImportFile.btnAddFile.PerformClick()
+        Assert.Contains("a.jpg", asked)
+        Assert.Equal(1, Forms.frm_ImportFile.ListView1.Items.Count)
+        Assert.Equal(second.Replace("/", "\"), filelistall(0))
+        Forms.frm_ImportFile.Close()
+    End Sub
+
+    ' The capture time: EXIF DateTimeOriginal (0x9003), else the AVI time code, else the file's
+    ' write time. EXIF GPS gives X/Y with MergeLevel 2, and DateTimeDigitized (0x9004) is then kept
+    ' as the GPS time; a position of 0 is no position.
+    <Fact>
+    Public Sub ImportTakesTheTimeFromExifAviOrFileAndTheExifPosition()
+        StartMain("exif")
+        Dim src = TempDir()
+        Dim files = {
+            MakeJpg(src, "a.jpg", "-DateTimeOriginal=2019:05:06 07:08:09"),
+            MakeJpg(src, "b.jpg", "-Make=Cam"),
+            MakeJpg(src, "c.jpg", "-DateTimeOriginal=2019:05:06 10:00:00", "-CreateDate=2019:05:06 02:00:05",
+                    "-GPSLatitude=25.5", "-GPSLatitudeRef=N", "-GPSLongitude=121.25", "-GPSLongitudeRef=E"),
+            MakeJpg(src, "d.jpg", "-DateTimeOriginal=2019:05:06 11:00:00", "-GPSLatitude=33.75", "-GPSLatitudeRef=S",
+                    "-GPSLongitude=70.5", "-GPSLongitudeRef=W"),
+            MakeJpg(src, "e.jpg", "-DateTimeOriginal=2019:05:06 12:00:00", "-GPSLatitude=0", "-GPSLatitudeRef=N",
+                    "-GPSLongitude=0", "-GPSLongitudeRef=E"),
+            MakeAvi(src, "f.avi", New Date(2018, 12, 31, 23, 59, 58))}
+        File.SetLastWriteTime(files(1), New Date(2017, 3, 4, 5, 6, 7))
+        ImportInto("Times", files)
+        Dim rec = UDB_ExecuteSQL("select * from ImportFileRec order by Filename")
+        Assert.Equal(6, rec.Rows.Count)
+        Dim times = rec.Rows.Cast(Of DataRow).Select(Function(r) CDate(r("FileTime"))).ToArray()
+        Assert.Equal({New Date(2019, 5, 6, 7, 8, 9), New Date(2017, 3, 4, 5, 6, 7), New Date(2019, 5, 6, 10, 0, 0),
+                      New Date(2019, 5, 6, 11, 0, 0), New Date(2019, 5, 6, 12, 0, 0), New Date(2018, 12, 31, 23, 59, 58)}, times)
+        Assert.True(IsDBNull(rec.Rows(0)("X")))
+        Assert.Equal(121.25, CDbl(rec.Rows(2)("X")), 4)
+        Assert.Equal(25.5, CDbl(rec.Rows(2)("Y")), 4)
+        Assert.Equal(2, CInt(rec.Rows(2)("MergeLevel")))
+        Assert.Equal(New Date(2019, 5, 6, 2, 0, 5), CDate(rec.Rows(2)("GPSTime")))
+        Assert.Equal(-70.5, CDbl(rec.Rows(3)("X")), 4)
+        Assert.Equal(-33.75, CDbl(rec.Rows(3)("Y")), 4)
+        Assert.True(IsDBNull(rec.Rows(3)("GPSTime")))
+        Assert.True(IsDBNull(rec.Rows(4)("X")))
+        Assert.True(IsDBNull(rec.Rows(4)("MergeLevel")))
     End Sub
 
     <Fact>
@@ -203,8 +284,15 @@ Public Class AlbumTests
         Assert.Equal(2, Forms.frm_ImportFile.ListView1.Items.Count)
         Forms.frm_ImportFile.btnImportFile.PerformClick()
         Assert.Equal("2019-05", Forms.frm_ImportAlert.TextAddDir.Text)
+        Forms.frm_ImportAlert.chkFileDel.Checked = True
         Answer("Yes", "No")
         Forms.frm_ImportAlert.Button2.PerformClick()
+        ' The originals are deleted on a thread of their own.
+        Dim until = Now.AddSeconds(10)
+        Do While File.Exists(a) And Now < until
+            Application.DoEvents()
+        Loop
+        Assert.False(File.Exists(a))
         Dim dir = UDB_ExecuteSQL("select * from ImportDir")
         Assert.Equal(1, dir.Rows.Count)
         Assert.Equal("2019-05", dir.Rows(0)("DirName"))
