@@ -239,7 +239,7 @@ Partial Public Class frm_main
 
         ' An error status still marks WebMap as initialized, so polling can end without a working
         ' map.
-        If WebMap.StatusText.Contains("Error") Then
+        If InStr(WebMap.StatusText, "Error") > 0 Then
             mapinit = True
         End If
         ' PanelChanged is False only while the two panel calls run.

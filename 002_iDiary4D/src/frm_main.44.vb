@@ -70,7 +70,7 @@ Partial Public Class frm_main
                 ' With no FPath, each row's folder is built from its own PID under the user's file
                 ' folder. With FPath given, every row uses that one folder.
                 If FPath = "" Then
-                    Sourcepath = Application.StartupPath & "\User\" & UserID & "\file\" & DTFile.Rows(i).Item("PID")
+                    Sourcepath = Application.StartupPath & "\User\" & UserID & "\File\" & DTFile.Rows(i).Item("PID")
                 Else
                     Sourcepath = FPath
                 End If

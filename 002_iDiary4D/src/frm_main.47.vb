@@ -298,6 +298,8 @@ ShowManual:
 
     Private Sub HtmlDecode(ByVal Str As String)
         Dim MyReader As StreamReader
+        ' Without its encoded page file, no map page is written.
+        If Not File.Exists(Application.StartupPath & "\Garvovia" & Str & ".rt") Then Exit Sub
         MyReader = New StreamReader((Application.StartupPath & "\Garvovia" & Str & ".rt"), System.Text.Encoding.GetEncoding(950))
         If Str = "" Or Str = "OSM" Then
             Str = "Host"

@@ -10,6 +10,12 @@ Imports Xunit
 ' Albums and their files: import, browse, view, memo, add/rename/delete an album, move/copy/paste,
 ' delete, rotate, same camera.
 Public Class AlbumTests
+    Implements IDisposable
+
+    ' The main window of a test goes with it, and its timers with it.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Forms.frm_main = Nothing
+    End Sub
 
     Private Shared ReadOnly Property Forms As Global.iDiary4D.My.MyProject.MyForms
         Get
@@ -41,22 +47,17 @@ Public Class AlbumTests
         Next
     End Sub
 
-    ' The first start with the main window: frm_FirstUse, which the main window asks for as it
-    ' loads, makes the user and logs it in. A main window of an earlier test goes first.
+    ' The first start, which logs the new user in, and the albums tab of the main window, its
+    ' lists with their windows as on the shown main window.
     Friend Shared Sub StartMain(id As String)
-        If Forms.frm_main IsNot Nothing AndAlso Forms.frm_main.Visible Then Forms.frm_main = Nothing
         Answer()
-        FreshInstall()
         pending.Clear()
-        WhenShown("frm_FirstUse", Sub(f)
-                                      Dim first = DirectCast(f, frm_FirstUse)
-                                      first.txtUserID.Text = id
-                                      first.txtPass.Text = "pw"
-                                      first.txtPass2.Text = "pw"
-                                      first.btnAddUser.PerformClick()
-                                  End Sub)
-        Forms.frm_main.Show()
-        Application.DoEvents()
+        AccountTests.CreateFirstUser(id, "pw")
+        ' A new user has no album in focus yet (the login reads it from the user's settings).
+        focusDirID = ""
+        Forms.frm_main.TabDataCtrl.SelectedIndex = 1
+        Assert.NotEqual(IntPtr.Zero, Forms.frm_main.TreeViewDir.Handle)
+        Assert.NotEqual(IntPtr.Zero, Forms.frm_main.fileList.Handle)
     End Sub
 
     ' Picks files in the OpenFileDialog of Forms.frm_ImportFile.
@@ -139,6 +140,34 @@ Public Class AlbumTests
         Return Nothing
     End Function
 
+    ' Lets the program's timers and events run until the condition holds (at most 10 s).
+    Private Shared Sub WaitFor(condition As Func(Of Boolean))
+        Dim until = Now.AddSeconds(10)
+        Do Until condition() OrElse Now > until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
+    Private Shared Function ListedNames() As String
+        Return String.Join(",", Forms.frm_main.fileList.Items.Cast(Of ListViewItem).Select(Function(i) Path.GetFileName(i.Name.Replace("\", "/"))))
+    End Function
+
+    ' An album "Trip" of three photos, its node selected on the albums tab and its files listed.
+    Private Shared Sub ShowTrip(id As String)
+        StartMain(id)
+        Dim src = TempDir()
+        ImportInto("Trip", MakeJpg(src, "z.jpg", "-DateTimeOriginal=2019:05:01 10:00:00", "-Make=Alpha",
+                                   "-GPSLatitude=25.5", "-GPSLatitudeRef=N", "-GPSLongitude=121.25", "-GPSLongitudeRef=E"),
+                   MakeJpg(src, "a.jpg", "-DateTimeOriginal=2019:05:03 10:00:00", "-Make=Alpha"),
+                   MakeJpg(src, "m.jpg", "-DateTimeOriginal=2019:05:02 10:00:00", "-Make=Beta"))
+        Forms.frm_main.TabDataCtrl.SelectedIndex = 1
+        Application.DoEvents()
+        Console.WriteLine("H " & Forms.frm_main.Visible & Forms.frm_main.IsHandleCreated & Forms.frm_main.TabDataCtrl.IsHandleCreated & Forms.frm_main.TabDataCtrl.SelectedTab.Name & Forms.frm_main.TreeViewDir.Parent.Name & Forms.frm_main.TreeViewDir.Visible & Forms.frm_main.TreeViewDir.IsHandleCreated & " " & (Forms.frm_main.TreeViewDir.SelectedNode Is Nothing))
+        Forms.frm_main.TreeViewDir.SelectedNode = AlbumNode("Trip")
+        WaitFor(Function() Forms.frm_main.fileList.Items.Count = 3)
+    End Sub
+
     ' Opens frm_AddDialog for a new album from the main window, types the name and saves.
     Private Shared Sub AddAlbum(name As String)
         Forms.frm_main.ts_DirAdd.PerformClick()
@@ -206,6 +235,24 @@ Public Class AlbumTests
     End Sub
 
     <Fact>
+    Public Sub BrowseListsTheAlbumSortedByNameOrTimeAndFiltered()
+        ShowTrip("brw")
+        Forms.frm_main.btnSortbyName.PerformClick()
+        WaitFor(Function() ListedNames() = "a.jpg,m.jpg,z.jpg")
+        Assert.Equal("a.jpg,m.jpg,z.jpg", ListedNames())
+        Forms.frm_main.btnSortbyTime.PerformClick()
+        WaitFor(Function() ListedNames() = "z.jpg,m.jpg,a.jpg")
+        Assert.Equal("z.jpg,m.jpg,a.jpg", ListedNames())
+        ' Only the files with a position.
+        Forms.frm_main.ts_GPSFile.PerformClick()
+        WaitFor(Function() ListedNames() = "z.jpg")
+        Assert.Equal("z.jpg", ListedNames())
+        Forms.frm_main.ts_AllFile.PerformClick()
+        WaitFor(Function() Forms.frm_main.fileList.Items.Count = 3)
+        Assert.Equal(3, Forms.frm_main.fileList.Items.Count)
+    End Sub
+
+    <Fact>
     Public Sub AddAlbumMakesTheRowTheFolderAndTheNode()
         StartMain("add")
         AddAlbum("Trip")
@@ -253,8 +300,8 @@ Public Class AlbumTests
     <Fact>
     Public Sub DeleteAlbumRemovesItsFilesRecordsAndLinks()
         StartMain("del")
-        ImportInto("Trip", MakeJpg(TempDir(), "a.jpg", "-DateTimeOriginal=2019:05:06 07:08:09"))
         ImportInto("Other", MakeJpg(TempDir(), "b.jpg", "-DateTimeOriginal=2019:05:07 07:08:09"))
+        ImportInto("Trip", MakeJpg(TempDir(), "a.jpg", "-DateTimeOriginal=2019:05:06 07:08:09"))
         Dim fid = UDB_ExecuteSQL("select FID from ImportFileRec where PID='Trip'").Rows(0)(0)
         UDB_ExecuteSQL("insert into UserProject(PName,PTime,PTimeE,PMemo,PKeyWord) values ('T','2019-05-01T00:00:00','2019-05-09T00:00:00','','')")
         UDB_ExecuteSQL("insert into LinkTable(PPID,FID) values ((select max(PPID) from UserProject), @p0)", fid)
