@@ -409,8 +409,11 @@ Partial Module Module1
 
         builder.DataSource = (Application.StartupPath & "\" & SDB_File).Replace("\"c, IO.Path.DirectorySeparatorChar)
         ' connSysDB must already be an instance; it is declared but never created in this module.
+        ' This provider reads smalldatetime columns as text unless the connection maps the type.
+        builder.Flags = SQLiteConnectionFlags.Default Or SQLiteConnectionFlags.UseConnectionTypes
         connSysDB.ConnectionString = builder.ToString
         connSysDB.Open()
+        connSysDB.AddTypeMapping("smalldatetime", DbType.DateTime, False)
         updateSysDBField()
 
     End Sub
@@ -431,8 +434,11 @@ Partial Module Module1
 
         builder.DataSource = (Application.StartupPath & "\User\" & ShareUserID & "\DB\" & UDB_File).Replace("\"c, IO.Path.DirectorySeparatorChar)
 
+        ' This provider reads smalldatetime columns as text unless the connection maps the type.
+        builder.Flags = SQLiteConnectionFlags.Default Or SQLiteConnectionFlags.UseConnectionTypes
         connShareUserDB.ConnectionString = builder.ToString
         connShareUserDB.Open()
+        connShareUserDB.AddTypeMapping("smalldatetime", DbType.DateTime, False)
 
 
         updateUserDBField()
@@ -453,8 +459,11 @@ Partial Module Module1
 
         builder.DataSource = (Application.StartupPath & "\User\" & UserID & "\DB\" & UDB_File).Replace("\"c, IO.Path.DirectorySeparatorChar)
 
+        ' This provider reads smalldatetime columns as text unless the connection maps the type.
+        builder.Flags = SQLiteConnectionFlags.Default Or SQLiteConnectionFlags.UseConnectionTypes
         connUserDB.ConnectionString = builder.ToString
         connUserDB.Open()
+        connUserDB.AddTypeMapping("smalldatetime", DbType.DateTime, False)
 
 
         'Clean gpsdata table

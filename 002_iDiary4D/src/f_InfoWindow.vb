@@ -248,7 +248,7 @@ Public Class f_InfoWindow
         AxWindowMediaPlayer1.Ctlcontrols.stop()
         Select Case playerType
             Case "pic"
-                PictureBox1.Image = Image.FromFile(filename)
+                PictureBox1.Image = Image.FromFile(filename.Replace("\"c, IO.Path.DirectorySeparatorChar))
                 PictureBox1.BringToFront()
                 PictureBox1.Visible = True
 

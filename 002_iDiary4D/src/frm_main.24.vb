@@ -431,7 +431,7 @@ Partial Public Class frm_main
                     ElseIf degree = 270 Then
                         imageOriginal.RotateFlip(RotateFlipType.Rotate270FlipNone)
                     End If
-                    imageOriginal.Save(filename)
+                    imageOriginal.Save(filename.Replace("\"c, IO.Path.DirectorySeparatorChar))
                 End If
                 If Not TreeviewSelectName = filesharedir Then
                     dt = UDB_ExecuteSQL("select * from ImportFileRec where PID='" & fn.Replace("'", "''") & "' and filename='" & fname.Replace("'", "''") & "'")

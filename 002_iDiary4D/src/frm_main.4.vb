@@ -500,7 +500,7 @@ Partial Public Class frm_main
     End Sub
 
     Private Sub fileList_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles fileList.DoubleClick
-
+        openFile()
     End Sub
 
     Private Sub ListView1_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles fileList.DragDrop

@@ -30,6 +30,8 @@ Partial Public Class frm_main
     ''' </summary>
     Private Sub listFile(Optional ByVal FPath As String = "")
         StopList = False
+        ' The items get the folders' present names, so a renamed album needs no stand-in name.
+        NewDirName = ""
         fileList.Clear()
 
         If fileList.Columns.Count = 0 Then

@@ -421,7 +421,7 @@ Partial Public Class frm_main
                 tmp3 = tmp3.Substring(tmp3.LastIndexOf("\"c) + 1)
 
                 tmp = fileList.SelectedItems.Item(i).Name.Substring(fileList.SelectedItems.Item(i).Name.LastIndexOf("\"c) + 1)
-                basedir = Application.StartupPath & "\User\" & UserID & "\file\" & tmp3
+                basedir = Application.StartupPath & "\User\" & UserID & "\File\" & tmp3
                 inifile = basedir & "\plrs.ini"
 
 

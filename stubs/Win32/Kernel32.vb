@@ -74,14 +74,21 @@ Public Module Kernel32
 
     ''' <summary>
     ''' Writes key=lpString into the section, adding the section and the key when missing;
-    ''' lpString Nothing removes the key. Returns 0 when the file cannot be written.
+    ''' lpString Nothing removes the key, lpKeyName Nothing the whole section. Returns 0 when the
+    ''' file cannot be written.
     ''' </summary>
     Public Function WritePrivateProfileString(ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
         Try
             Dim lines As List(Of String) = ReadIni(lpFileName)
             Dim s As Integer = FindSection(lines, lpApplicationName)
-            Dim k As Integer = FindKey(lines, s, lpKeyName)
-            If lpString Is Nothing Then
+            Dim k As Integer = If(lpKeyName Is Nothing, -1, FindKey(lines, s, lpKeyName))
+            If lpKeyName Is Nothing Then
+                ' The section line goes, then its lines up to the next section.
+                Do While s >= 0 AndAlso s < lines.Count AndAlso (k < 0 OrElse Not lines(s).TrimStart().StartsWith("["))
+                    lines.RemoveAt(s)
+                    k = 0
+                Loop
+            ElseIf lpString Is Nothing Then
                 If k >= 0 Then lines.RemoveAt(k)
             ElseIf k >= 0 Then
                 lines(k) = lpKeyName & "=" & lpString

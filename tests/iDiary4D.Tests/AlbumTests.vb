@@ -157,15 +157,28 @@ Public Class AlbumTests
     Private Shared Sub ShowTrip(id As String)
         StartMain(id)
         Dim src = TempDir()
-        ImportInto("Trip", MakeJpg(src, "z.jpg", "-DateTimeOriginal=2019:05:01 10:00:00", "-Make=Alpha",
+        ImportInto("Trip", MakeJpg(src, "z.jpg", "-DateTimeOriginal=2019:05:01 10:00:00", "-Make=Alpha", "-Model=A1",
                                    "-GPSLatitude=25.5", "-GPSLatitudeRef=N", "-GPSLongitude=121.25", "-GPSLongitudeRef=E"),
-                   MakeJpg(src, "a.jpg", "-DateTimeOriginal=2019:05:03 10:00:00", "-Make=Alpha"),
-                   MakeJpg(src, "m.jpg", "-DateTimeOriginal=2019:05:02 10:00:00", "-Make=Beta"))
-        Forms.frm_main.TabDataCtrl.SelectedIndex = 1
-        Application.DoEvents()
-        Console.WriteLine("H " & Forms.frm_main.Visible & Forms.frm_main.IsHandleCreated & Forms.frm_main.TabDataCtrl.IsHandleCreated & Forms.frm_main.TabDataCtrl.SelectedTab.Name & Forms.frm_main.TreeViewDir.Parent.Name & Forms.frm_main.TreeViewDir.Visible & Forms.frm_main.TreeViewDir.IsHandleCreated & " " & (Forms.frm_main.TreeViewDir.SelectedNode Is Nothing))
+                   MakeJpg(src, "a.jpg", "-DateTimeOriginal=2019:05:03 10:00:00", "-Make=Alpha", "-Model=A1"),
+                   MakeJpg(src, "m.jpg", "-DateTimeOriginal=2019:05:02 10:00:00", "-Make=Beta", "-Model=B1"))
         Forms.frm_main.TreeViewDir.SelectedNode = AlbumNode("Trip")
         WaitFor(Function() Forms.frm_main.fileList.Items.Count = 3)
+    End Sub
+
+    ' Selects the listed files of these names, as clicks with Ctrl held do.
+    Private Shared Sub SelectFiles(ParamArray names() As String)
+        For Each item As ListViewItem In Forms.frm_main.fileList.Items
+            item.Selected = names.Contains(Path.GetFileName(item.Name.Replace("\", "/")))
+        Next
+    End Sub
+
+    Private Shared Function SelectedNames() As String
+        Return String.Join(",", Forms.frm_main.fileList.SelectedItems.Cast(Of ListViewItem).Select(Function(i) Path.GetFileName(i.Name.Replace("\", "/"))).OrderBy(Function(n) n))
+    End Function
+
+    ' Calls a private event handler of the main window as its event calls it.
+    Private Shared Sub Raise(handler As String, e As EventArgs)
+        GetType(frm_main).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Forms.frm_main, {Forms.frm_main.fileList, e})
     End Sub
 
     ' Opens frm_AddDialog for a new album from the main window, types the name and saves.
@@ -250,6 +263,105 @@ Public Class AlbumTests
         Forms.frm_main.ts_AllFile.PerformClick()
         WaitFor(Function() Forms.frm_main.fileList.Items.Count = 3)
         Assert.Equal(3, Forms.frm_main.fileList.Items.Count)
+    End Sub
+
+    ' A double click opens the file in f_InfoWindow, whose buttons step through the list.
+    <Fact>
+    Public Sub DoubleClickViewsTheFileAndTheViewerStepsThroughTheAlbum()
+        ShowTrip("view")
+        Forms.frm_main.btnSortbyName.PerformClick()
+        WaitFor(Function() ListedNames() = "a.jpg,m.jpg,z.jpg")
+        SelectFiles("m.jpg")
+        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Forms.frm_main.fileList, {EventArgs.Empty})
+        Dim viewer = Forms.f_InfoWindow
+        Assert.True(viewer.Visible)
+        Assert.Equal(40, viewer.PictureBox1.Image.Width)
+        Assert.Equal("2", viewer.txtFileIndex.Text)
+        Assert.Contains("2019/05/02 10:00:00", viewer.lblFileTime.Text)
+        viewer.btnNext.PerformClick()
+        Assert.Equal("z.jpg", SelectedNames())
+        Assert.Contains("z.jpg", viewer.lblFileName.Text)
+        Assert.False(viewer.btnNext.Enabled)
+        viewer.btnFirst.PerformClick()
+        Assert.Equal("a.jpg", SelectedNames())
+        Assert.False(viewer.btnPre.Enabled)
+        viewer.Close()
+    End Sub
+
+    ' A memo typed as the item's label goes into the album's plrs.ini and the record.
+    <Fact>
+    Public Sub MemoEditedOnTheListIsSavedToTheIniAndTheRecord()
+        ShowTrip("memo")
+        SelectFiles("a.jpg")
+        Raise("fileList_AfterLabelEdit", New LabelEditEventArgs(0, "at the lake"))
+        Assert.Equal("at the lake", GetINIKey("a.jpg", "memo", "", Path.Combine(AlbumDir("memo", "Trip"), "plrs.ini")))
+        Assert.Equal("at the lake", UDB_ExecuteSQL("select Memo from ImportFileRec where Filename='a.jpg'").Rows(0)(0))
+    End Sub
+
+    ' f_FileProperty keeps the memo and the "my own file" flag of the selected file.
+    <Fact>
+    Public Sub FilePropertyChangesTheMemoAndTheOwnFileFlag()
+        ShowTrip("prop")
+        SelectFiles("m.jpg")
+        Forms.frm_main.f_property.PerformClick()
+        Dim prop = Forms.f_FileProperty
+        Assert.Contains("m.jpg", prop.lbl_FileProperty.Text)
+        Assert.True(prop.CheckBox1.Checked)
+        prop.txtFileContent.Text = "not mine"
+        prop.CheckBox1.Checked = False
+        prop.btnApply.PerformClick()
+        Dim rec = UDB_ExecuteSQL("select * from ImportFileRec where Filename='m.jpg'").Rows(0)
+        Assert.Equal("not mine", rec("Memo"))
+        Assert.False(CBool(rec("myOwnFile")))
+    End Sub
+
+    ' The files whose EXIF Make is that of the selected photo are selected too.
+    <Fact>
+    Public Sub SameCameraSelectsTheFilesOfTheSameMake()
+        ShowTrip("cam")
+        SelectFiles("a.jpg")
+        Forms.frm_main.ts_selectDC.PerformClick()
+        Assert.Equal("a.jpg,z.jpg", SelectedNames())
+    End Sub
+
+    ' Rotating turns the picture file itself (here a BMP, which the program rotates in memory).
+    <Fact>
+    Public Sub RotateTurnsTheSelectedPicture()
+        StartMain("rot")
+        Dim bmp = Path.Combine(TempDir(), "p.bmp")
+        Using b As New Bitmap(40, 30)
+            b.Save(bmp, ImageFormat.Bmp)
+        End Using
+        ImportInto("Pics", bmp)
+        Forms.frm_main.TreeViewDir.SelectedNode = AlbumNode("Pics")
+        WaitFor(Function() Forms.frm_main.fileList.Items.Count = 1)
+        SelectFiles("p.bmp")
+        Forms.frm_main.Turn90CWToolStripMenuItem.PerformClick()
+        Dim copy = Path.Combine(AlbumDir("rot", "Pics"), "p.bmp")
+        Using turned = Image.FromFile(copy)
+            Assert.Equal(30, turned.Width)
+            Assert.Equal(40, turned.Height)
+        End Using
+        Assert.True((File.GetAttributes(copy) And FileAttributes.ReadOnly) <> 0)
+    End Sub
+
+    ' Deleting a file removes it from the folder, its record, its theme links and its ini section.
+    <Fact>
+    Public Sub DeleteFileRemovesTheFileAndItsRecords()
+        ShowTrip("delf")
+        Dim fid = UDB_ExecuteSQL("select FID from ImportFileRec where Filename='m.jpg'").Rows(0)(0)
+        UDB_ExecuteSQL("insert into UserProject(PName,PTime,PTimeE,PMemo,PKeyWord) values ('T','2019-05-01T00:00:00','2019-05-09T00:00:00','','')")
+        UDB_ExecuteSQL("insert into LinkTable(PPID,FID) values ((select max(PPID) from UserProject), @p0)", fid)
+        SelectFiles("m.jpg")
+        Answer("Yes")
+        Forms.frm_main.ts_DelFile.PerformClick()
+        WaitFor(Function() Forms.frm_main.fileList.Items.Count = 2)
+        Assert.Single(Shown)
+        Assert.False(File.Exists(Path.Combine(AlbumDir("delf", "Trip"), "m.jpg")))
+        Assert.Equal(2, UDB_ExecuteSQL("select * from ImportFileRec").Rows.Count)
+        Assert.Equal(0, UDB_ExecuteSQL("select * from LinkTable").Rows.Count)
+        Assert.Equal("a.jpg,z.jpg", String.Join(",", ListedNames().Split(","c).OrderBy(Function(n) n)))
+        Assert.DoesNotContain("[m.jpg]", File.ReadAllText(Path.Combine(AlbumDir("delf", "Trip"), "plrs.ini")))
     End Sub
 
     <Fact>
