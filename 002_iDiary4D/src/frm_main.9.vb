@@ -285,12 +285,12 @@ Partial Public Class frm_main
         Next
         sql1 = "select * from ImportDir"
         dt = Module1.UDB_ExecuteSQL(sql1)
-        ' Rebuilds each folder node's "Name (count)" label. Nodes are found by the key year &
-        ' String0163 and then by DID, so the tree must have been built with those keys.
+        ' Rebuilds each folder node's "Name (count)" label. Nodes are found by the key keyword &
+        ' String0163 and then by DID, the keys showDir builds the tree with.
         For i = 0 To dt.Rows.Count - 1
             sql2 = "select * from ImportFileRec where PID='" & dt.Rows(i).Item("DirName").ToString.Replace("'", "''") & "'"
             dt1 = Module1.UDB_ExecuteSQL(sql2)
-            TreeViewDir.Nodes(Microsoft.VisualBasic.DateAndTime.Year(dt.Rows(i).Item("DirTime")) & My.Resources.Resources.String0163).Nodes(dt.Rows(i).Item("DID").ToString).Text = dt.Rows(i).Item("DirName") & " (" & dt1.Rows.Count & ")"
+            TreeViewDir.Nodes(dt.Rows(i).Item("DirKeyWord") & My.Resources.Resources.String0163).Nodes(dt.Rows(i).Item("DID").ToString).Text = dt.Rows(i).Item("DirName") & " (" & dt1.Rows.Count & ")"
 
 
         Next
@@ -344,7 +344,7 @@ Partial Public Class frm_main
                 ' Select the 'dropped-on' node.
                 tv.SelectedNode = destination
 
-                Dim itemToDrag As TreeNode = CType(e.Data.GetData("System.Windows.Forms.ListViewItem()"), TreeNode)
+                Dim itemToDrag As ListViewItem() = CType(e.Data.GetData("System.Windows.Forms.ListViewItem()"), ListViewItem())
 
             End If
             e.Effect = DragDropEffects.Move

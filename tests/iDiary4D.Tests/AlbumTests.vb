@@ -364,6 +364,68 @@ Public Class AlbumTests
         Assert.DoesNotContain("[m.jpg]", File.ReadAllText(Path.Combine(AlbumDir("delf", "Trip"), "plrs.ini")))
     End Sub
 
+    ' Dragging files from the list onto another album moves them with their ini keys and records.
+    <Fact>
+    Public Sub DraggingFilesOntoAnAlbumMovesThem()
+        ShowTrip("move")
+        AddAlbum("Other")
+        Forms.frm_main.TreeViewDir.SelectedNode = AlbumNode("Trip")
+        WaitFor(Function() Forms.frm_main.fileList.Items.Count = 3)
+        SelectFiles("a.jpg")
+        Raise("fileList_AfterLabelEdit", New LabelEditEventArgs(0, "moved memo"))
+        Dim items = Forms.frm_main.fileList.SelectedItems.Cast(Of ListViewItem).ToArray()
+        Dim data As New DataObject("System.Windows.Forms.ListViewItem()", items)
+        Dim target = AlbumNode("Other")
+        Dim screen = Forms.frm_main.TreeViewDir.PointToScreen(New Point(target.Bounds.X + 5, target.Bounds.Y + 5))
+        Dim over As New DragEventArgs(data, 0, screen.X, screen.Y, DragDropEffects.Move, DragDropEffects.Move)
+        GetType(frm_main).GetMethod("TreeView1_DragOver", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Forms.frm_main, {Forms.frm_main.TreeViewDir, over})
+        Assert.Equal(DragDropEffects.Move, over.Effect)
+        GetType(frm_main).GetMethod("TreeView1_DragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Forms.frm_main, {Forms.frm_main.TreeViewDir, over})
+        Assert.True(File.Exists(Path.Combine(AlbumDir("move", "Other"), "a.jpg")))
+        Assert.False(File.Exists(Path.Combine(AlbumDir("move", "Trip"), "a.jpg")))
+        Assert.Equal("Other", UDB_ExecuteSQL("select PID from ImportFileRec where Filename='a.jpg'").Rows(0)(0))
+        Assert.Equal("moved memo", GetINIKey("a.jpg", "memo", "", Path.Combine(AlbumDir("move", "Other"), "plrs.ini")))
+        Assert.StartsWith("Other (1)", AlbumNode("Other").Text)
+    End Sub
+
+    ' Copied files are pasted into another album as copies with copies of their records.
+    <Fact>
+    Public Sub CopyAndPasteIntoAnotherAlbumCopiesFilesAndRecords()
+        ShowTrip("copy")
+        AddAlbum("Other")
+        Forms.frm_main.TreeViewDir.SelectedNode = AlbumNode("Trip")
+        WaitFor(Function() Forms.frm_main.fileList.Items.Count = 3)
+        SelectFiles("z.jpg", "m.jpg")
+        Forms.frm_main.f_copy.PerformClick()
+        Forms.frm_main.TreeViewDir.SelectedNode = AlbumNode("Other")
+        Forms.frm_main.f_paste.PerformClick()
+        For Each name In {"z.jpg", "m.jpg"}
+            Assert.True(File.Exists(Path.Combine(AlbumDir("copy", "Other"), name)))
+            Assert.True(File.Exists(Path.Combine(AlbumDir("copy", "Trip"), name)))
+        Next
+        Dim rec = UDB_ExecuteSQL("select * from ImportFileRec where PID='Other' order by Filename")
+        Assert.Equal(2, rec.Rows.Count)
+        Assert.Equal(New Date(2019, 5, 1, 10, 0, 0), CDate(rec.Rows(1)("FileTime")))
+        Assert.Equal(121.25, CDbl(rec.Rows(1)("X")), 4)
+        Assert.Equal(3, UDB_ExecuteSQL("select * from ImportFileRec where PID='Trip'").Rows.Count)
+        Assert.Contains("[m.jpg]", File.ReadAllText(Path.Combine(AlbumDir("copy", "Other"), "plrs.ini")))
+    End Sub
+
+    ' Copied files pasted on a theme are linked to it.
+    <Fact>
+    Public Sub PasteIntoAThemeLinksTheCopiedFiles()
+        ShowTrip("link")
+        UDB_ExecuteSQL("insert into UserProject(PName,PTime,PTimeE,PMemo,PKeyWord) values ('Holiday','2019-05-01T00:00:00','2019-05-09T00:00:00','','')")
+        Forms.frm_main.showProjectLink()
+        SelectFiles("a.jpg", "m.jpg")
+        Forms.frm_main.f_copy.PerformClick()
+        Dim theme = Forms.frm_main.TreeViewTopic.Nodes.Find(CStr(UDB_ExecuteSQL("select PPID from UserProject").Rows(0)(0)), True)
+        Forms.frm_main.TreeViewTopic.SelectedNode = theme(0)
+        Forms.frm_main.menu_ProjPaste.PerformClick()
+        Dim links = UDB_ExecuteSQL("select B.Filename from LinkTable as A, ImportFileRec as B where A.FID=B.FID order by B.Filename")
+        Assert.Equal({"a.jpg", "m.jpg"}, links.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
+    End Sub
+
     <Fact>
     Public Sub AddAlbumMakesTheRowTheFolderAndTheNode()
         StartMain("add")
