@@ -263,6 +263,39 @@ Public Class AlbumTests
         Forms.frm_main.ts_AllFile.PerformClick()
         WaitFor(Function() Forms.frm_main.fileList.Items.Count = 3)
         Assert.Equal(3, Forms.frm_main.fileList.Items.Count)
+        ' The detail view shows the capture times; the icon view has a thumbnail per file.
+        Forms.frm_main.btnDetail.PerformClick()
+        WaitFor(Function() Forms.frm_main.fileList.Items.Count = 3)
+        Assert.Equal(View.Details, Forms.frm_main.fileList.View)
+        Assert.Contains(Forms.frm_main.fileList.Items(0).SubItems.Cast(Of ListViewItem.ListViewSubItem), Function(c) c.Text = "2019/05/01 10:00:00")
+        Forms.frm_main.btnImage.PerformClick()
+        WaitFor(Function() Forms.frm_main.fileList.Items.Count = 3)
+        Assert.True(Forms.frm_main.IconsBig.Images.ContainsKey(Forms.frm_main.fileList.Items(0).Name))
+    End Sub
+
+    ' A new album needs a name that no album folder has.
+    <Fact>
+    Public Sub ImportRefusesAnEmptyOrExistingAlbumName()
+        StartMain("impno")
+        AddAlbum("Trip")
+        Forms.frm_main.ts_ImportFile.PerformClick()
+        PickFiles(MakeJpg(TempDir(), "a.jpg"))
+        Forms.frm_ImportFile.btnAddFile.PerformClick()
+        Forms.frm_ImportFile.btnImportFile.PerformClick()
+        Forms.frm_ImportAlert.RadioAddDir.Checked = True
+        Answer("OK", "OK")
+        Forms.frm_ImportAlert.TextAddDir.Text = ""
+        Forms.frm_ImportAlert.Button2.PerformClick()
+        Forms.frm_ImportAlert.TextAddDir.Text = "Trip"
+        Forms.frm_ImportAlert.Button2.PerformClick()
+        Assert.Equal(2, Shown.Count)
+        Assert.Contains(Global.iDiary4D.My.Resources.String0107, Shown(0))
+        Assert.Contains(Global.iDiary4D.My.Resources.String0109, Shown(1))
+        Assert.Equal(0, UDB_ExecuteSQL("select * from ImportFileRec").Rows.Count)
+        Assert.Empty(Directory.GetFiles(AlbumDir("impno", "Trip")))
+        Answer("Yes")
+        Forms.frm_ImportAlert.Button1.PerformClick()
+        Forms.frm_ImportFile.Close()
     End Sub
 
     ' A double click opens the file in f_InfoWindow, whose buttons step through the list.
