@@ -321,6 +321,22 @@ Public Class AlbumTests
         viewer.Close()
     End Sub
 
+    ' After an album is renamed, the files of another album are still looked up in their own.
+    <Fact>
+    Public Sub AfterARenameTheViewerFindsTheRecordsOfAnotherAlbum()
+        ShowTrip("ren2")
+        Forms.frm_main.ts_DirEdit.PerformClick()
+        Forms.frm_AddDialog.txtProjName.Text = "Journey"
+        Forms.frm_AddDialog.Button2.PerformClick()
+        ImportInto("Other", MakeJpg(TempDir(), "o.jpg", "-DateTimeOriginal=2018:02:03 04:05:06"))
+        Forms.frm_main.TreeViewDir.SelectedNode = AlbumNode("Other")
+        WaitFor(Function() ListedNames() = "o.jpg")
+        SelectFiles("o.jpg")
+        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Forms.frm_main.fileList, {EventArgs.Empty})
+        Assert.Contains("2018/02/03 04:05:06", Forms.f_InfoWindow.lblFileTime.Text)
+        Forms.f_InfoWindow.Close()
+    End Sub
+
     ' A memo typed as the item's label goes into the album's plrs.ini and the record.
     <Fact>
     Public Sub MemoEditedOnTheListIsSavedToTheIniAndTheRecord()
@@ -468,6 +484,10 @@ Public Class AlbumTests
         Assert.Equal("Trip", dir.Rows(0)("DirName"))
         Assert.True(Directory.Exists(AlbumDir("add", "Trip")))
         Assert.NotNull(AlbumNode("Trip"))
+        ' With a year selected, the new album takes that year's keyword and joins it.
+        Forms.frm_main.TreeViewDir.SelectedNode = AlbumNode("Trip").Parent
+        AddAlbum("Second")
+        Assert.Same(AlbumNode("Trip").Parent, AlbumNode("Second").Parent)
     End Sub
 
     <Fact>
