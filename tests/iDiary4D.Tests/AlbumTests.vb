@@ -12,7 +12,7 @@ Imports Xunit
 Public Class AlbumTests
     Implements IDisposable
 
-    ' The main window of a test goes with it, and its timers with it.
+    ' Each test starts on a main window of its own.
     Public Sub Dispose() Implements IDisposable.Dispose
         Forms.frm_main = Nothing
     End Sub
@@ -60,7 +60,7 @@ Public Class AlbumTests
         Assert.NotEqual(IntPtr.Zero, Forms.frm_main.fileList.Handle)
     End Sub
 
-    ' Picks files in the OpenFileDialog of Forms.frm_ImportFile.
+    ' Picks files in the OpenFileDialog of frm_ImportFile.
     Private Shared Sub PickFiles(ParamArray files() As String)
         ' The dialog opens in the folder kept as the last one; an empty one has no thumbnails to
         ' make while the dialog closes.
