@@ -1,0 +1,129 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Text
+Imports System.Windows.Forms
+Imports iDiary4D
+Imports Xunit
+
+Public Class ExportTests
+
+    ' A plain logger log (no encoded coordinates): one track of eight fixes, 5 s apart.
+    Friend Shared ReadOnly LogLines As String() = {
+        "121.5000,25.0300,2012/05/01 02:00:00,0,0,0,8,2012/05/01 10:00:00,2012/05/01 02:00:00,0,開始記錄,35",
+        "121.5001,25.0301,2012/05/01 02:00:05,3.2,90,0,8,2012/05/01 10:00:05,2012/05/01 02:00:05,0,,36",
+        "121.5002,25.0302,2012/05/01 02:00:10,3.1,91,0,7,2012/05/01 10:00:10,2012/05/01 02:00:10,0,L,37",
+        "121.5003,25.0303,2012/05/01 02:00:15,6.5,92,0,8,2012/05/01 10:00:15,2012/05/01 02:00:15,0,,39",
+        "121.5004,25.0304,2012/05/01 02:00:20,7.5,93,0,8,2012/05/01 10:00:20,2012/05/01 02:00:20,0,,41",
+        "121.5005,25.0305,2012/05/01 02:00:25,2.5,94,0,8,2012/05/01 10:00:25,2012/05/01 02:00:25,0,,38",
+        "121.5006,25.0306,2012/05/01 02:00:30,1.5,95,0,8,2012/05/01 10:00:30,2012/05/01 02:00:30,0,,37",
+        "121.5010,25.0310,2012/05/01 02:01:00,0,0,0,8,2012/05/01 10:01:00,2012/05/01 02:01:00,0,停止記錄,40"}
+
+    Private Shared dialogToAnswer As FileDialog
+    Private Shared dialogPath As String
+    Private Shared WithEvents dialogWatcher As Timer
+
+    ''' <summary>Answers the next showing of dlg with path, as a user typing it and clicking Open/Save.</summary>
+    Friend Shared Sub AnswerFileDialog(dlg As FileDialog, path As String)
+        dialogToAnswer = dlg
+        dialogPath = path
+        If dialogWatcher Is Nothing Then
+            dialogWatcher = New Timer With {.Interval = 100}
+            dialogWatcher.Start()
+        End If
+    End Sub
+
+    Private Shared Sub dialogWatcher_Tick(sender As Object, e As EventArgs) Handles dialogWatcher.Tick
+        If dialogToAnswer Is Nothing Then Exit Sub
+        Dim flags = BindingFlags.NonPublic Or BindingFlags.Instance
+        Dim t = GetType(FileDialog)
+        Dim form = CType(t.GetField("form", flags).GetValue(dialogToAnswer), Form)
+        If form Is Nothing OrElse Not form.Visible Then Exit Sub
+        Dim dlg = dialogToAnswer
+        dialogToAnswer = Nothing
+        CType(t.GetField("fileNameComboBox", flags).GetValue(dlg), ComboBox).Text = dialogPath
+        CType(t.GetField("openSaveButton", flags).GetValue(dlg), Button).PerformClick()
+    End Sub
+
+    ''' <summary>The program's main window (the default instance its code refers to).</summary>
+    Friend Shared Function Main() As frm_main
+        Return Global.iDiary4D.My.MyProject.Forms.frm_main
+    End Function
+
+    Friend Shared Function TempDir(name As String) As String
+        Dim d = Path.Combine(Path.GetTempPath(), "iDiary4DTests", name)
+        If Directory.Exists(d) Then Directory.Delete(d, True)
+        Directory.CreateDirectory(d)
+        Return d
+    End Function
+
+    ''' <summary>Imports a logger text file as the user does: File ▸ Import GPS, pick the file.</summary>
+    Friend Shared Sub ImportGPSLog(file As String)
+        Dim f As New frm_ImportGPS
+        f.Show()
+        AnswerFileDialog(f.OpenFileDialog1, file)
+        f.Button1.PerformClick()
+    End Sub
+
+    ''' <summary>A new user with the plain log above imported (the coordinate encoding switched off).</summary>
+    Friend Shared Function UserWithTrack() As String
+        Answer()
+        AccountTests.CreateFirstUser("gus", "pw")
+        Dim log = Path.Combine(TempDir("log"), "track.txt")
+        File.WriteAllLines(log, LogLines, Encoding.GetEncoding(950))
+        Main.ts_Encode.Checked = False
+        ImportGPSLog(log)
+        Main.ts_Encode.Checked = True
+        Return log
+    End Function
+
+    Private Shared Function Points() As DataTable
+        Return UDB_ExecuteSQL("select GPSTime,X,Y,SeaLevelAltitude,Speed from GPSData2012 order by GPSTime")
+    End Function
+
+    Private Shared Function FirstTrackID() As String
+        Return UDB_ExecuteSQL("select GPSID from GPSHistory order by StartTime").Rows(0)("GPSID").ToString
+    End Function
+
+    ' Export the track as the logger text (encoded coordinates, RITI tag), then import that file
+    ' with the encoding switched on (the default) for another user: the same points come back.
+    <Fact>
+    Public Sub ExportedTrackReimportsWithTheSameCoordinates()
+        UserWithTrack()
+        Dim original = Points()
+        Dim outDir = TempDir("gpsexport")
+        exportlist = {FirstTrackID()}
+        Dim f As New frm_ExportGPS
+        f.Show()
+        f.txtDir.Text = outDir
+        Answer("OK")
+        f.btnExport.PerformClick()
+        Assert.Single(Shown)
+        Dim file = Path.Combine(outDir, "2012050102~2012050102.txt")
+        Dim lines = System.IO.File.ReadAllLines(file, Encoding.GetEncoding(950))
+        Assert.Equal(original.Rows.Count, lines.Length)
+        For Each l In lines
+            Assert.EndsWith(",RITI", l)
+            Assert.True(CDbl(l.Split(","c)(0)) > 180)
+        Next
+
+        Answer()
+        AccountTests.CreateFirstUser("hal", "pw")
+        Assert.True(Main.ts_Encode.Checked)
+        ImportGPSLog(file)
+        Dim back = Points()
+        Assert.Equal(original.Rows.Count, back.Rows.Count)
+        For i = 0 To original.Rows.Count - 1
+            For Each c In {"GPSTime", "X", "Y", "SeaLevelAltitude"}
+                Assert.Equal(original.Rows(i)(c), back.Rows(i)(c))
+            Next
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ImportedTrackIsThere()
+        UserWithTrack()
+        Dim dt = Points()
+        Assert.Equal(8, dt.Rows.Count)
+        Assert.Equal(1, UDB_ExecuteSQL("select * from GPSHistory").Rows.Count)
+    End Sub
+End Class
