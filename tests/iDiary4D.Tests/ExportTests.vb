@@ -7,7 +7,8 @@ Imports Xunit
 
 Public Class ExportTests
 
-    ' A plain logger log (no encoded coordinates): one track of eight fixes, 5 s apart.
+    ' A plain logger log (no encoded coordinates): one track of eight fixes, then a point with two
+    ' satellites and one with no fix.
     Friend Shared ReadOnly LogLines As String() = {
         "121.5000,25.0300,2012/05/01 02:00:00,0,0,0,8,2012/05/01 10:00:00,2012/05/01 02:00:00,0,開始記錄,35",
         "121.5001,25.0301,2012/05/01 02:00:05,3.2,90,0,8,2012/05/01 10:00:05,2012/05/01 02:00:05,0,,36",
@@ -16,6 +17,8 @@ Public Class ExportTests
         "121.5004,25.0304,2012/05/01 02:00:20,7.5,93,0,8,2012/05/01 10:00:20,2012/05/01 02:00:20,0,,41",
         "121.5005,25.0305,2012/05/01 02:00:25,2.5,94,0,8,2012/05/01 10:00:25,2012/05/01 02:00:25,0,,38",
         "121.5006,25.0306,2012/05/01 02:00:30,1.5,95,0,8,2012/05/01 10:00:30,2012/05/01 02:00:30,0,,37",
+        "121.5007,25.0307,2012/05/01 02:00:35,0,0,0,2,2012/05/01 10:00:35,2012/05/01 02:00:35,0,,37",
+        "-,-,2012/05/01 02:00:40,-,-,1,0,2012/05/01 10:00:40,2012/05/01 02:00:40,0,A,-",
         "121.5010,25.0310,2012/05/01 02:01:00,0,0,0,8,2012/05/01 10:01:00,2012/05/01 02:01:00,0,停止記錄,40"}
 
     Private Shared dialogToAnswer As FileDialog
@@ -80,10 +83,6 @@ Public Class ExportTests
         Return UDB_ExecuteSQL("select GPSTime,X,Y,SeaLevelAltitude,Speed from GPSData2012 order by GPSTime")
     End Function
 
-    Private Shared Function FirstTrackID() As String
-        Return UDB_ExecuteSQL("select GPSID from GPSHistory order by StartTime").Rows(0)("GPSID").ToString
-    End Function
-
     ' Export the track as the logger text (encoded coordinates, RITI tag), then import that file
     ' with the encoding switched on (the default) for another user: the same points come back.
     <Fact>
@@ -91,9 +90,9 @@ Public Class ExportTests
         UserWithTrack()
         Dim original = Points()
         Dim outDir = TempDir("gpsexport")
-        exportlist = {FirstTrackID()}
-        Dim f As New frm_ExportGPS
-        f.Show()
+        SelectFirstTrack()
+        Main.btnExportGPS.PerformClick()
+        Dim f = Global.iDiary4D.My.MyProject.Forms.frm_ExportGPS
         f.txtDir.Text = outDir
         Answer("OK")
         f.btnExport.PerformClick()
@@ -101,9 +100,10 @@ Public Class ExportTests
         Dim file = Path.Combine(outDir, "2012050102~2012050102.txt")
         Dim lines = System.IO.File.ReadAllLines(file, Encoding.GetEncoding(950))
         Assert.Equal(original.Rows.Count, lines.Length)
-        For Each l In lines
+        ' Each fix has its coordinates encoded and carries the tag; the points without a fix have none.
+        For Each l In lines.Where(Function(x) Not x.StartsWith("-"))
             Assert.EndsWith(",RITI", l)
-            Assert.True(CDbl(l.Split(","c)(0)) > 180)
+            Assert.True(CDbl(l.Split(","c)(0)) > 180 AndAlso CDbl(l.Split(","c)(1)) > 90)
         Next
 
         Answer()
@@ -119,11 +119,23 @@ Public Class ExportTests
         Next
     End Sub
 
+    ''' <summary>Selects the first track in the main window's GPS list, as a click on it does.</summary>
+    Friend Shared Sub SelectFirstTrack()
+        Dim h = Main.ListViewGPSData.Handle
+        Main.ListViewGPSData.Items(0).Selected = True
+    End Sub
+
+    ' GPS context menu ▸ Analysis (disabled in std; its handler is called here): one row for the
+    ' track with 8 valid fixes, 1 low-satellite and 1 no-fix point, 80 % valid.
     <Fact>
-    Public Sub ImportedTrackIsThere()
+    Public Sub AnalysisCountsValidLowAndNoFixPoints()
         UserWithTrack()
-        Dim dt = Points()
-        Assert.Equal(8, dt.Rows.Count)
-        Assert.Equal(1, UDB_ExecuteSQL("select * from GPSHistory").Rows.Count)
+        SelectFirstTrack()
+        Main.g_AnalysisGPSData.PerformClick()
+        Dim lv = Global.iDiary4D.My.MyProject.Forms.frm_AnalysisGPS.LV
+        Assert.Equal(1, lv.Items.Count)
+        Dim cells = lv.Items(0).SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(x) x.Text.Split(" "c)(0)).ToArray()
+        Assert.Equal({"0", "80%", "20%", "8", "1", "1", "0", "0"}, cells.Skip(3))
+        Global.iDiary4D.My.MyProject.Forms.frm_AnalysisGPS.Close()
     End Sub
 End Class
