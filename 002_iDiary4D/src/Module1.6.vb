@@ -184,7 +184,7 @@ Partial Module Module1
         Dim backS As String
         backS = ""
         Try
-            Pi = Image.FromFile(JpgFile)
+            Pi = Image.FromFile(JpgFile.Replace("\"c, IO.Path.DirectorySeparatorChar))
             Dim J() As Byte
             J = Pi.GetPropertyItem(36867).Value
             For inx = 0 To UBound(J) - 1

@@ -23,12 +23,17 @@ Public Class ExportTests
 
     Private Shared dialogToAnswer As FileDialog
     Private Shared dialogPath As String
+    Private Shared dialogSeen As Integer
     Private Shared WithEvents dialogWatcher As Timer
 
-    ''' <summary>Answers the next showing of dlg with path, as a user typing it and clicking Open/Save.</summary>
+    ''' <summary>
+    ''' Answers the next showing of dlg with path, as a user typing it and clicking Open/Save;
+    ''' several paths are given as "a" "b". (Mono's dialog lowers the case of the typed path.)
+    ''' </summary>
     Friend Shared Sub AnswerFileDialog(dlg As FileDialog, path As String)
         dialogToAnswer = dlg
         dialogPath = path
+        dialogSeen = 0
         If dialogWatcher Is Nothing Then
             dialogWatcher = New Timer With {.Interval = 100}
             dialogWatcher.Start()
@@ -40,11 +45,17 @@ Public Class ExportTests
         Dim flags = BindingFlags.NonPublic Or BindingFlags.Instance
         Dim t = GetType(FileDialog)
         Dim form = CType(t.GetField("form", flags).GetValue(dialogToAnswer), Form)
-        If form Is Nothing OrElse Not form.Visible Then Exit Sub
-        Dim dlg = dialogToAnswer
-        dialogToAnswer = Nothing
-        CType(t.GetField("fileNameComboBox", flags).GetValue(dlg), ComboBox).Text = dialogPath
-        CType(t.GetField("openSaveButton", flags).GetValue(dlg), Button).PerformClick()
+        ' Answered once the dialog has been up for half a second (Mono's dialog deadlocks when it
+        ' is closed while it still makes thumbnails of the folder's pictures), and typed again
+        ' on each tick until it has closed, since it may clear the name box while it settles.
+        If form IsNot Nothing AndAlso form.Visible Then
+            dialogSeen += 1
+            If dialogSeen < 5 Then Exit Sub
+            CType(t.GetField("fileNameComboBox", flags).GetValue(dialogToAnswer), ComboBox).Text = dialogPath
+            CType(t.GetField("openSaveButton", flags).GetValue(dialogToAnswer), Button).PerformClick()
+        ElseIf dialogSeen > 0 Then
+            dialogToAnswer = Nothing
+        End If
     End Sub
 
     ''' <summary>The program's main window (the default instance its code refers to).</summary>
@@ -53,7 +64,7 @@ Public Class ExportTests
     End Function
 
     Friend Shared Function TempDir(name As String) As String
-        Dim d = Path.Combine(Path.GetTempPath(), "iDiary4DTests", name)
+        Dim d = Path.Combine(Path.GetTempPath(), "idiary4d-tests", name)
         If Directory.Exists(d) Then Directory.Delete(d, True)
         Directory.CreateDirectory(d)
         Return d
