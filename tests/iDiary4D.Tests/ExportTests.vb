@@ -149,4 +149,50 @@ Public Class ExportTests
         Assert.Equal({"0", "80%", "20%", "8", "1", "1", "0", "0"}, cells.Skip(3))
         Global.iDiary4D.My.MyProject.Forms.frm_AnalysisGPS.Close()
     End Sub
+    ' File ▸ Export files (disabled in std; its handler is called here) with the album selected:
+    ' the album's files are copied to the folder with their memos in its plrs.ini.
+    <Fact>
+    Public Sub AlbumExportCopiesTheFilesAndTheirMemos()
+        BackupTests.UserWithAlbum()
+        Dim node = Main.TreeViewDir.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode).Prepend(n)).First(Function(n) n.Text.StartsWith("trip"))
+        Main.TreeViewDir.SelectedNode = node
+        Main.btn_exportFile.PerformClick()
+        Dim f = Global.iDiary4D.My.MyProject.Forms.frm_Export
+        Assert.Equal("trip", f.txtExportDirName.Text)
+        Dim outDir = Path.Combine(TempDir("albumexport"), "trip")
+        f.txtExportPath.Text = outDir
+        Answer("OK")
+        f.btnExport.PerformClick()
+        Assert.Single(Shown)
+        For Each name In {"a.jpg", "b.jpg", "notes.txt"}
+            Assert.Equal(File.ReadAllBytes(Path.Combine(BackupTests.AlbumDir("trip"), name)), File.ReadAllBytes(Path.Combine(outDir, name)))
+        Next
+        Assert.Equal("first swim", GetINIKey("a.jpg", "memo", "", Path.Combine(outDir, "plrs.ini")))
+    End Sub
+
+    ' A track in the export list (as a theme's file list gives it) is written as the simple
+    ' 12-column text: plain coordinates (none for a point without a fix), time and altitude.
+    <Fact>
+    Public Sub ExportWritesATrackAsPlainText()
+        UserWithTrack()
+        Dim id = UDB_ExecuteSQL("select GPSID from GPSHistory").Rows(0)("GPSID").ToString
+        exportlist = {"journey", id}
+        Dim f As New frm_Export
+        f.Show()
+        Dim outDir = Path.Combine(TempDir("trackexport"), "journey")
+        f.txtExportPath.Text = outDir
+        Answer("OK")
+        f.btnExport.PerformClick()
+        Dim lines = File.ReadAllLines(Path.Combine(outDir, "2012050102~2012050102.txt"), Encoding.GetEncoding(950))
+        Dim rows = Points().Rows
+        Assert.Equal(rows.Count, lines.Length)
+        For k = 0 To lines.Length - 1
+            Dim c = lines(k).Split(","c)
+            Assert.Equal(12, c.Length)
+            Assert.Equal(rows(k)("X").ToString, c(0))
+            Assert.Equal(rows(k)("Y").ToString, c(1))
+            Assert.Equal(CDate(rows(k)("GPSTime")).ToString("yyyy/MM/dd HH:mm:ss"), c(2))
+            Assert.Equal(rows(k)("SeaLevelAltitude").ToString, c(11))
+        Next
+    End Sub
 End Class
