@@ -514,4 +514,29 @@ Partial Public Class frm_main
         WebToPicturebox()
 
     End Sub
+
+    ''' <summary>
+    ''' Page setup, print preview and print all work on PrintDocument1, which prints the map view
+    ''' as shown (PictureBox1, the map with its tracks), scaled to fit within the page margins.
+    ''' </summary>
+    Private Sub ts_PageSet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ts_PageSet.Click
+        DlgPageSet.Document = PrintDocument1
+        DlgPageSet.ShowDialog()
+    End Sub
+
+    Private Sub ts_PrintPreview_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ts_PrintPreview.Click
+        dlgPrintPreview.Document = PrintDocument1
+        dlgPrintPreview.ShowDialog()
+    End Sub
+
+    Private Sub ts_Print_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ts_Print.Click
+        PrintDocument1.Print()
+    End Sub
+
+    Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs) Handles PrintDocument1.PrintPage
+        If PictureBox1.Image Is Nothing Then Exit Sub
+        Dim img As Image = PictureBox1.Image
+        Dim scale As Double = Min(e.MarginBounds.Width / img.Width, e.MarginBounds.Height / img.Height)
+        e.Graphics.DrawImage(img, e.MarginBounds.X, e.MarginBounds.Y, CInt(img.Width * scale), CInt(img.Height * scale))
+    End Sub
 End Class

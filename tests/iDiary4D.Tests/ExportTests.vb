@@ -1,3 +1,4 @@
+Imports System.Drawing
 Imports System.IO
 Imports System.Reflection
 Imports System.Text
@@ -194,5 +195,64 @@ Public Class ExportTests
             Assert.Equal(CDate(rows(k)("GPSTime")).ToString("yyyy/MM/dd HH:mm:ss"), c(2))
             Assert.Equal(rows(k)("SeaLevelAltitude").ToString, c(11))
         Next
+    End Sub
+
+    ''' <summary>Stands in for the printer: keeps each printed page as a bitmap, 1 pixel per 1/100 inch.</summary>
+    Private Class PageCapture
+        Inherits Printing.PrintController
+        Public Pages As New List(Of Bitmap)
+        Public Overrides Function OnStartPage(document As Printing.PrintDocument, e As Printing.PrintPageEventArgs) As Graphics
+            Pages.Add(New Bitmap(e.PageBounds.Width, e.PageBounds.Height))
+            Dim g = Graphics.FromImage(Pages.Last())
+            g.Clear(Color.White)
+            Return g
+        End Function
+    End Class
+
+    ' File ▸ Print (disabled in std; its handler is called here): one page with the map view
+    ' drawn within the margins.
+    <Fact>
+    Public Sub PrintDrawsTheMapViewWithinTheMargins()
+        Dim map As New Bitmap(300, 200)
+        Using g = Graphics.FromImage(map)
+            g.Clear(Color.Red)
+        End Using
+        Main.PictureBox1.Image = map
+        Dim printer As New PageCapture
+        Main.PrintDocument1.PrintController = printer
+        Main.ts_Print.PerformClick()
+        Assert.Single(printer.Pages)
+        Dim m = Main.PrintDocument1.DefaultPageSettings.Margins
+        Assert.Equal(Color.Red.ToArgb, printer.Pages(0).GetPixel(m.Left + 20, m.Top + 20).ToArgb)
+        Assert.Equal(Color.White.ToArgb, printer.Pages(0).GetPixel(m.Left - 20, m.Top - 20).ToArgb)
+    End Sub
+
+    ' File ▸ Print preview and Page setup (disabled in std; their handlers are called here) show
+    ' their dialogs on the window's document: the preview prints the page into the dialog.
+    <Fact>
+    Public Sub PreviewAndPageSetupShowTheDocument()
+        Main.PictureBox1.Image = New Bitmap(300, 200)
+        Main.PrintDocument1.PrintController = New Printing.StandardPrintController
+        Dim printed = 0
+        Dim count As Printing.PrintPageEventHandler = Sub(s, e) printed += 1
+        AddHandler Main.PrintDocument1.PrintPage, count
+        Dim seen As New List(Of String)
+        Dim closer As New Timer With {.Interval = 500}
+        AddHandler closer.Tick, Sub()
+                                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                        If f.Visible AndAlso f.Modal Then
+                                            seen.Add(f.GetType.Name)
+                                            f.Close()
+                                        End If
+                                    Next
+                                End Sub
+        closer.Start()
+        Main.ts_PrintPreview.PerformClick()
+        Assert.Equal(1, printed)
+        Main.ts_PageSet.PerformClick()
+        closer.Stop()
+        RemoveHandler Main.PrintDocument1.PrintPage, count
+        Assert.Equal(2, seen.Count)
+        Assert.Same(Main.PrintDocument1, Main.DlgPageSet.Document)
     End Sub
 End Class
