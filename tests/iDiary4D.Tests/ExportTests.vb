@@ -28,8 +28,7 @@ Public Class ExportTests
     Private Shared WithEvents dialogWatcher As Timer
 
     ''' <summary>
-    ''' Answers the next showing of dlg with path, as a user typing it and clicking Open/Save;
-    ''' several paths are given as "a" "b". (Mono's dialog lowers the case of the typed path.)
+    ''' Answers the next showing of dlg with path, as a user typing it and clicking Open/Save.
     ''' </summary>
     Friend Shared Sub AnswerFileDialog(dlg As FileDialog, path As String)
         dialogToAnswer = dlg
@@ -80,7 +79,7 @@ Public Class ExportTests
     End Sub
 
     ''' <summary>A new user with the plain log above imported (the coordinate encoding switched off).</summary>
-    Friend Shared Function UserWithTrack() As String
+    Friend Shared Sub UserWithTrack()
         Answer()
         AccountTests.CreateFirstUser("gus", "pw")
         Dim log = Path.Combine(TempDir("log"), "track.txt")
@@ -88,8 +87,7 @@ Public Class ExportTests
         Main.ts_Encode.Checked = False
         ImportGPSLog(log)
         Main.ts_Encode.Checked = True
-        Return log
-    End Function
+    End Sub
 
     Private Shared Function Points() As DataTable
         Return UDB_ExecuteSQL("select GPSTime,X,Y,SeaLevelAltitude,Speed from GPSData2012 order by GPSTime")
