@@ -3,6 +3,7 @@ Imports System.IO
 Imports System.Reflection
 Imports System.Text
 Imports System.Windows.Forms
+Imports System.Windows.Forms.DataVisualization
 Imports iDiary4D
 Imports Xunit
 
@@ -252,5 +253,50 @@ Public Class ExportTests
         RemoveHandler Main.PrintDocument1.PrintPage, count
         Assert.Equal(2, seen.Count)
         Assert.Same(Main.PrintDocument1, Main.DlgPageSet.Document)
+    End Sub
+
+    ''' <summary>The track's fixes, as the main window hands them to the charts (dtTimeLimit).</summary>
+    Private Shared Function TrackFixes() As DataTable
+        Return UDB_ExecuteSQL("select * from GPSData2012 where (not x is null) order by GPSTime")
+    End Function
+
+    ' The time-altitude chart plots one point per fix at its altitude; the map's ShowPoint(index)
+    ' marks that point.
+    <Fact>
+    Public Sub AltitudeChartPlotsTheTrackAndMarksAPoint()
+        UserWithTrack()
+        Dim f As New frm_TimeAltitudeChart With {.DT = TrackFixes()}
+        f.Show()
+        Dim pts = f.Controls.OfType(Of Charting.Chart)().First().Series("Altitude").Points
+        Assert.Equal(f.DT.Rows.Cast(Of DataRow).Select(Function(r) CDbl(r("SeaLevelAltitude"))), pts.Select(Function(p) p.YValues(0)))
+        f.ShowPoint(3)
+        Assert.Same(pts(3), f.pntMarked)
+        Assert.Equal(10, pts(3).MarkerSize)
+        Assert.Equal(Color.Red, pts(3).MarkerColor)
+        f.Close()
+    End Sub
+
+    ' A click on a point of the time-speed chart shows it: the replay moves to that point.
+    <Fact>
+    Public Sub SpeedChartClickShowsThePointOnTheTrack()
+        UserWithTrack()
+        Dim fixes = TrackFixes()
+        Main.RunPOI = fixes.Select()
+        Main.RunIndex = 0
+        Dim f As New frm_TimeSpeedChart With {.DT = fixes}
+        f.Show()
+        Dim chart = f.Controls.OfType(Of Charting.Chart)().First()
+        Dim target = chart.Series("Speed").Points(4)
+        Assert.Equal(CDbl(fixes.Rows(4)("Speed")), target.YValues(0))
+        Dim hit As Point = Nothing
+        For x = 0 To chart.Width - 1
+            For y = 0 To chart.Height - 1
+                If chart.HitTest(x, y).Object Is target Then hit = New Point(x, y)
+            Next
+        Next
+        GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(chart, {New MouseEventArgs(MouseButtons.Left, 1, hit.X, hit.Y, 0)})
+        Assert.Same(target, f.selectedDataPoint)
+        Assert.Equal(4, Main.RunIndex)
+        f.Close()
     End Sub
 End Class
