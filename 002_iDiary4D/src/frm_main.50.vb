@@ -277,28 +277,6 @@ Partial Public Class frm_main
         MsgBox(My.Resources.String0414, MsgBoxStyle.Information, My.Resources.String0413)
     End Sub
 
-    Private Sub ts_PageSet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ts_PageSet.Click
-        DlgPageSet.Document = PrintDocument1
-        DlgPageSet.ShowDialog(Me)
-    End Sub
-
-    Private Sub ts_PrintPreview_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ts_PrintPreview.Click
-        dlgPrintPreview.Document = PrintDocument1
-        dlgPrintPreview.ShowDialog(Me)
-    End Sub
-
-    Private Sub ts_Print_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ts_Print.Click
-        PrintDocument1.Print()
-    End Sub
-
-    ''' <summary>
-    ''' Prints the map as it is shown (bmp holds the map with the tracks and markers drawn on it), as
-    ''' large as the margins allow without changing its shape.
-    ''' </summary>
-    Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
-        Dim scale As Double = Math.Min(e.MarginBounds.Width / bmp.Width, e.MarginBounds.Height / bmp.Height)
-        e.Graphics.DrawImage(bmp, e.MarginBounds.Left, e.MarginBounds.Top, CInt(bmp.Width * scale), CInt(bmp.Height * scale))
-    End Sub
 #End Region
 
 End Class
