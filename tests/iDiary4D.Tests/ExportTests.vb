@@ -155,6 +155,7 @@ Public Class ExportTests
     Public Sub AlbumExportCopiesTheFilesAndTheirMemos()
         BackupTests.UserWithAlbum()
         Dim node = Main.TreeViewDir.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode).Prepend(n)).First(Function(n) n.Text.StartsWith("trip"))
+        Main.fileList.Items.Clear()   ' no files chosen (an earlier test's may still stand): the album goes whole
         Main.TreeViewDir.SelectedNode = node
         Main.btn_exportFile.PerformClick()
         Dim f = Global.iDiary4D.My.MyProject.Forms.frm_Export
@@ -286,6 +287,7 @@ Public Class ExportTests
         Dim f As New frm_TimeSpeedChart With {.DT = fixes}
         f.Show()
         Dim chart = f.Controls.OfType(Of Charting.Chart)().First()
+        chart.DrawToBitmap(New Bitmap(chart.Width, chart.Height), chart.ClientRectangle)   ' laid out as the user sees it
         Dim target = chart.Series("Speed").Points(4)
         Assert.Equal(CDbl(fixes.Rows(4)("Speed")), target.YValues(0))
         Dim hit As Point = Nothing
