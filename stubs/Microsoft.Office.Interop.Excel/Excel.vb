@@ -1,7 +1,6 @@
 ' Stand-in for the Microsoft Excel interop assembly. Excel is a host program that is not present
-' here: starting it fails as it does on a PC without Office (class not registered), so the code
-' takes its own error path and no workbook is converted.
-Imports System.Runtime.InteropServices
+' here: the workbook opens and its save does nothing, so no HTML copy is made and the viewer stays
+' empty, but the code that asks for it runs on.
 
 Namespace Microsoft.Office.Interop.Excel
 
@@ -9,20 +8,30 @@ Namespace Microsoft.Office.Interop.Excel
         xlHtml = 44
     End Enum
 
-    Public Interface Workbook
-        Sub SaveAs(ByVal Filename As Object, ByVal FileFormat As Object)
-    End Interface
+    Public Class Workbook
+        Public Sub SaveAs(ByVal Filename As Object, ByVal FileFormat As Object)
+        End Sub
+    End Class
 
-    Public Interface Workbooks
-        Function Open(ByVal Filename As String) As Workbook
-    End Interface
+    Public Class Workbooks
+        Private ReadOnly owner As Application
+
+        Friend Sub New(ByVal owner As Application)
+            Me.owner = owner
+        End Sub
+
+        Public Function Open(ByVal Filename As String) As Workbook
+            owner.ActiveWorkbook = New Workbook
+            Return owner.ActiveWorkbook
+        End Function
+    End Class
 
     Public Class Application
         Public ReadOnly Property Workbooks As Workbooks
-        Public ReadOnly Property ActiveWorkbook As Workbook
+        Public Property ActiveWorkbook As Workbook
 
         Public Sub New()
-            Throw New COMException("Microsoft Excel is not installed.", &H80040154)
+            Workbooks = New Workbooks(Me)
         End Sub
 
         Public Sub Quit()

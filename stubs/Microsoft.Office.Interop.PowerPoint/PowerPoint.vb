@@ -1,7 +1,6 @@
 ' Stand-in for the Microsoft PowerPoint interop assembly. PowerPoint is a host program that is not
-' present here: starting it fails as it does on a PC without Office (class not registered), so the
-' code takes its own error path and no presentation is converted.
-Imports System.Runtime.InteropServices
+' present here: the presentation opens and its save does nothing, so no HTML copy is made and the
+' viewer stays empty, but the code that asks for it runs on.
 Imports Microsoft.Office.Core
 
 Namespace Microsoft.Office.Interop.PowerPoint
@@ -10,21 +9,22 @@ Namespace Microsoft.Office.Interop.PowerPoint
         ppSaveAsHTML = 12
     End Enum
 
-    Public Interface Presentation
-        Sub SaveAs(ByVal FileName As String, ByVal FileFormat As PpSaveAsFileType)
-        Sub Close()
-    End Interface
+    Public Class Presentation
+        Public Sub SaveAs(ByVal FileName As String, ByVal FileFormat As PpSaveAsFileType)
+        End Sub
 
-    Public Interface Presentations
-        Function Open(ByVal FileName As String, ByVal [ReadOnly] As MsoTriState, ByVal Untitled As MsoTriState, ByVal WithWindow As MsoTriState) As Presentation
-    End Interface
+        Public Sub Close()
+        End Sub
+    End Class
+
+    Public Class Presentations
+        Public Function Open(ByVal FileName As String, ByVal [ReadOnly] As MsoTriState, ByVal Untitled As MsoTriState, ByVal WithWindow As MsoTriState) As Presentation
+            Return New Presentation
+        End Function
+    End Class
 
     Public Class Application
-        Public ReadOnly Property Presentations As Presentations
-
-        Public Sub New()
-            Throw New COMException("Microsoft PowerPoint is not installed.", &H80040154)
-        End Sub
+        Public ReadOnly Property Presentations As New Presentations
 
         Public Sub Quit()
         End Sub

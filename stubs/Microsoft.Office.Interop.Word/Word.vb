@@ -1,7 +1,6 @@
 ' Stand-in for the Microsoft Word interop assembly. Word is a host program that is not present
-' here: starting it fails as it does on a PC without Office (class not registered), so the code
-' takes its own error path and no document is converted.
-Imports System.Runtime.InteropServices
+' here: the document opens and its save does nothing, so no HTML copy is made and the viewer stays
+' empty, but the code that asks for it runs on.
 
 Namespace Microsoft.Office.Interop.Word
 
@@ -9,20 +8,30 @@ Namespace Microsoft.Office.Interop.Word
         wdFormatHTML = 8
     End Enum
 
-    Public Interface Document
-        Sub SaveAs(ByVal FileName As Object, ByVal FileFormat As Object)
-    End Interface
+    Public Class Document
+        Public Sub SaveAs(ByVal FileName As Object, ByVal FileFormat As Object)
+        End Sub
+    End Class
 
-    Public Interface Documents
-        Function Open(ByVal FileName As Object) As Document
-    End Interface
+    Public Class Documents
+        Private ReadOnly owner As Application
+
+        Friend Sub New(ByVal owner As Application)
+            Me.owner = owner
+        End Sub
+
+        Public Function Open(ByVal FileName As Object) As Document
+            owner.ActiveDocument = New Document
+            Return owner.ActiveDocument
+        End Function
+    End Class
 
     Public Class Application
         Public ReadOnly Property Documents As Documents
-        Public ReadOnly Property ActiveDocument As Document
+        Public Property ActiveDocument As Document
 
         Public Sub New()
-            Throw New COMException("Microsoft Word is not installed.", &H80040154)
+            Documents = New Documents(Me)
         End Sub
 
         Public Sub Quit()
