@@ -1,4 +1,3 @@
-Imports System.Data.SQLite
 
 ''' <summary>
 ''' The logged-in user changes their own password, and the question and answer that let them
@@ -10,8 +9,8 @@ Public Class frm_Account
 
     Private Sub frm_Account_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         lblUserID.Text = UserID
-        sql1 = "select * from UserAccount where UserID=@UserID"
-        DT1 = SDB_ExecuteParamSQL(sql1, New SQLiteParameter("@UserID", UserID))
+        sql1 = "select * from UserAccount where UserID=@p0"
+        DT1 = SDB_ExecuteSQL(sql1, UserID)
         If DT1.Rows.Count > 0 Then
             txtQuestion.Text = DT1.Rows(0).Item("Question").ToString
             txtAnswer.Text = DT1.Rows(0).Item("answer").ToString
@@ -23,8 +22,8 @@ Public Class frm_Account
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        sql1 = "select * from UserAccount where UserID=@UserID and UserPass=@UserPass"
-        DT1 = SDB_ExecuteParamSQL(sql1, New SQLiteParameter("@UserID", UserID), New SQLiteParameter("@UserPass", txtOldPass.Text))
+        sql1 = "select * from UserAccount where UserID=@p0 and UserPass=@p1"
+        DT1 = SDB_ExecuteSQL(sql1, UserID, txtOldPass.Text)
         If DT1.Rows.Count = 0 Then
             MsgBox("The current password is wrong.", MsgBoxStyle.Exclamation, Text)
             txtOldPass.Text = ""
@@ -39,9 +38,8 @@ Public Class frm_Account
             Exit Sub
         End If
 
-        sql1 = "update UserAccount set UserPass=@UserPass, Question=@Question, answer=@answer where UserID=@UserID"
-        SDB_ExecuteParamSQL(sql1, New SQLiteParameter("@UserPass", txtPass.Text), New SQLiteParameter("@Question", txtQuestion.Text), _
-                            New SQLiteParameter("@answer", txtAnswer.Text), New SQLiteParameter("@UserID", UserID))
+        sql1 = "update UserAccount set UserPass=@p0, Question=@p1, answer=@p2 where UserID=@p3"
+        SDB_ExecuteSQL(sql1, txtPass.Text, txtQuestion.Text, txtAnswer.Text, UserID)
         UserPass = txtPass.Text
         MsgBox("The password has been changed.", MsgBoxStyle.Information, Text)
         Close()

@@ -1,4 +1,3 @@
-Imports System.Data.SQLite
 
 Public Class frm_AccountAdd
     Dim DT1 As New DataTable
@@ -35,8 +34,8 @@ Public Class frm_AccountAdd
             Exit Sub
         End If
 
-        sql1 = "select * from UserAccount where UserID=@UserID"
-        DT1 = SDB_ExecuteParamSQL(sql1, New SQLiteParameter("@UserID", txtUserID.Text))
+        sql1 = "select * from UserAccount where UserID=@p0"
+        DT1 = SDB_ExecuteSQL(sql1, txtUserID.Text)
         If DT1.Rows.Count > 0 Then
             MsgBox("The user ID '" & txtUserID.Text & "' already exists.", MsgBoxStyle.Exclamation, Text)
             txtUserID.Focus()
@@ -45,10 +44,8 @@ Public Class frm_AccountAdd
 
         ' Stored the way frm_FirstUse stores the first account; only "adm" is an administrator.
         sql1 = "insert into UserAccount(UserID,UserPass,UserName,Question,answer,iflogin,UserLevel) "
-        sql1 += " values (@UserID,@UserPass,@UserName,@Question,@answer,0,@UserLevel)"
-        SDB_ExecuteParamSQL(sql1, New SQLiteParameter("@UserID", txtUserID.Text), New SQLiteParameter("@UserPass", txtPass.Text), _
-                            New SQLiteParameter("@UserName", txtUserName.Text), New SQLiteParameter("@Question", txtQuestion.Text), _
-                            New SQLiteParameter("@answer", txtAnswer.Text), New SQLiteParameter("@UserLevel", IIf(chkAdm.Checked, "adm", "user")))
+        sql1 += " values (@p0,@p1,@p2,@p3,@p4,0,@p5)"
+        SDB_ExecuteSQL(sql1, txtUserID.Text, txtPass.Text, txtUserName.Text, txtQuestion.Text, txtAnswer.Text, IIf(chkAdm.Checked, "adm", "user"))
         'create folders and DB from the template
         CreateDB(txtUserID.Text)
 

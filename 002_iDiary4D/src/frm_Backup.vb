@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Data.SQLite
 Imports ICSharpCode.SharpZipLib.Zip
 
 ''' <summary>
@@ -49,8 +48,8 @@ Public Class frm_Backup
         ' The restore takes each file's position from lat/lng in plrs.ini, so the recorded
         ' positions are written into the copy that goes into the zip.
         If File.Exists(DirPath & "\plrs.ini") Then File.Copy(DirPath & "\plrs.ini", ini)
-        sql1 = "select * from ImportFileRec where PID=@PID and not X is null and not Y is null"
-        Dim DT2 As DataTable = UDB_ExecuteParamSQL(sql1, New SQLiteParameter("@PID", DirName))
+        sql1 = "select * from ImportFileRec where PID=@p0 and not X is null and not Y is null"
+        Dim DT2 As DataTable = UDB_ExecuteSQL(sql1, DirName)
         For i As Integer = 0 To DT2.Rows.Count - 1
             SetINIKey(DT2.Rows(i).Item("Filename").ToString, "lat", DT2.Rows(i).Item("Y").ToString, ini)
             SetINIKey(DT2.Rows(i).Item("Filename").ToString, "lng", DT2.Rows(i).Item("X").ToString, ini)

@@ -1,4 +1,3 @@
-Imports System.Data.SQLite
 
 ''' <summary>
 ''' An administrator sets or clears the password of another user.
@@ -9,8 +8,8 @@ Public Class frm_ClearPass
 
     Private Sub frm_ClearPass_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The current user changes their own password in frm_Account.
-        sql1 = "select * from UserAccount where UserID <> @UserID"
-        DT1 = SDB_ExecuteParamSQL(sql1, New SQLiteParameter("@UserID", UserID))
+        sql1 = "select * from UserAccount where UserID <> @p0"
+        DT1 = SDB_ExecuteSQL(sql1, UserID)
         For i As Integer = 0 To DT1.Rows.Count - 1
             ListBox1.Items.Add(DT1.Rows(i).Item("UserID").ToString)
         Next
@@ -33,8 +32,8 @@ Public Class frm_ClearPass
             Exit Sub
         End If
 
-        sql1 = "update UserAccount set UserPass=@UserPass where UserID=@UserID"
-        SDB_ExecuteParamSQL(sql1, New SQLiteParameter("@UserPass", txtPass.Text), New SQLiteParameter("@UserID", ListBox1.SelectedItem.ToString))
+        sql1 = "update UserAccount set UserPass=@p0 where UserID=@p1"
+        SDB_ExecuteSQL(sql1, txtPass.Text, ListBox1.SelectedItem.ToString)
         MsgBox("The password of '" & ListBox1.SelectedItem.ToString & "' has been " & IIf(txtPass.Text = "", "cleared.", "reset."), MsgBoxStyle.Information, Text)
         Close()
     End Sub

@@ -1,4 +1,3 @@
-Imports System.Data.SQLite
 
 ''' <summary>
 ''' Forgotten password, from the login window: the user picked there answers their question and
@@ -10,8 +9,8 @@ Public Class frm_ResetPass
 
     Private Sub frm_ResetPass_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         lblUserID.Text = frm_MultiUser.UserNameList.Text
-        sql1 = "select * from UserAccount where UserID=@UserID"
-        DT1 = SDB_ExecuteParamSQL(sql1, New SQLiteParameter("@UserID", lblUserID.Text))
+        sql1 = "select * from UserAccount where UserID=@p0"
+        DT1 = SDB_ExecuteSQL(sql1, lblUserID.Text)
         If DT1.Rows.Count > 0 Then
             lblQuestion.Text = DT1.Rows(0).Item("Question").ToString
         End If
@@ -37,8 +36,8 @@ Public Class frm_ResetPass
             Exit Sub
         End If
 
-        sql1 = "update UserAccount set UserPass=@UserPass where UserID=@UserID"
-        SDB_ExecuteParamSQL(sql1, New SQLiteParameter("@UserPass", txtPass.Text), New SQLiteParameter("@UserID", lblUserID.Text))
+        sql1 = "update UserAccount set UserPass=@p0 where UserID=@p1"
+        SDB_ExecuteSQL(sql1, txtPass.Text, lblUserID.Text)
         frm_MultiUser.txtPass.Text = ""
         MsgBox("The password has been changed.", MsgBoxStyle.Information, Text)
         Close()

@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Net
-Imports System.Data.SQLite
 
 ''' <summary>
 ''' Uploads the theme selected in the main window to the web diary: log in, pick a category,
@@ -21,8 +20,8 @@ Public Class i4DLife
     Private Sub i4DLife_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Themes are the top-level nodes of the theme tree, keyed by UserProject.PPID.
         If frm_main.TreeViewTopic.SelectedNode IsNot Nothing Then
-            sql1 = "select * from UserProject where PPID=@PPID"
-            DTProj = UDB_ExecuteParamSQL(sql1, New SQLiteParameter("@PPID", frm_main.TreeViewTopic.SelectedNode.Name))
+            sql1 = "select * from UserProject where PPID=@p0"
+            DTProj = UDB_ExecuteSQL(sql1, frm_main.TreeViewTopic.SelectedNode.Name)
         End If
         If DTProj.Rows.Count > 0 Then
             PPID = DTProj.Rows(0).Item("PPID").ToString
@@ -86,8 +85,8 @@ Public Class i4DLife
             Exit Sub
         End If
 
-        sql1 = "select B.* from LinkTable as A,ImportFileRec as B where A.FID=B.FID and A.PPID=@PPID"
-        Dim DTFiles As DataTable = UDB_ExecuteParamSQL(sql1, New SQLiteParameter("@PPID", PPID))
+        sql1 = "select B.* from LinkTable as A,ImportFileRec as B where A.FID=B.FID and A.PPID=@p0"
+        Dim DTFiles As DataTable = UDB_ExecuteSQL(sql1, PPID)
         DTFiles.TableName = "ImportFileRec"
         uploadfilesize = 0
         For Each row As DataRow In DTFiles.Rows
@@ -98,13 +97,13 @@ Public Class i4DLife
             Exit Sub
         End If
 
-        sql1 = "select B.* from GPSLinkTable as A,GPSHistory as B where A.GPSID=B.GPSID and A.PPID=@PPID order by B.StartTime"
-        Dim DTTrack As DataTable = UDB_ExecuteParamSQL(sql1, New SQLiteParameter("@PPID", PPID))
+        sql1 = "select B.* from GPSLinkTable as A,GPSHistory as B where A.GPSID=B.GPSID and A.PPID=@p0 order by B.StartTime"
+        Dim DTTrack As DataTable = UDB_ExecuteSQL(sql1, PPID)
 
         Dim coverFileName As String = "", coverPID As String = ""
         If Not IsDBNull(DTProj.Rows(0).Item("CoverFID")) Then
-            sql1 = "select * from ImportFileRec where FID=@FID"
-            Dim DTCover As DataTable = UDB_ExecuteParamSQL(sql1, New SQLiteParameter("@FID", DTProj.Rows(0).Item("CoverFID")))
+            sql1 = "select * from ImportFileRec where FID=@p0"
+            Dim DTCover As DataTable = UDB_ExecuteSQL(sql1, DTProj.Rows(0).Item("CoverFID"))
             If DTCover.Rows.Count > 0 Then
                 coverFileName = DTCover.Rows(0).Item("Filename").ToString
                 coverPID = DTCover.Rows(0).Item("PID").ToString
@@ -129,8 +128,8 @@ Public Class i4DLife
                 Dim tripname As String = StartTime.AddHours(TimeZone).ToString("yyyy/MM/dd HH:mm") & " ~ " & EndTime.AddHours(TimeZone).ToString("yyyy/MM/dd HH:mm")
                 ShowStep("Uploading the track " & tripname & "...")
                 Dim trip_id As String = ws.TripIn(sub_id, tripname, StartTime.ToString("s"), EndTime.ToString("s"), TimeZone)
-                sql1 = "select GPSTime,TimeZone,X,Y,Speed,SeaLevelAltitude,Ang from GPSData where GPSTime>=@StartTime and GPSTime<=@EndTime order by GPSTime"
-                Dim DTGPS As DataTable = UDB_ExecuteParamSQL(sql1, New SQLiteParameter("@StartTime", StartTime.ToString("s")), New SQLiteParameter("@EndTime", EndTime.ToString("s")))
+                sql1 = "select GPSTime,TimeZone,X,Y,Speed,SeaLevelAltitude,Ang from GPSData where GPSTime>=@p0 and GPSTime<=@p1 order by GPSTime"
+                Dim DTGPS As DataTable = UDB_ExecuteSQL(sql1, StartTime.ToString("s"), EndTime.ToString("s"))
                 DTGPS.TableName = "GPSData"
                 ws.GPSIn(PLRS_UserID, trip_id, DTGPS)
             Next
