@@ -19,7 +19,7 @@ Public Class frm_AccountAdd
             Exit Sub
         End If
         If txtPass.Text <> txtPass2.Text Then
-            MsgBox("The two passwords are not the same.", MsgBoxStyle.Information, Text)
+            MsgBox(My.Resources.String0104, MsgBoxStyle.Information, Text)
             txtPass.Text = ""
             txtPass2.Text = ""
             txtPass.Focus()

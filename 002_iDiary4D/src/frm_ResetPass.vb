@@ -29,7 +29,7 @@ Public Class frm_ResetPass
             Exit Sub
         End If
         If txtPass.Text <> txtPass2.Text Then
-            MsgBox("The two passwords are not the same.", MsgBoxStyle.Information, Text)
+            MsgBox(My.Resources.String0104, MsgBoxStyle.Information, Text)
             txtPass.Text = ""
             txtPass2.Text = ""
             txtPass.Focus()
