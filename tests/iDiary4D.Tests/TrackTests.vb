@@ -44,7 +44,8 @@ Public Class TrackTests
         Try
             Return m.Invoke(o, args)
         Catch ex As Reflection.TargetInvocationException
-            Throw ex.InnerException
+            Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
+            Return Nothing
         End Try
     End Function
 
