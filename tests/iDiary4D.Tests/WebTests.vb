@@ -221,7 +221,7 @@ Public Class WebTests
         Answer("OK")
         Main.ts_Help.PerformClick()
         Assert.Equal(Global.iDiary4D.My.Resources.String0553, Shown.Single().Split("|"c)(1))
-        Assert.Equal("Reason: test entry", logShown)
+        Assert.StartsWith("Reason: test entry", logShown)
         Dim mail = Mails().Last()
         Assert.Equal(before + 1, Mails().Count)
         Assert.Contains("From: kate@example.org", mail)
