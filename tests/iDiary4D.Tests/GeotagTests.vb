@@ -57,8 +57,7 @@ Public Class GeotagTests
     ' A user with one track, 2012-05-01 02:00:00 to 02:00:50 UTC, a point every 10 s moving east
     ' from 121.5 by 0.0001 degrees.
     Private Shared Sub UserWithTrack(id As String)
-        Answer()
-        AccountTests.CreateFirstUser(id, "pw")
+        ThemeTests.StartAs(id)
         TrackTests.ImportLog(TrackTests.Track(#5/1/2012 2:00:00 AM#, 6))
         Main.ts_MergeAuto.Checked = True
         Main.ts_MergeSelect.Checked = False
