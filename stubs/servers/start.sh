@@ -23,7 +23,7 @@ PY=/usr/bin/python3
 stop_all() {
     for f in "$RUN"/*.pid; do
         [ -f "$f" ] || continue
-        kill "$(cat "$f")" 2>/dev/null || true
+        kill "$(cat "$f" 2>/dev/null)" 2>/dev/null || true
         rm -f "$f"
     done
 }
