@@ -381,7 +381,6 @@ EnterPTRAli:
 
         Try
 
-            Dim DT_Temp As DataTable
             Dim TotalRecSize As Long
             Label1.Text = My.Resources.String0149
             ProgressBar1.Value = 0
@@ -426,37 +425,7 @@ EnterPTRAli:
             ProgressBar1.Value = 0
             ProcessGPSData(Me)
 
-            DT_Temp = UDB_ExecuteSQL("select Min(GPSTime) as minGPSTime, Max(GPSTime) as maxGPSTime From GPSTemp")
-
-            Dim minYear As Integer
-            Dim maxYear As Integer
-
-            ' If GPSTemp is empty, Min/Max return NULL and CDate throws. The year loop and the
-            ' GPSTemp delete are then skipped.
-            Try
-                minYear = CDate(DT_Temp.Rows(0).Item("minGPSTime")).ToString("s").Substring(0, 4)
-                maxYear = CDate(DT_Temp.Rows(0).Item("maxGPSTime")).ToString("s").Substring(0, 4)
-            Catch ex As Exception
-                GoTo YearsDone
-            End Try
-
-            For year As Integer = minYear To maxYear
-                Dim DT_YR As New DataTable
-                Dim sqlYR As String = "SELECT name FROM sqlite_master WHERE type='table' and name = 'GPSData" & year & "'"
-                DT_YR = UDB_ExecuteSQL(sqlYR)
-
-                If DT_YR.Rows.Count = 0 Then
-                    AddGPSTable(year)
-                    GPS_YR &= year & ";"
-                    ResetView()
-                End If
-
-                UDB_ExecuteSQL("Insert into GPSData" & year & " Select * from GPSTemp Where GPSTime >= '" & CDate(year & "-01-01T00:00:00").ToString("s") & "' and GPSTime <= '" & CDate(year & "-12-31T23:59:59").ToString("s") & "'")
-            Next
-
-            UDB_ExecuteSQL("Delete from GPSTemp")
-
-YearsDone:
+            CopyGPSTempToGPSData()
             Application.DoEvents()
             If focusGPSIDTmp <> "" Then focusGPSID = focusGPSIDTmp
             frm_main.showGPSHistory()
