@@ -65,12 +65,7 @@ Public Class AlbumTests
         ' The dialog opens in the folder kept as the last one; an empty one has no thumbnails to
         ' make while the dialog closes.
         recordOpenFileDir(TempDir())
-        WhenShown("DialogForm", Sub(f)
-                                    Dim dlg = Forms.frm_ImportFile.OpenFileDialog1
-                                    Dim combo = DirectCast(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg), ComboBox)
-                                    combo.Text = String.Join(" ", files.Select(Function(x) """" & x & """"))
-                                    DirectCast(GetType(FileDialog).GetField("openSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg), Button).PerformClick()
-                                End Sub)
+        ExportTests.AnswerFileDialog(Forms.frm_ImportFile.OpenFileDialog1, files)
     End Sub
 
     ' A small JPEG; exiftool gives it the tags asked for (e.g. "-DateTimeOriginal=2019:05:06 07:08:09").

@@ -29,11 +29,12 @@ Public Class ExportTests
     Private Shared WithEvents dialogWatcher As Timer
 
     ''' <summary>
-    ''' Answers the next showing of dlg with path, as a user typing it and clicking Open/Save.
+    ''' Answers the next showing of dlg with the paths, as a user typing them (several in quotes)
+    ''' and clicking Open/Save.
     ''' </summary>
-    Friend Shared Sub AnswerFileDialog(dlg As FileDialog, path As String)
+    Friend Shared Sub AnswerFileDialog(dlg As FileDialog, ParamArray paths() As String)
         dialogToAnswer = dlg
-        dialogPath = path
+        dialogPath = If(paths.Length = 1, paths(0), String.Join(" ", paths.Select(Function(p) """" & p & """")))
         dialogSeen = 0
         If dialogWatcher Is Nothing Then
             dialogWatcher = New Timer With {.Interval = 100}

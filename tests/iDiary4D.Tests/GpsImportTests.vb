@@ -46,23 +46,6 @@ Public Class GpsImportTests
         Return f
     End Function
 
-    Private Shared Function Field(Of T)(owner As Type, name As String, obj As Object) As T
-        Return CType(owner.GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(obj), T)
-    End Function
-
-    ' Answers the next showing of this file dialog with these files, as a user types them.
-    Friend Shared Sub PickFiles(dialog As FileDialog, ParamArray files() As String)
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               Dim form = Field(Of Form)(GetType(CommonDialog), "form", dialog)
-                               If form Is Nothing OrElse Not form.Visible Then Exit Sub
-                               t.Stop()
-                               Field(Of ComboBox)(GetType(FileDialog), "fileNameComboBox", dialog).Text = If(files.Length = 1, files(0), String.Join(" ", files.Select(Function(f) """" & f & """")))
-                               Field(Of Button)(GetType(FileDialog), "openSaveButton", dialog).PerformClick()
-                           End Sub
-        t.Start()
-    End Sub
-
     ' Answers the next overlap dialog: all stored ranges ticked (overwrite) or none (keep), the
     ' "only valid" and "apply to all" boxes, then Yes, or Cancel. Returns the waiting timer.
     Friend Shared Function AnswerOverlap(overwrite As Boolean, Optional onlyValid As Boolean = False, Optional applyAll As Boolean = False, Optional cancel As Boolean = False) As Timer
@@ -94,7 +77,7 @@ Public Class GpsImportTests
     Friend Shared Sub Import(ParamArray files() As String)
         Dim f = Forms.frm_ImportGPS
         f.Show()
-        PickFiles(f.OpenFileDialog1, files)
+        ExportTests.AnswerFileDialog(f.OpenFileDialog1, files)
         f.Button1.PerformClick()
     End Sub
 
@@ -110,7 +93,7 @@ Public Class GpsImportTests
     Public Sub PlainLogIsImportedFromTheMenuIntoTheTrackList()
         Login("gps1", False)
         Dim log = WriteLog("plain.txt", Track(0, 4))
-        PickFiles(Forms.frm_ImportGPS.OpenFileDialog1, log)
+        ExportTests.AnswerFileDialog(Forms.frm_ImportGPS.OpenFileDialog1, log)
         Forms.frm_main.btnImportGPS.PerformClick()
         Forms.frm_ImportGPS.Button1.PerformClick()
 

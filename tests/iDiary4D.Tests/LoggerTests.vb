@@ -167,7 +167,7 @@ Public Class LoggerTests
         Forms.frm_main.Run_PPC_Import()
         Dim f = Forms.frm_ImportGPS_PPC
         Assert.True(f.Visible)
-        GpsImportTests.PickFiles(f.OpenFileDialog1, log)
+        ExportTests.AnswerFileDialog(f.OpenFileDialog1, log)
         f.Button1.PerformClick()
         Assert.Equal(1, Count("select * from GPSHistory"))
         Assert.Equal(5, Count("select * from GPSData2012"))
