@@ -53,14 +53,18 @@ Public Class frm_Download
             Close()
             OpenOtherFile(targetFile)
         Else
-            ' The update check reads APDownLoaded from GARVOVIA.ini and, at login, from the
-            ' user's plrs.ini.
-            SetINIKey("GARVOVIA", "APDownLoaded", CStr(TextBox1.Tag), Application.StartupPath & "\GARVOVIA.ini")
-            SetINIKey("GARVOVIA", "APDownLoaded", CStr(TextBox1.Tag), PLRSPath)
             Close()
             If MsgBox("The update has been downloaded. Close the program now to install it?", vbYesNo + vbQuestion, Text) = vbYes Then
                 StartUpdate = True
                 frm_main.Close()
+                ' From the login this runs within the main window's start (its Shown event),
+                ' where under Mono closing the main window hides it but leaves the program running.
+                End
+            Else
+                ' Kept to install later: the update check reads APDownLoaded from GARVOVIA.ini
+                ' and, at login, from the user's plrs.ini.
+                SetINIKey("GARVOVIA", "APDownLoaded", CStr(TextBox1.Tag), Application.StartupPath & "\GARVOVIA.ini")
+                SetINIKey("GARVOVIA", "APDownLoaded", CStr(TextBox1.Tag), PLRSPath)
             End If
         End If
     End Sub

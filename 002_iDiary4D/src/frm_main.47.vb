@@ -521,6 +521,7 @@ ShowManual:
                 If MsgBox(My.Resources.String0534, vbYesNo + vbQuestion, My.Resources.String0527) = vbYes Then
                     StartUpdate = True
                     SetINIKey("GARVOVIA", "APDownLoaded", "", RegPath)   '開始更新，強迫下次啟動抓取最新版
+                    SetINIKey("GARVOVIA", "APDownLoaded", "", PLRSPath)   ' the login's update check reads it there
                     Me.Close()
                 End If
                 Exit Sub

@@ -176,6 +176,7 @@ Public Class WebTests
         Main.ts_CheckUpdate.PerformClick()
         Assert.Contains(Global.iDiary4D.My.Resources.String0534, Shown(0))
         Assert.True(StartUpdate)
+        Assert.Equal("", GetINIKey("GARVOVIA", "APDownLoaded", "", PLRSPath))    ' not offered again at the next login
         StartUpdate = False
     End Sub
 
