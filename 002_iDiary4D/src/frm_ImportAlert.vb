@@ -150,7 +150,8 @@ Public Class frm_ImportAlert
         For i = 0 To filecountall - 1
             Application.DoEvents()
             sourcefile = filelistall(i)
-            filename = Strings.Right(filelistall(i), Strings.Len(filelistall(i)) - Strings.InStrRev(filelistall(i), "\"))
+            ' The file is read through the path as picked and keeps a lower-cased name in the album.
+            filename = LCase(Strings.Right(filelistall(i), Strings.Len(filelistall(i)) - Strings.InStrRev(filelistall(i), "\")))
             ' The loop keeps asking until the name is at most 50 characters long.
             If filename.Length > 50 Then
                 MsgBox(filename & My.Resources.String0554)
@@ -279,13 +280,13 @@ Public Class frm_ImportAlert
         filelistallClone = filelistall.Clone
         If chkFileDel.Checked Then
             For i = 0 To filecountall - 1
-                filename = Strings.Right(filelistall(i), Strings.Len(filelistall(i)) - Strings.InStrRev(filelistall(i), "\"))
+                filename = LCase(Strings.Right(filelistall(i), Strings.Len(filelistall(i)) - Strings.InStrRev(filelistall(i), "\")))
                 destfile = Application.StartupPath + "\User\" + UserID + "\File\" + pname + "\" + filename
                 filelistall(i) = destfile
             Next
         Else
             For i = 0 To filecountall - 1
-                filename = Strings.Right(filelistall(i), Strings.Len(filelistall(i)) - Strings.InStrRev(filelistall(i), "\"))
+                filename = LCase(Strings.Right(filelistall(i), Strings.Len(filelistall(i)) - Strings.InStrRev(filelistall(i), "\")))
                 destfile = Application.StartupPath + "\User\" + UserID + "\File\" + pname + "\" + filename
                 filelistall(i) = destfile
             Next

@@ -94,18 +94,17 @@ Public Class frm_ImportFile
                             allfileExAppReload = Global.iDiary4D.Module1.filelistall(i).ToString
                             ' x is the file name of the existing entry, and m is its folder
                             ' without the trailing backslash.
-                            Dim x As String = allfileExAppReload.Substring(allfileExAppReload.LastIndexOf("\"c) + 1)
+                            Dim x As String = LCase(allfileExAppReload.Substring(allfileExAppReload.LastIndexOf("\"c) + 1))
                             Dim m As String = Strings.Left(allfileExAppReload, (allfileExAppReload.LastIndexOf("\"c)))
 
                             tempFileex = foundfile
-                            Dim y As String = tempFileex.Substring(tempFileex.LastIndexOf("\"c) + 1)
+                            Dim y As String = LCase(tempFileex.Substring(tempFileex.LastIndexOf("\"c) + 1))
                             Dim n As String = Strings.Left(tempFileex, (tempFileex.LastIndexOf("\"c)))
 
 
-                            ' filelistall holds lower-cased paths, so the chosen path is
-                            ' lower-cased before comparing. An exact path match is already in the
-                            ' list and is skipped without asking.
-                            If Global.iDiary4D.Module1.filelistall(i).ToString = LCase(foundfile) Then
+                            ' Paths and names are compared lower-cased. An exact path match is
+                            ' already in the list and is skipped without asking.
+                            If LCase(Global.iDiary4D.Module1.filelistall(i).ToString) = LCase(foundfile) Then
                                 counting = 1
                             ElseIf x = y And ImportSameMode <> 2 And ImportSameMode <> 4 Then
 
@@ -166,7 +165,7 @@ Public Class frm_ImportFile
                             ' The array grows by one slot per accepted file. Example: filecountall
                             ' 3 -> 4 gives bounds 0 To 3, and the new path goes into slot 3.
                             ReDim Preserve Global.iDiary4D.Module1.filelistall(0 To Global.iDiary4D.Module1.filecountall - 1)
-                            Global.iDiary4D.Module1.filelistall(Global.iDiary4D.Module1.filecountall - 1) = LCase(foundfile)
+                            Global.iDiary4D.Module1.filelistall(Global.iDiary4D.Module1.filecountall - 1) = foundfile
                         End If
 
                     Else
@@ -175,7 +174,7 @@ Public Class frm_ImportFile
 
                         Global.iDiary4D.Module1.filecountall = Global.iDiary4D.Module1.filecountall + 1
                         ReDim Preserve Global.iDiary4D.Module1.filelistall(0 To Global.iDiary4D.Module1.filecountall - 1)
-                        Global.iDiary4D.Module1.filelistall(Global.iDiary4D.Module1.filecountall - 1) = LCase(foundfile)
+                        Global.iDiary4D.Module1.filelistall(Global.iDiary4D.Module1.filecountall - 1) = foundfile
 
                     End If
 

@@ -212,7 +212,8 @@ Public Class AlbumTests
     <Fact>
     Public Sub ImportTakesTheTimeFromExifAviOrFileAndTheExifPosition()
         StartMain("exif")
-        Dim src = TempDir()
+        ' A folder whose path has capitals, read through the path as picked.
+        Dim src = Path.Combine(TempDir(), "Pictures", "Trip")
         Dim files = {
             MakeJpg(src, "a.jpg", "-DateTimeOriginal=2019:05:06 07:08:09"),
             MakeJpg(src, "b.jpg", "-Make=Cam"),
