@@ -195,7 +195,9 @@ Partial Public Class frm_main
                 ProgressBar3.Value = ProgressBar3.Maximum
                 ProgressBar3.Visible = False
             End If
-            ' Both branches end by reloading the directory tree, theme links and GPS history.
+            ' Both branches end by reloading the directory tree, theme links and GPS history. The
+            ' album in focus may be one just deleted, so no album is focused again.
+            focusDirID = ""
             Call showDir()
             Call showProjectLink()
             Call showGPSHistory()

@@ -523,7 +523,8 @@ Public Class AlbumTests
     <Fact>
     Public Sub DeleteAlbumRemovesItsFilesRecordsAndLinks()
         StartMain("del")
-        ImportInto("Other", MakeJpg(TempDir(), "b.jpg", "-DateTimeOriginal=2019:05:07 07:08:09"))
+        ' "Trip" is the only album of its year.
+        ImportInto("Other", MakeJpg(TempDir(), "b.jpg", "-DateTimeOriginal=2018:05:07 07:08:09"))
         ImportInto("Trip", MakeJpg(TempDir(), "a.jpg", "-DateTimeOriginal=2019:05:06 07:08:09"))
         Dim fid = UDB_ExecuteSQL("select FID from ImportFileRec where PID='Trip'").Rows(0)(0)
         UDB_ExecuteSQL("insert into UserProject(PName,PTime,PTimeE,PMemo,PKeyWord) values ('T','2019-05-01T00:00:00','2019-05-09T00:00:00','','')")
