@@ -165,12 +165,14 @@ Public Class f_FileProperty
 
     ''' <summary>
     ''' Each text change, including setting it on load, writes the memo at once, so it is saved even
-    ''' without Apply.
+    ''' without Apply. The album's plrs.ini gets it too, where the file's info text and the export
+    ''' read it.
     ''' </summary>
     Private Sub txtFileContent_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtFileContent.TextChanged
         Dim sqlstr As String
         sqlstr = "update importFileRec set memo='" & Replace(txtFileContent.Text, "'", "''") & "' where PID='" & Replace(subfilename, "'", "''") & "' and FileName='" & Replace(filename, "'", "''") & "'"
         UDB_ExecuteSQL(sqlstr)
+        SetINIKey(filename, "memo", txtFileContent.Text, Application.StartupPath & "\User\" & UserID & "\File\" & subfilename & "\plrs.ini")
     End Sub
 
 

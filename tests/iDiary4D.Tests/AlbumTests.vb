@@ -357,6 +357,7 @@ Public Class AlbumTests
         prop.btnApply.PerformClick()
         Dim rec = UDB_ExecuteSQL("select * from ImportFileRec where Filename='m.jpg'").Rows(0)
         Assert.Equal("not mine", rec("Memo"))
+        Assert.Equal("not mine", GetINIKey("m.jpg", "memo", "", Path.Combine(AlbumDir("prop", "Trip"), "plrs.ini")))
         Assert.False(CBool(rec("myOwnFile")))
     End Sub
 
