@@ -74,6 +74,9 @@ Public Class frm_MergeProcess
                     frm_main.WebToPicturebox()
                     frm_main.Focus()
 
+                    ' Close raises FormClosed, where Mono enables again the windows that
+                    ' ShowDialog disabled; Dispose alone leaves them disabled.
+                    Close()
                     Dispose()
                 End If
         End Select

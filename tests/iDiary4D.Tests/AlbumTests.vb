@@ -115,13 +115,18 @@ Public Class AlbumTests
     ' Imports the files into the named new album through frm_ImportFile and frm_ImportAlert, as
     ' the user's own files, without geotagging.
     Friend Shared Sub ImportInto(album As String, ParamArray files() As String)
+        ImportInto(album, False, files)
+    End Sub
+
+    ' The same, geotagging the files at its end when asked to.
+    Friend Shared Sub ImportInto(album As String, geotag As Boolean, ParamArray files() As String)
         Forms.frm_main.ts_ImportFile.PerformClick()
         PickFiles(files)
         Forms.frm_ImportFile.btnAddFile.PerformClick()
         Forms.frm_ImportFile.btnImportFile.PerformClick()
         Forms.frm_ImportAlert.RadioAddDir.Checked = True
         Forms.frm_ImportAlert.TextAddDir.Text = album
-        Answer("Yes", "No")
+        Answer("Yes", If(geotag, "Yes", "No"))
         Forms.frm_ImportAlert.Button2.PerformClick()
     End Sub
 

@@ -294,6 +294,19 @@ Public Class GeotagTests
         Assert.True(CBool(ra("ifGPSLink")))
         Assert.Equal(121.5002, CDbl(ra("X")), 6)
     End Sub
+    ' An import geotagged at its end (frm_MergeProcess shown modally from frm_ImportAlert) closes
+    ' the import window and leaves the main window enabled.
+    <Fact>
+    Public Sub AnImportGeotaggedAtItsEndLeavesTheMainWindowEnabled()
+        UserWithTrack("impgeo")
+        Dim taken = #5/1/2012 2:00:20 AM#.AddHours(CurrentTimeZone)
+        merger = New Timer With {.Interval = 200}
+        merger.Start()
+        AlbumTests.ImportInto("Trip", True, AlbumTests.MakeJpg(Path.Combine(Path.GetTempPath, "impgeo"), "a.jpg", "-DateTimeOriginal=" & taken.ToString("yyyy:MM:dd HH:mm:ss")))
+        Assert.True(CBool(FileRec("a.jpg")("ifGPSLink")))
+        Assert.False(IsOpen("frm_ImportFile"))
+        Assert.True(Main.Enabled)
+    End Sub
     <Fact>
     Public Sub TheTracksOwnZoneIsOfferedForTheCameraAndMatchesItsLocalTime()
         UserWithTrack("geolocal")
