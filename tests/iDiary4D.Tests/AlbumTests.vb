@@ -115,13 +115,18 @@ Public Class AlbumTests
     ' Imports the files into the named new album through frm_ImportFile and frm_ImportAlert, as
     ' the user's own files, without geotagging.
     Friend Shared Sub ImportInto(album As String, ParamArray files() As String)
+        ImportInto(album, False, files)
+    End Sub
+
+    ' The same, geotagging the files at its end when asked to.
+    Friend Shared Sub ImportInto(album As String, geotag As Boolean, ParamArray files() As String)
         Forms.frm_main.ts_ImportFile.PerformClick()
         PickFiles(files)
         Forms.frm_ImportFile.btnAddFile.PerformClick()
         Forms.frm_ImportFile.btnImportFile.PerformClick()
         Forms.frm_ImportAlert.RadioAddDir.Checked = True
         Forms.frm_ImportAlert.TextAddDir.Text = album
-        Answer("Yes", "No")
+        Answer("Yes", If(geotag, "Yes", "No"))
         Forms.frm_ImportAlert.Button2.PerformClick()
     End Sub
 
@@ -212,7 +217,8 @@ Public Class AlbumTests
     <Fact>
     Public Sub ImportTakesTheTimeFromExifAviOrFileAndTheExifPosition()
         StartMain("exif")
-        Dim src = TempDir()
+        ' A folder whose path has capitals, read through the path as picked.
+        Dim src = Path.Combine(TempDir(), "Pictures", "Trip")
         Dim files = {
             MakeJpg(src, "a.jpg", "-DateTimeOriginal=2019:05:06 07:08:09"),
             MakeJpg(src, "b.jpg", "-Make=Cam"),
@@ -356,6 +362,7 @@ Public Class AlbumTests
         prop.btnApply.PerformClick()
         Dim rec = UDB_ExecuteSQL("select * from ImportFileRec where Filename='m.jpg'").Rows(0)
         Assert.Equal("not mine", rec("Memo"))
+        Assert.Equal("not mine", GetINIKey("m.jpg", "memo", "", Path.Combine(AlbumDir("prop", "Trip"), "plrs.ini")))
         Assert.False(CBool(rec("myOwnFile")))
     End Sub
 
@@ -522,7 +529,8 @@ Public Class AlbumTests
     <Fact>
     Public Sub DeleteAlbumRemovesItsFilesRecordsAndLinks()
         StartMain("del")
-        ImportInto("Other", MakeJpg(TempDir(), "b.jpg", "-DateTimeOriginal=2019:05:07 07:08:09"))
+        ' "Trip" is the only album of its year.
+        ImportInto("Other", MakeJpg(TempDir(), "b.jpg", "-DateTimeOriginal=2018:05:07 07:08:09"))
         ImportInto("Trip", MakeJpg(TempDir(), "a.jpg", "-DateTimeOriginal=2019:05:06 07:08:09"))
         Dim fid = UDB_ExecuteSQL("select FID from ImportFileRec where PID='Trip'").Rows(0)(0)
         UDB_ExecuteSQL("insert into UserProject(PName,PTime,PTimeE,PMemo,PKeyWord) values ('T','2019-05-01T00:00:00','2019-05-09T00:00:00','','')")
