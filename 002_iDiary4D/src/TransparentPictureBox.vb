@@ -29,17 +29,18 @@ Public Class TransparentPictureBox
     Public Sub New()
         refresher = New Timer()
         AddHandler refresher.Tick, AddressOf TimerOnTick
-        ' The timer fires once, 50 ms after construction, to rebuild the window after layout has
-        ' settled; TimerOnTick stops it.
+        ' The timer fires once, 50 ms after construction or after a move, to rebuild the window
+        ' after layout has settled; TimerOnTick stops it.
         refresher.Interval = 50
         refresher.Start()
     End Sub
 
     Protected Overrides Sub OnMove(ByVal e As EventArgs)
         Try
-            ' Rebuilding the window makes it pick up what is beneath it at the new position. Any
-            ' failure here is ignored.
-            RecreateHandle()
+            ' Rebuilding the window makes it pick up what is beneath it at the new position. It
+            ' waits for the timer: rebuilt within the move, the window being moved is gone before
+            ' the move ends (Mono). Any failure here is ignored.
+            refresher.Start()
         Catch ex As Exception
         End Try
     End Sub
