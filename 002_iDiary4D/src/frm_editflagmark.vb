@@ -78,7 +78,8 @@ Public Class frm_EditFlagMark
             Me.SetDesktopLocation(my_startx, my_starty)
         End If
 
-        Dim allCheck As DataRow() = frm_main.flagDR
+        ' The flags of the window that opened this one, the main window or the track window.
+        Dim allCheck As DataRow() = If(TypeOf Owner Is frm_GPSTrack, CType(Owner, frm_GPSTrack).flagDR, frm_main.flagDR)
         If allCheck.Length > 0 Then
             top = 5
             panelFlagMark.Controls.Clear()

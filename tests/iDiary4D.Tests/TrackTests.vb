@@ -262,6 +262,54 @@ Public Class TrackTests
         Assert.Equal(2L, UDB_ExecuteSQL("select Status from GPSHistory where GPSID=1").Rows(0)(0))
     End Sub
     <Fact>
+    Public Sub TheTrackWindowsBoxFollowsADragUpAndLeft()
+        UserWithTracks("winbox")
+        Main.TabDataCtrl.SelectedIndex = 2
+        SelectTracks(0)
+        Main.ts_OpenGPSData.PerformClick()
+        callForm(iDiary4D.My.MyProject.Forms.frm_GPSTrack, Main)
+        Dim w = iDiary4D.My.MyProject.Forms.frm_GPSTrack
+        w.btnEdit.PerformClick()
+        ' The window is active, as its Activated event leaves it; the mouse is pressed, dragged up
+        ' and left, and released.
+        SetField(w, "FormActivate", True)
+        Dim map = w.TransparentPictureBox1
+        Run(w, "TransparentPictureBox1_MouseDown", map, New MouseEventArgs(MouseButtons.Left, 1, 200, 200, 0))
+        Run(w, "TransparentPictureBox1_MouseMove", map, New MouseEventArgs(MouseButtons.Left, 0, 150, 160, 0))
+        Run(w, "TransparentPictureBox1_MouseMove", map, New MouseEventArgs(MouseButtons.Left, 0, 100, 120, 0))
+        Assert.Equal(New Drawing.Rectangle(100, 120, 100, 80), w.TransparentPictureBox2.Bounds)
+        Run(w, "TransparentPictureBox1_MouseUp", map, New MouseEventArgs(MouseButtons.Left, 1, 100, 120, 0))
+        w.Dispose()
+    End Sub
+    <Fact>
+    Public Sub AFlagMarkOfTheTrackWindowGetsItsNote()
+        Answer()
+        AccountTests.CreateFirstUser("winflag", "pw")
+        ' The logger's flag key was pressed at the third point.
+        Dim log = Track(#5/1/2012 2:00:00 AM#, 6)
+        log(2) = log(2).Replace(",0,,35", ",0,L,35")
+        ImportLog(log)
+        intTimeZoneType = 0
+        mapWidthInit()
+        Main.showGPSHistory()
+        Main.TabDataCtrl.SelectedIndex = 2
+        SelectTracks(0)
+        Main.ts_OpenGPSData.PerformClick()
+        callForm(iDiary4D.My.MyProject.Forms.frm_GPSTrack, Main)
+        Dim w = iDiary4D.My.MyProject.Forms.frm_GPSTrack
+        ' Mode 7: the box around the flag point opens its note.
+        Run(w, "showFlagMarkContent", New Object() {CType(Field(w, "DT"), DataTable).Select("flag='L'")})
+        Dim f = iDiary4D.My.MyProject.Forms.frm_EditFlagMark
+        Assert.Equal(2, f.panelFlagMark.Controls.Count)
+        f.panelFlagMark.Controls(1).Text = "Bridge"
+        f.btnSave.PerformClick()
+        Dim m = UDB_ExecuteSQL("select * from FlagMark")
+        Assert.Equal(1, m.Rows.Count)
+        Assert.Equal(#5/1/2012 2:00:20 AM#, CDate(m.Rows(0)("GPSTime")))
+        Assert.Equal("Bridge", m.Rows(0)("Content"))
+        w.Dispose()
+    End Sub
+    <Fact>
     Public Sub TheDateFilterFindsTracksByTheirDayInTheHomeOrTheirOwnZone()
         UserWithTracks("filter")
         ' A track recorded at 20:00 UTC on May 2nd in Tokyo, where it was already May 3rd.
