@@ -196,6 +196,9 @@ Partial Public Class frm_FileTimeFix
         txtSDate.Enabled = False
         Me.UseWaitCursor = True
         Application.DoEvents()
+        ReDim FileNameList(filelist.Items.Count - 1)
+        ReDim FilePathList(filelist.Items.Count - 1)
+        ReDim FileTimeList(filelist.Items.Count - 1)
         For i As Integer = 0 To Me.filelist.Items.Count - 1
             Application.DoEvents()
             Dim NameStr As String = filelist.Items(i).Text
@@ -212,6 +215,9 @@ Partial Public Class frm_FileTimeFix
 
             ' One ImportFileRec row is expected per file. An empty result makes Rows(0) throw.
             Dim ct1 As DateTime = CDate(DT1.Rows(0).Item("FileTime"))
+            FileNameList(i) = NameStr
+            FilePathList(i) = filelist.Items(i).Name
+            FileTimeList(i) = ct1.ToString("s")
             ' The offset is added to each file's own stored FileTime, not to the shown time, so
             ' the spacing between the selected files is kept.
             Dim curtime2 As DateTime = ct1.AddSeconds(bytesSent)

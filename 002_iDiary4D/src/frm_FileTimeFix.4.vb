@@ -400,7 +400,9 @@ Partial Public Class frm_FileTimeFix
                 ' up read-only, whatever its flag was before.
                 System.IO.File.SetAttributes(FilePath, IO.FileAttributes.Normal)
 
-                WriteJpgOriTime(FilePath, FileTime)
+                ' Written by exiftool, as the restore of the original time does it: under Mono GDI+
+                ' cannot open the backslash path and saves the picture without its EXIF data.
+                Shell("""" & Application.StartupPath & "\exiftool.exe"" -DateTimeOriginal=""" & Format(FileTime, "yyyy/MM/dd HH:mm:ss") & """ -overWrite_original """ & FilePath & """", AppWinStyle.Hide, True, -1)
                 System.IO.File.SetAttributes(FilePath, IO.FileAttributes.ReadOnly)
             End If
 

@@ -32,6 +32,9 @@ Partial Public Class frm_FileTimeFix
 		ProgressBar1.Minimum = 0
 		ProgressBar1.Maximum = filelist.Items.Count
 		ProgressBar1.Value = 0
+		ReDim FileNameList(filelist.Items.Count - 1)
+		ReDim FilePathList(filelist.Items.Count - 1)
+		ReDim FileTimeList(filelist.Items.Count - 1)
 		For k = 0 To filelist.Items.Count - 1
 			fPath = filelist.Items(k).Name
 			fName = filelist.Items(k).Text
@@ -53,6 +56,9 @@ Partial Public Class frm_FileTimeFix
 			' assumes every listed file has a catalogue row.
 			sql1= "select * from ImportFileRec where Filename='" & fName.Replace("'", "''") & "' and PID='" & fDir.Replace("'", "''") & "'"
 			DT1= Module1.UDB_ExecuteSQL(sql1)
+			FileNameList(k) = fName
+			FilePathList(k) = fPath
+			FileTimeList(k) = CDate(DT1.Rows(0)("FileTime")).ToString("s")
 			' FileTime is copied back from origTime and IfTimeModify is cleared, so the catalogue
 			' matches the restored file.
 			sql1 = "update ImportFileRec set FileTime=origTime,IfTimeModify=0 where PID='" & fDir.Replace("'", "''") & "'  and filename='" & fName.Replace("'", "''") & "'"

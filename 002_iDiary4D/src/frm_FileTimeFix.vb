@@ -88,9 +88,11 @@ Partial Public Class frm_FileTimeFix
     ''' appended directly.
     ''' </summary>
     Dim FolderPath As String = Application.StartupPath & "\User\" & UserID & "\File\"
-    Dim FileNameList As String()
-    Dim FilePathList As String()
-    Dim FileTimeList As String()
+    ' The files' times before the last change, for btnUndo. Shared: an adjustment disposes the
+    ' window, and the Undo comes in the next one.
+    Shared FileNameList As String()
+    Shared FilePathList As String()
+    Shared FileTimeList As String()
 
     Dim starttime As String
     Dim endtime As String

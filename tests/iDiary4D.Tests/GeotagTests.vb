@@ -211,6 +211,23 @@ Public Class GeotagTests
         Assert.Equal(#5/1/2012 3:00:20 AM#, CDate(ra("origTime")))
     End Sub
     <Fact>
+    Public Sub UndoGivesFixedFilesTheirEarlierTimesBack()
+        UserWithTrack("fixundo")
+        Dim a = Photo("trip", "a.jpg", #5/1/2012 3:00:20 AM#)
+        Dim w = FileTimeFix(a)
+        w.txtSDate.Focus()
+        w.txtSDate.Value = #5/1/2012 2:00:20 AM#
+        Answer("No")
+        TrackTests.Run(w, "btnAdjust_Click", w.btnAdjust, EventArgs.Empty)
+        Assert.Equal(#5/1/2012 2:00:20 AM#, CDate(FileRec("a.jpg")("FileTime")))
+        ' The fix closed the window; Undo in the one opened next.
+        w = FileTimeFix(a)
+        Answer("Yes", "OK")
+        w.btnUndo.PerformClick()
+        Assert.Equal(#5/1/2012 3:00:20 AM#, CDate(FileRec("a.jpg")("FileTime")))
+        w.Dispose()
+    End Sub
+    <Fact>
     Public Sub RestoringOriginalTimesPutsBackTheTimeTheCameraRecorded()
         UserWithTrack("restore")
         Dim a = Photo("trip", "a.jpg", #5/1/2012 3:00:20 AM#)
