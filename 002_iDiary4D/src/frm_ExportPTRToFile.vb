@@ -62,12 +62,15 @@ Public Class frm_ExportPTRToFile
         Catch ex As Exception
 
         End Try
-        ' Closes the dialog whether the export finished or threw.
+        ' Closes the dialog whether the export finished or threw. Closed before it is disposed,
+        ' so that Mono enables again the windows its ShowDialog disabled.
+        Me.Close()
         Me.Dispose()
 
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
+        Me.Close()
         Me.Dispose()
     End Sub
 

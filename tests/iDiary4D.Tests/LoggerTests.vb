@@ -126,6 +126,10 @@ Public Class LoggerTests
         Answer("OK")
         Forms.frm_PTRDownload.Button3.PerformClick()
         Assert.Equal(GpsImportTests.Track(0, 4), File.ReadAllLines(saved, Text.Encoding.GetEncoding(950)))
+        ' After a save the list opens again.
+        Forms.frm_main.ts_PTRManage.PerformClick()
+        Assert.True(Forms.frm_PTRDownload.Visible)
+        Forms.frm_PTRDownload.Button2.PerformClick()
     End Sub
 
     ' Logger settings: read, changed and written back; the memory erased.
