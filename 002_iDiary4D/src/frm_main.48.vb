@@ -208,7 +208,8 @@ Partial Public Class frm_main
       Catch ex As Exception
         collectErr(ex.StackTrace & vbCrLf, ex.Message, "main_019")
       End Try
-      Dim PPProjectName As String = Me.TreeViewTopic.SelectedNode.Parent.Text '保存第二层文件夹的名字
+      ' A theme itself has no parent: ParentNode stays "" and its own files are listed.
+      Dim PPProjectName As String = ParentNode '保存第二层文件夹的名字
 
       If PPProjectName = filesharedir Then  '调出共享出去的文件目录
         Me.fileList.Clear()

@@ -429,32 +429,29 @@ Partial Public Class frm_main
     End Sub
 
     ''' <summary>
-    ''' A theme opens on its file node, as FocusProject does, and the file node lists the theme's
-    ''' files as MyDirClick lists an album's. Track nodes are drawn by a double click or by dragging
-    ''' them onto the map. Nothing is listed while something is dragged over the tree.
+    ''' A theme opens and stays selected, so what reads the selected theme node gets the theme; it
+    ''' and its file node list the theme's files as MyDirClick lists an album's. Track nodes are
+    ''' drawn by a double click or by dragging them onto the map. Nothing is listed while something
+    ''' is dragged over the tree.
     ''' </summary>
     Private Sub TreeViewTopic_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeViewTopic.AfterSelect
         If isDrag Then Exit Sub
         lblGPSTimeInfo.Visible = False
         fileSelectStr = ""
-        If e.Node.Level = 0 Then
-            e.Node.Expand()
-            ' The file node is keyed by the theme's PPID.
-            If e.Node.Nodes.ContainsKey(e.Node.Name) Then
-                TreeViewTopic.SelectedNode = e.Node.Nodes(e.Node.Name)
-            Else
-                ' A listing still waiting for its timer would read the cleared rows.
-                TimerListFile.Enabled = False
-                fileList.Clear()
-                DTFile = Nothing
-                DrawPointSQL = ""
-            End If
-        ElseIf e.Node.Level = 1 And e.Node.Name = e.Node.Parent.Name Then
+        If e.Node.Level = 0 Then e.Node.Expand()
+        ' The file node is keyed by the theme's PPID.
+        If e.Node.Nodes.ContainsKey(e.Node.Name) OrElse (e.Node.Level = 1 AndAlso e.Node.Name = e.Node.Parent.Name) Then
             ZoomToLayer = True
             ShowProjFile()
             ShowFile = True
             ZTLayer()
             ResetMap()
+        ElseIf e.Node.Level = 0 Then
+            ' A listing still waiting for its timer would read the cleared rows.
+            TimerListFile.Enabled = False
+            fileList.Clear()
+            DTFile = Nothing
+            DrawPointSQL = ""
         End If
     End Sub
 

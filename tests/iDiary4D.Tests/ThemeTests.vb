@@ -135,6 +135,9 @@ Public Class ThemeTests
     Public Sub EditRenamesTheSelectedTheme()
         StartAs("tina")
         Dim ppid = AddTheme("Alps")
+        ' A theme with files, which has its file node.
+        Link(ppid, AddFile("Trip", "a.jpg"))
+        Main.showProjectLink()
         Main.TreeViewTopic.SelectedNode = Main.TreeViewTopic.Nodes(ppid.ToString)
         Main.btnProjEdit.PerformClick()
         Dim d = iDiary4D.My.MyProject.Forms.frm_AddDialog
@@ -181,8 +184,8 @@ Public Class ThemeTests
         UDB_ExecuteSQL("insert into GPSLinkTable(PPID,GPSID) values (@p0,@p1)", ppid, gpsid)
         Main.showProjectLink()
         Main.TreeViewTopic.SelectedNode = Main.TreeViewTopic.Nodes(ppid.ToString)
-        ' The theme opens on its file node, which lists the one linked file.
-        Assert.Equal(1, Main.TreeViewTopic.SelectedNode.Level)
+        ' The theme stays selected and lists the one linked file, as its file node does.
+        Assert.Equal(0, Main.TreeViewTopic.SelectedNode.Level)
         Pump(Function() Main.fileList.Items.Count > 0)
         Assert.Equal(1, Main.fileList.Items.Count)
         Assert.EndsWith("a.jpg", Main.fileList.Items(0).Name)
