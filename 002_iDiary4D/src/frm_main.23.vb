@@ -382,9 +382,9 @@ Partial Public Class frm_main
         Call Me.Update()
         frm_AddDialog.Tag = "DIR"
         If frm_AddDialog.ShowDialog() = vbOK Then
-            sql1 = "select PName from UserProject order by ptime desc"
+            sql1 = "select PName from UserProject order by PPID desc limit 1"
             dt_selprj = UDB_ExecuteSQL(sql1)
-            ' The project with the latest ptime is taken as the one just created by the dialog.
+            ' The project with the highest PPID is the one just created by the dialog.
             Call addFileToProject(dt_selprj.Rows(0)("PName"))
         End If
     End Sub

@@ -470,6 +470,22 @@ Public Class AlbumTests
         Assert.Equal({"a.jpg", "m.jpg"}, links.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
     End Sub
 
+    ' File list > Add to theme > New theme links the chosen files to the theme just made, though
+    ' another theme is dated later.
+    <Fact>
+    Public Sub NewThemeFromTheFileListLinksTheFilesToIt()
+        ShowTrip("newtheme")
+        UDB_ExecuteSQL("insert into UserProject(PName,PTime,PTimeE,PMemo,PKeyWord) values ('Later','2030-01-01T00:00:00','2030-01-02T00:00:00','','')")
+        SelectFiles("a.jpg", "m.jpg")
+        WhenShown("frm_AddDialog", Sub(f)
+                                       CType(f, frm_AddDialog).txtProjName.Text = "Holiday"
+                                       CType(f, frm_AddDialog).Button2.PerformClick()
+                                   End Sub)
+        Forms.frm_main.AddNewThemeToolStripMenuItem1.PerformClick()
+        Dim links = UDB_ExecuteSQL("select B.PName from LinkTable as A, UserProject as B where A.PPID=B.PPID")
+        Assert.Equal({"Holiday", "Holiday"}, links.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray())
+    End Sub
+
     <Fact>
     Public Sub AddAlbumMakesTheRowTheFolderAndTheNode()
         StartMain("add")
