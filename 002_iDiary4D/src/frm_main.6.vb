@@ -406,6 +406,7 @@ Partial Public Class frm_main
         sql1 = "select * from UserProject " & StrOrder
         proj = UDB_ExecuteSQL(sql1)
         ExistThemeToolStripMenuItem.DropDownItems.Clear()
+        TrackAddExistThemeToolStripMenuItem.DropDownItems.Clear()
         ' The menu is enabled only when at least one project exists.
         If proj.Rows.Count > 0 Then
             ExistThemeToolStripMenuItem.Enabled = True
@@ -417,6 +418,10 @@ Partial Public Class frm_main
             ExistThemeToolStripMenuItem.DropDownItems.Add(_nItem)
             ' Every item shares one handler, and the item text is the project name.
             AddHandler _nItem.Click, AddressOf ExistThemeToolStripMenuItem_Click
+            ' The GPS list's menu lists the same themes, and its items link the selected tracks.
+            Dim _tItem As New ToolStripMenuItem(proj.Rows(index)("PName").ToString)
+            TrackAddExistThemeToolStripMenuItem.DropDownItems.Add(_tItem)
+            AddHandler _tItem.Click, AddressOf ToolStripMenuItemNew_Click
         Next
 
         ' The focused project is applied only while the first tab is showing.

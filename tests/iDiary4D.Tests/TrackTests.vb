@@ -115,6 +115,27 @@ Public Class TrackTests
         Assert.Equal("12/05/01 13:00:00", Main.ListViewGPSData.Items(1).SubItems(1).Text)
     End Sub
 
+    ' GPS list > Add to theme > Existing theme lists the themes; an item links the selected track
+    ' to its theme.
+    <Fact>
+    Public Sub ExistingThemeItemLinksTheSelectedTrack()
+        UserWithTracks("theme")
+        For Each name In {"Alps", "Coast"}
+            UDB_ExecuteSQL("insert into UserProject(PName,PTime,PTimeE,PMemo,PKeyWord) values (@p0,'2012-05-01T00:00:00','2012-05-01T00:00:00','','')", name)
+        Next
+        Main.showProjectLink()
+        Dim items = Main.TrackAddExistThemeToolStripMenuItem.DropDownItems.Cast(Of ToolStripItem).ToArray()
+        Assert.Equal({"Alps", "Coast"}, items.Select(Function(m) m.Text).ToArray())
+        SelectTracks(1)
+        Dim gpsid = CInt(Main.ListViewGPSData.Items(1).Name)
+        Answer("No")
+        items(1).PerformClick()
+        Dim links = UDB_ExecuteSQL("select B.PName, A.GPSID from GPSLinkTable as A, UserProject as B where A.PPID=B.PPID")
+        Assert.Equal(1, links.Rows.Count)
+        Assert.Equal("Coast", links.Rows(0)("PName"))
+        Assert.Equal(gpsid, CInt(links.Rows(0)("GPSID")))
+    End Sub
+
     <Fact>
     Public Sub DeletingTracksRemovesPointsHistoryAndFileLinks()
         UserWithTracks("del")
