@@ -493,7 +493,7 @@ Partial Public Class frm_main
     End Sub
 
     '視訊分享取消
-    Private Sub btnShareCancel_Click(sender As System.Object, e As System.EventArgs) Handles btnShareCancel.Click, menu_EndShare.Click
+    Private Sub btnShareCancel_Click(sender As System.Object, e As System.EventArgs) Handles btnShareCancel.Click
         Call EndShare()
 
     End Sub
