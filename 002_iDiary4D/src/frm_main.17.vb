@@ -525,8 +525,11 @@ Partial Public Class frm_main
     End Sub
 
     Private Sub ts_PrintPreview_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ts_PrintPreview.Click
+        ' Mono's preview leaves its own print controller on the document; Print needs its own back.
+        Dim controller As PrintController = PrintDocument1.PrintController
         dlgPrintPreview.Document = PrintDocument1
         dlgPrintPreview.ShowDialog()
+        PrintDocument1.PrintController = controller
     End Sub
 
     Private Sub ts_Print_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ts_Print.Click

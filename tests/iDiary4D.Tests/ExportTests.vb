@@ -229,11 +229,13 @@ Public Class ExportTests
     End Sub
 
     ' File ▸ Print preview and Page setup (disabled in std; their handlers are called here) show
-    ' their dialogs on the window's document: the preview prints the page into the dialog.
+    ' their dialogs on the window's document: the preview prints the page into the dialog, and
+    ' Print after it prints to the printer again.
     <Fact>
     Public Sub PreviewAndPageSetupShowTheDocument()
         Main.PictureBox1.Image = New Bitmap(300, 200)
-        Main.PrintDocument1.PrintController = New Printing.StandardPrintController
+        Dim printer As New PageCapture
+        Main.PrintDocument1.PrintController = printer
         Dim printed = 0
         Dim count As Printing.PrintPageEventHandler = Sub(s, e) printed += 1
         AddHandler Main.PrintDocument1.PrintPage, count
@@ -250,6 +252,9 @@ Public Class ExportTests
         closer.Start()
         Main.ts_PrintPreview.PerformClick()
         Assert.Equal(1, printed)
+        Assert.Empty(printer.Pages)
+        Main.ts_Print.PerformClick()
+        Assert.Single(printer.Pages)
         Main.ts_PageSet.PerformClick()
         closer.Stop()
         RemoveHandler Main.PrintDocument1.PrintPage, count
