@@ -70,6 +70,28 @@ Public Class TrackTests
         Main.showGPSHistory()
     End Sub
 
+    ' A logged-in user with one track of six points whose given point carries the logger's flag.
+    Private Shared Sub UserWithFlaggedTrack(id As String, point As Integer)
+        Answer()
+        AccountTests.CreateFirstUser(id, "pw")
+        Dim log = Track(#5/1/2012 2:00:00 AM#, 6)
+        log(point) = log(point).Replace(",0,,35", ",0,L,35")
+        ImportLog(log)
+        intTimeZoneType = 0
+        mapWidthInit()
+        Main.showGPSHistory()
+    End Sub
+
+    ' The first track of the GPS list, drawn and opened in its window, as a double click on the
+    ' list does it.
+    Private Shared Function OpenTrackWindow() As frm_GPSTrack
+        Main.TabDataCtrl.SelectedIndex = 2
+        SelectTracks(0)
+        Main.ts_OpenGPSData.PerformClick()
+        callForm(iDiary4D.My.MyProject.Forms.frm_GPSTrack, Main)
+        Return iDiary4D.My.MyProject.Forms.frm_GPSTrack
+    End Function
+
     Private Shared Sub SelectTracks(ParamArray index() As Integer)
         ' Mono keeps a list view's selection only once the list has its window.
         Dim h = Main.ListViewGPSData.Handle
@@ -252,12 +274,7 @@ Public Class TrackTests
     <Fact>
     Public Sub TheTrackWindowEditsTheTrackThroughTheGPSDataView()
         UserWithTracks("win")
-        Main.TabDataCtrl.SelectedIndex = 2
-        SelectTracks(0)
-        Main.ts_OpenGPSData.PerformClick()
-        ' A double click on the list opens the drawn track in its window.
-        callForm(iDiary4D.My.MyProject.Forms.frm_GPSTrack, Main)
-        Dim w = iDiary4D.My.MyProject.Forms.frm_GPSTrack
+        Dim w = OpenTrackWindow()
         Assert.Equal(6, CType(Field(w, "DT"), DataTable).Rows.Count)
         ' Mode 6: the box around the third and fourth points, as the mouse leaves it, then OK.
         SetField(w, "DT_PicDel", UDB_ExecuteSQL("select * from GPSData where GPSTime in ('2012-05-01T02:00:20','2012-05-01T02:00:30')"))
@@ -285,11 +302,7 @@ Public Class TrackTests
     <Fact>
     Public Sub TheTrackWindowsBoxFollowsADragUpAndLeft()
         UserWithTracks("winbox")
-        Main.TabDataCtrl.SelectedIndex = 2
-        SelectTracks(0)
-        Main.ts_OpenGPSData.PerformClick()
-        callForm(iDiary4D.My.MyProject.Forms.frm_GPSTrack, Main)
-        Dim w = iDiary4D.My.MyProject.Forms.frm_GPSTrack
+        Dim w = OpenTrackWindow()
         w.btnEdit.PerformClick()
         ' The window is active, as its Activated event leaves it; the mouse is pressed, dragged up
         ' and left, and released.
@@ -304,20 +317,9 @@ Public Class TrackTests
     End Sub
     <Fact>
     Public Sub AFlagMarkOfTheTrackWindowGetsItsNote()
-        Answer()
-        AccountTests.CreateFirstUser("winflag", "pw")
         ' The logger's flag key was pressed at the third point.
-        Dim log = Track(#5/1/2012 2:00:00 AM#, 6)
-        log(2) = log(2).Replace(",0,,35", ",0,L,35")
-        ImportLog(log)
-        intTimeZoneType = 0
-        mapWidthInit()
-        Main.showGPSHistory()
-        Main.TabDataCtrl.SelectedIndex = 2
-        SelectTracks(0)
-        Main.ts_OpenGPSData.PerformClick()
-        callForm(iDiary4D.My.MyProject.Forms.frm_GPSTrack, Main)
-        Dim w = iDiary4D.My.MyProject.Forms.frm_GPSTrack
+        UserWithFlaggedTrack("winflag", 2)
+        Dim w = OpenTrackWindow()
         ' Mode 7: the box around the flag point opens its note.
         Run(w, "showFlagMarkContent", New Object() {CType(Field(w, "DT"), DataTable).Select("flag='L'")})
         Dim f = iDiary4D.My.MyProject.Forms.frm_EditFlagMark
@@ -374,15 +376,8 @@ Public Class TrackTests
     End Sub
     <Fact>
     Public Sub AFlagMarkOfATrackGetsItsNote()
-        Answer()
-        AccountTests.CreateFirstUser("flag", "pw")
         ' The logger's flag key was pressed at the fourth point.
-        Dim log = Track(#5/1/2012 2:00:00 AM#, 6)
-        log(3) = log(3).Replace(",0,,35", ",0,L,35")
-        ImportLog(log)
-        intTimeZoneType = 0
-        mapWidthInit()
-        Main.showGPSHistory()
+        UserWithFlaggedTrack("flag", 3)
         Main.TabDataCtrl.SelectedIndex = 2
         SelectTracks(0)
         Main.ts_OpenGPSData.PerformClick()
@@ -441,11 +436,7 @@ Public Class TrackTests
         UserWithTracks("winplay")
         GeotagTests.Photo("trip", "a.jpg", #5/1/2012 2:00:20 AM#)
         UDB_ExecuteSQL("update GPSData2012 set FileName='a.jpg', PID='trip' where GPSTime='2012-05-01T02:00:20'")
-        Main.TabDataCtrl.SelectedIndex = 2
-        SelectTracks(0)
-        Main.ts_OpenGPSData.PerformClick()
-        callForm(iDiary4D.My.MyProject.Forms.frm_GPSTrack, Main)
-        Dim w = iDiary4D.My.MyProject.Forms.frm_GPSTrack
+        Dim w = OpenTrackWindow()
         Run(w, "btnPlay_Click", w.btnPlay, EventArgs.Empty)
         Dim info = iDiary4D.My.MyProject.Forms.f_infoWindowGPS
         Dim until = Now.AddSeconds(30)

@@ -116,27 +116,23 @@ Public Class WebTests
         Assert.Equal("1.0.0", GetINIKey("GARVOVIA", "Manual_enVer", "", Ini))
     End Sub
 
+    ' The licence pages ship with the program: LA_en.htm, which the standard edition opens, and the
+    ' professional edition's LA_pro_en.htm. A page is shown as its text.
     <Fact>
     Public Sub LicenceTextIsShownAsText()
-        Dim htm = Path.Combine(Application.StartupPath, "LA_en.htm")
-        Dim shipped = File.ReadAllText(htm)
-        File.WriteAllText(htm, "<html><head><title>x</title></head><body><h1>Licence</h1><p>First &amp; only<br>rule</p></body></html>")
-        Main.ts_Lincense.PerformClick()
-        Dim doc = iDiary4D.My.MyProject.Forms.frm_ShowDoc
-        Assert.Equal("Licence" & vbCrLf & vbCrLf & "First & only" & vbCrLf & "rule", doc.RichTextBox1.Text.Replace(vbLf, vbCrLf).Replace(vbCr & vbCrLf, vbCrLf))
-        doc.Close()
-        File.WriteAllText(htm, shipped)
-    End Sub
-
-    ' The licence pages ship with the program: LA_en.htm, which the standard edition opens, and the
-    ' professional edition's LA_pro_en.htm.
-    <Fact>
-    Public Sub LicenceAgreementShipsWithTheProgram()
         Main.ts_Lincense.PerformClick()
         Dim doc = iDiary4D.My.MyProject.Forms.frm_ShowDoc
         Assert.StartsWith("License Agreement", doc.RichTextBox1.Text)
         doc.Close()
         Assert.True(File.Exists(Path.Combine(Application.StartupPath, "LA_pro_en.htm")))
+        Dim htm = Path.Combine(Application.StartupPath, "LA_en.htm")
+        Dim shipped = File.ReadAllText(htm)
+        File.WriteAllText(htm, "<html><head><title>x</title></head><body><h1>Licence</h1><p>First &amp; only<br>rule</p></body></html>")
+        Main.ts_Lincense.PerformClick()
+        doc = iDiary4D.My.MyProject.Forms.frm_ShowDoc
+        Assert.Equal("Licence" & vbCrLf & vbCrLf & "First & only" & vbCrLf & "rule", doc.RichTextBox1.Text.Replace(vbLf, vbCrLf).Replace(vbCr & vbCrLf, vbCrLf))
+        doc.Close()
+        File.WriteAllText(htm, shipped)
     End Sub
 
     <Fact>
