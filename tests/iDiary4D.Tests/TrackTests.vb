@@ -82,6 +82,18 @@ Public Class TrackTests
         Main.showGPSHistory()
     End Sub
 
+    ' The flag mark editor shows the one flag; its note is saved as the FlagMark of that point.
+    Private Shared Sub SaveFlagNote(note As String, at As Date)
+        Dim f = iDiary4D.My.MyProject.Forms.frm_EditFlagMark
+        Assert.Equal(2, f.panelFlagMark.Controls.Count)
+        f.panelFlagMark.Controls(1).Text = note
+        f.btnSave.PerformClick()
+        Dim m = UDB_ExecuteSQL("select * from FlagMark")
+        Assert.Equal(1, m.Rows.Count)
+        Assert.Equal(at, CDate(m.Rows(0)("GPSTime")))
+        Assert.Equal(note, m.Rows(0)("Content"))
+    End Sub
+
     ' The first track of the GPS list, drawn and opened in its window, as a double click on the
     ' list does it.
     Private Shared Function OpenTrackWindow() As frm_GPSTrack
@@ -322,14 +334,7 @@ Public Class TrackTests
         Dim w = OpenTrackWindow()
         ' Mode 7: the box around the flag point opens its note.
         Run(w, "showFlagMarkContent", New Object() {CType(Field(w, "DT"), DataTable).Select("flag='L'")})
-        Dim f = iDiary4D.My.MyProject.Forms.frm_EditFlagMark
-        Assert.Equal(2, f.panelFlagMark.Controls.Count)
-        f.panelFlagMark.Controls(1).Text = "Bridge"
-        f.btnSave.PerformClick()
-        Dim m = UDB_ExecuteSQL("select * from FlagMark")
-        Assert.Equal(1, m.Rows.Count)
-        Assert.Equal(#5/1/2012 2:00:20 AM#, CDate(m.Rows(0)("GPSTime")))
-        Assert.Equal("Bridge", m.Rows(0)("Content"))
+        SaveFlagNote("Bridge", #5/1/2012 2:00:20 AM#)
         w.Dispose()
     End Sub
     <Fact>
@@ -386,14 +391,7 @@ Public Class TrackTests
         ' Mode 7: a click on the flag point opens its note.
         Dim dt As DataTable = Field(Main, "dtTrack")
         Run(Main, "showFlagMarkContent", New Object() {dt.Select("flag='L'")})
-        Dim w = iDiary4D.My.MyProject.Forms.frm_EditFlagMark
-        Assert.Equal(2, w.panelFlagMark.Controls.Count)
-        w.panelFlagMark.Controls(1).Text = "Lunch"
-        w.btnSave.PerformClick()
-        Dim f = UDB_ExecuteSQL("select * from FlagMark")
-        Assert.Equal(1, f.Rows.Count)
-        Assert.Equal(#5/1/2012 2:00:30 AM#, CDate(f.Rows(0)("GPSTime")))
-        Assert.Equal("Lunch", f.Rows(0)("Content"))
+        SaveFlagNote("Lunch", #5/1/2012 2:00:30 AM#)
     End Sub
     <Fact>
     Public Sub PointsAddedEveryFewSecondsBetweenTwoPointsCanBeUndone()
