@@ -39,9 +39,8 @@ Partial Public Class frm_main
             dt_projrec = New DataTable
             dt_files = New DataTable
             If TreeViewDir.SelectedNode.Level = 0 Then 'year
-                ' The node Name with String0163 removed must equal the four-digit year that
-                ' strftime('%Y') returns from DirTime.
-                Me.sql1 = "select * from ImportDir where strftime('%Y',DirTime)='" & TreeViewDir.SelectedNode.Name.Replace(My.Resources.String0163, "") & "'"
+                ' The node Name with String0163 removed is the albums' DirKeyWord, as showDir builds it.
+                Me.sql1 = "select * from ImportDir where DirKeyWord=@p0"
                 PhotoRec = My.Resources.String0220 & DirName & My.Resources.String0251 & vbCrLf & My.Resources.String0201
                 If MsgBox(PhotoRec, 36, My.Resources.String0252) = vbYes Then
                 Else
@@ -50,7 +49,7 @@ Partial Public Class frm_main
                 End If
                 ' Nothing is read or deleted until the user confirms, so answering No leaves
                 ' everything untouched.
-                dt_projrec = UDB_ExecuteSQL(Me.sql1)
+                dt_projrec = UDB_ExecuteSQL(Me.sql1, TreeViewDir.SelectedNode.Name.Replace(My.Resources.String0163, ""))
                 Me.IconsBig.Images.Clear()
                 Me.fileList.Clear()
                 Me.fileList.Refresh()
@@ -101,8 +100,8 @@ Partial Public Class frm_main
                 Next
                 ' ImportDir rows are removed last in the year branch, after every folder they
                 ' listed has been processed.
-                Me.sql1 = "delete from ImportDir where strftime('%Y',DirTime)='" & TreeViewDir.SelectedNode.Name.Replace(My.Resources.String0163, "") & "'"
-                dt_projrec = UDB_ExecuteSQL(Me.sql1)
+                Me.sql1 = "delete from ImportDir where DirKeyWord=@p0"
+                dt_projrec = UDB_ExecuteSQL(Me.sql1, TreeViewDir.SelectedNode.Name.Replace(My.Resources.String0163, ""))
                 Try
                     TreeViewDir.SelectedNode.Remove()
                     TreeViewDir.SelectedNode = Nothing
