@@ -105,12 +105,10 @@ Partial Public Class frm_main
                     TreeViewTopic.SelectedNode.EnsureVisible()
                     TreeViewTopic.SelectedNode.ExpandAll()
                     For Each SubNode As TreeNode In TopicNode.Nodes
-                        ' Every child whose text contains String0161 is selected and shown in
-                        ' turn, so the last such child stays selected.
+                        ' The theme stays selected, as a click on it leaves it, and its files are shown.
                         If InStr(SubNode.Text, My.Resources.String0161) > 0 Then
                             lblGPSTimeInfo.Visible = False
                             fileList.ShowItemToolTips = True
-                            TreeViewTopic.SelectedNode = SubNode
                             ShowProjFile()
                         End If
                     Next
