@@ -124,7 +124,7 @@ Public Class frm_EditFlagMark
     Private Sub lblGpsTime_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim Mh As New Label
         Mh = CType(sender, Label)
-        frm_main.showGPSTxt(Mh.Name)
+        If TypeOf Owner Is frm_GPSTrack Then CType(Owner, frm_GPSTrack).showGPSTxt(Mh.Name) Else frm_main.showGPSTxt(Mh.Name)
     End Sub
 
     Private Sub txtFlagMark_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
