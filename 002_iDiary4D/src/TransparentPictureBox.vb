@@ -74,6 +74,8 @@ Public Class TransparentPictureBox
 
     Private Sub TimerOnTick(ByVal sender As Object, ByVal e As EventArgs)
         RecreateHandle()
+        ' The rebuilt window goes back to its place among its siblings (under Mono it comes back on top).
+        UpdateZOrder()
         refresher.Stop()
     End Sub
 
@@ -84,6 +86,7 @@ Public Class TransparentPictureBox
         Set(ByVal value As System.Drawing.Image)
             _image = value
             RecreateHandle()
+            UpdateZOrder()
         End Set
     End Property
 
