@@ -563,6 +563,26 @@ Public Class AlbumTests
         Assert.NotNull(AlbumNode("Other"))
     End Sub
 
+    ' A group node holds the albums of one keyword; a keyword may read like another album's year.
+    <Fact>
+    Public Sub DeletingAGroupDeletesTheAlbumsShownUnderIt()
+        StartMain("grp")
+        ImportInto("Dunes", MakeJpg(TempDir(), "a.jpg", "-DateTimeOriginal=2024:05:06 07:08:09"))
+        ImportInto("Harbour", MakeJpg(TempDir(), "b.jpg", "-DateTimeOriginal=2026:05:06 07:08:09"))
+        UDB_ExecuteSQL("update ImportDir set DirKeyWord=(case DirName when 'Dunes' then 'beach' else '2024' end)")
+        Forms.frm_main.showDir()
+        ' The imported album's listing is done, as before a user's next click.
+        WaitFor(Function() Not Forms.frm_main.TimerListFile.Enabled)
+        Forms.frm_main.TreeViewDir.SelectedNode = AlbumNode("Harbour").Parent
+        Answer("Yes")
+        Forms.frm_main.ts_DirDel.PerformClick()
+        Assert.False(Directory.Exists(AlbumDir("grp", "Harbour")))
+        Assert.Equal(0, UDB_ExecuteSQL("select * from ImportFileRec where PID='Harbour'").Rows.Count)
+        Assert.Equal("Dunes", UDB_ExecuteSQL("select group_concat(DirName) from ImportDir").Rows(0)(0))
+        Assert.True(File.Exists(Path.Combine(AlbumDir("grp", "Dunes"), "a.jpg")))
+        Assert.NotNull(AlbumNode("Dunes"))
+    End Sub
+
     <Fact>
     Public Sub ImportCopiesFilesIntoANewAlbumWithTheirCaptureTimes()
         StartMain("imp")

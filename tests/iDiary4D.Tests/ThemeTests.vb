@@ -149,6 +149,8 @@ Public Class ThemeTests
         Assert.Equal("Dolomites", dt.Rows(0)("PName"))
         Assert.Equal("hiking", dt.Rows(0)("PMemo"))
         Assert.Equal("Dolomites", Main.TreeViewTopic.Nodes(ppid.ToString).Text)
+        ' The theme itself stays selected, which an export names its folder after.
+        Assert.Same(Main.TreeViewTopic.Nodes(ppid.ToString), Main.TreeViewTopic.SelectedNode)
     End Sub
 
     <Fact>

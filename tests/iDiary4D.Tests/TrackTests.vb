@@ -327,6 +327,42 @@ Public Class TrackTests
         Run(w, "TransparentPictureBox1_MouseUp", map, New MouseEventArgs(MouseButtons.Left, 1, 100, 120, 0))
         w.Dispose()
     End Sub
+    <Runtime.InteropServices.DllImport("libX11")>
+    Private Shared Function XOpenDisplay(name As IntPtr) As IntPtr
+    End Function
+    <Runtime.InteropServices.DllImport("libX11")>
+    Private Shared Function XCloseDisplay(display As IntPtr) As Integer
+    End Function
+    <Runtime.InteropServices.DllImport("libX11")>
+    Private Shared Function XTranslateCoordinates(display As IntPtr, src As IntPtr, dest As IntPtr, x As Integer, y As Integer, ByRef destX As Integer, ByRef destY As Integer, ByRef child As IntPtr) As Integer
+    End Function
+
+    ' Whether the X server shows the control's own window at its centre, above its siblings.
+    Private Shared Function ShownOnTop(c As Control) As Boolean
+        Dim d = XOpenDisplay(IntPtr.Zero), x = c.Left + c.Width \ 2, y = c.Top + c.Height \ 2, dx, dy As Integer
+        Dim frame, client As IntPtr
+        XTranslateCoordinates(d, c.Parent.Handle, c.Parent.Handle, x, y, dx, dy, frame)
+        XTranslateCoordinates(d, c.Parent.Handle, frame, x, y, dx, dy, client)
+        XCloseDisplay(d)
+        Return client = c.Handle
+    End Function
+    <Fact>
+    Public Sub AfterADragTheMapsButtonsStayAboveTheMap()
+        UserWithTracks("winpan")
+        Dim w = OpenTrackWindow()
+        SetField(w, "FormActivate", True)
+        Dim map = w.TransparentPictureBox1
+        Run(w, "TransparentPictureBox1_MouseDown", map, New MouseEventArgs(MouseButtons.Left, 1, 200, 200, 0))
+        Run(w, "TransparentPictureBox1_MouseMove", map, New MouseEventArgs(MouseButtons.Left, 0, 150, 160, 0))
+        Run(w, "TransparentPictureBox1_MouseUp", map, New MouseEventArgs(MouseButtons.Left, 1, 150, 160, 0))
+        ' The overlay is rebuilt on its timer's tick after each move.
+        Dim until = Now.AddMilliseconds(500)
+        Do While Now < until
+            Application.DoEvents()
+        Loop
+        Assert.True(ShownOnTop(w.btnSatMap))
+        w.Dispose()
+    End Sub
     <Fact>
     Public Sub AFlagMarkOfTheTrackWindowGetsItsNote()
         ' The logger's flag key was pressed at the third point.
@@ -334,6 +370,9 @@ Public Class TrackTests
         Dim w = OpenTrackWindow()
         ' Mode 7: the box around the flag point opens its note.
         Run(w, "showFlagMarkContent", New Object() {CType(Field(w, "DT"), DataTable).Select("flag='L'")})
+        ' A click on the flag's time shows its point in the track window.
+        SearchShareTests.Click(iDiary4D.My.MyProject.Forms.frm_EditFlagMark.panelFlagMark.Controls(0))
+        Assert.True(w.lblGPSTimeInfo.Visible)
         SaveFlagNote("Bridge", #5/1/2012 2:00:20 AM#)
         w.Dispose()
     End Sub
