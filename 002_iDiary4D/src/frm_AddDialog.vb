@@ -40,6 +40,8 @@ Public Class frm_AddDialog
         ' PName is also used as a folder name under the user's File path, where a backslash would
         ' create a nested folder.
         Dim PName As String = Replace(txtProjName.Text, "\", "_")
+        ' The album's folder keeps the name as typed; only the SQL takes the doubled quotes.
+        Dim PFolder As String = Replace(PName, "''", "'")
         Dim PTime As Date = dtpTimeS.Value
         Dim PTimeE As Date = dtpTimeE.Value
         Dim PMemo As String = txtProjmemo.Text
@@ -95,7 +97,7 @@ Public Class frm_AddDialog
             Dim mfilepath As String
             ' The folder on disk must match DirName, because renaming later finds it again by that
             ' name.
-            mfilepath = Application.StartupPath() & "\User\" & UserID & "\File\" & PName
+            mfilepath = Application.StartupPath() & "\User\" & UserID & "\File\" & PFolder
             Directory.CreateDirectory(mfilepath)
 
         ElseIf Me.Text = My.Resources.String0037 Then
@@ -114,11 +116,11 @@ Public Class frm_AddDialog
             ' The text must contain "(", or Left gets a negative length and throws.
             OldDirName = Strings.Left(OldDirName, OldDirName.LastIndexOf("("c) - 1)
 
-            NewDirName = PName
+            NewDirName = PFolder
 
             Dim OldDir, NewDir As String
             OldDir = Application.StartupPath() & "\User\" & UserID & "\File\" & OldDirName
-            NewDir = Application.StartupPath() & "\User\" & UserID & "\File\" & PName
+            NewDir = Application.StartupPath() & "\User\" & UserID & "\File\" & PFolder
             ' Directory.Move throws when source and target are the same path, so it only runs on a
             ' real rename.
             If Not OldDir = NewDir Then
@@ -139,7 +141,7 @@ Public Class frm_AddDialog
             SDB_ExecuteSQL(sql1)
 
             Dim ShowInfo As String = ""
-            ShowInfo = My.Resources.String0001 & PName & vbCrLf
+            ShowInfo = My.Resources.String0001 & PFolder & vbCrLf
             ShowInfo &= My.Resources.String0039 & Format(PTime, "yyyy/MM/dd") & vbCrLf
             ShowInfo &= IIf(PKeyword = "", "", My.Resources.String0040 & PKeyword & vbCrLf)
             ShowInfo &= IIf(PMemo = "", "", My.Resources.String0041 & PMemo & vbCrLf)

@@ -504,8 +504,10 @@ Public Class AlbumTests
         Assert.NotNull(AlbumNode("Trip"))
         ' With a year selected, the new album takes that year's keyword and joins it.
         Forms.frm_main.TreeViewDir.SelectedNode = AlbumNode("Trip").Parent
-        AddAlbum("Second")
-        Assert.Same(AlbumNode("Trip").Parent, AlbumNode("Second").Parent)
+        ' A quote in the name stays single in the folder's name, as in the row.
+        AddAlbum("Ann's walk")
+        Assert.Same(AlbumNode("Trip").Parent, AlbumNode("Ann's walk").Parent)
+        Assert.True(Directory.Exists(AlbumDir("add", "Ann's walk")))
     End Sub
 
     <Fact>
@@ -533,13 +535,13 @@ Public Class AlbumTests
         Forms.frm_main.TreeViewDir.SelectedNode = AlbumNode("Trip")
         Forms.frm_main.ts_DirEdit.PerformClick()
         Assert.Equal("Trip", Forms.frm_AddDialog.txtProjName.Text)
-        Forms.frm_AddDialog.txtProjName.Text = "Journey"
+        Forms.frm_AddDialog.txtProjName.Text = "Ann's journey"
         Forms.frm_AddDialog.Button2.PerformClick()
-        Assert.Equal("Journey", UDB_ExecuteSQL("select * from ImportDir").Rows(0)("DirName"))
-        Assert.Equal("Journey", UDB_ExecuteSQL("select * from ImportFileRec").Rows(0)("PID"))
+        Assert.Equal("Ann's journey", UDB_ExecuteSQL("select * from ImportDir").Rows(0)("DirName"))
+        Assert.Equal("Ann's journey", UDB_ExecuteSQL("select * from ImportFileRec").Rows(0)("PID"))
         Assert.False(Directory.Exists(AlbumDir("ren", "Trip")))
-        Assert.True(File.Exists(Path.Combine(AlbumDir("ren", "Journey"), "a.jpg")))
-        Assert.NotNull(AlbumNode("Journey"))
+        Assert.True(File.Exists(Path.Combine(AlbumDir("ren", "Ann's journey"), "a.jpg")))
+        Assert.NotNull(AlbumNode("Ann's journey"))
     End Sub
 
     <Fact>
