@@ -117,6 +117,8 @@ Public Class frm_AddDialog
             OldDirName = Strings.Left(OldDirName, OldDirName.LastIndexOf("("c) - 1)
 
             NewDirName = PFolder
+            ' The album stays in focus under its new name, as the tree and the next login find it.
+            focusDirID = PFolder
 
             Dim OldDir, NewDir As String
             OldDir = Application.StartupPath() & "\User\" & UserID & "\File\" & OldDirName

@@ -541,7 +541,7 @@ Public Class AlbumTests
         Assert.Equal("Ann's journey", UDB_ExecuteSQL("select * from ImportFileRec").Rows(0)("PID"))
         Assert.False(Directory.Exists(AlbumDir("ren", "Trip")))
         Assert.True(File.Exists(Path.Combine(AlbumDir("ren", "Ann's journey"), "a.jpg")))
-        Assert.NotNull(AlbumNode("Ann's journey"))
+        Assert.Same(AlbumNode("Ann's journey"), Forms.frm_main.TreeViewDir.SelectedNode)
     End Sub
 
     <Fact>
