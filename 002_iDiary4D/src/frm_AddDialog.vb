@@ -40,8 +40,9 @@ Public Class frm_AddDialog
         ' PName is also used as a folder name under the user's File path, where a backslash would
         ' create a nested folder.
         Dim PName As String = Replace(txtProjName.Text, "\", "_")
-        ' The album's folder keeps the name as typed; only the SQL takes the doubled quotes.
-        Dim PFolder As String = Replace(PName, "''", "'")
+        ' The name as typed, for the album's folder and the tree's focus; only the SQL takes the
+        ' doubled quotes.
+        Dim PNameTyped As String = Replace(PName, "''", "'")
         Dim PTime As Date = dtpTimeS.Value
         Dim PTimeE As Date = dtpTimeE.Value
         Dim PMemo As String = txtProjmemo.Text
@@ -63,7 +64,7 @@ Public Class frm_AddDialog
             Case My.Resources.String0447 : PKeyword = "##11"
         End Select
 
-        focusProj = PName.Trim
+        focusProj = PNameTyped.Trim
 
         ' The caption picks the action. String0031 and String0037 add or update a topic in
         ' UserProject, while String0035 and String0038 add or update an import folder in
@@ -97,7 +98,7 @@ Public Class frm_AddDialog
             Dim mfilepath As String
             ' The folder on disk must match DirName, because renaming later finds it again by that
             ' name.
-            mfilepath = Application.StartupPath() & "\User\" & UserID & "\File\" & PFolder
+            mfilepath = Application.StartupPath() & "\User\" & UserID & "\File\" & PNameTyped
             Directory.CreateDirectory(mfilepath)
 
         ElseIf Me.Text = My.Resources.String0037 Then
@@ -116,13 +117,13 @@ Public Class frm_AddDialog
             ' The text must contain "(", or Left gets a negative length and throws.
             OldDirName = Strings.Left(OldDirName, OldDirName.LastIndexOf("("c) - 1)
 
-            NewDirName = PFolder
+            NewDirName = PNameTyped
             ' The album stays in focus under its new name, as the tree and the next login find it.
-            focusDirID = PFolder
+            focusDirID = PNameTyped
 
             Dim OldDir, NewDir As String
             OldDir = Application.StartupPath() & "\User\" & UserID & "\File\" & OldDirName
-            NewDir = Application.StartupPath() & "\User\" & UserID & "\File\" & PFolder
+            NewDir = Application.StartupPath() & "\User\" & UserID & "\File\" & PNameTyped
             ' Directory.Move throws when source and target are the same path, so it only runs on a
             ' real rename.
             If Not OldDir = NewDir Then
@@ -143,7 +144,7 @@ Public Class frm_AddDialog
             SDB_ExecuteSQL(sql1)
 
             Dim ShowInfo As String = ""
-            ShowInfo = My.Resources.String0001 & PFolder & vbCrLf
+            ShowInfo = My.Resources.String0001 & PNameTyped & vbCrLf
             ShowInfo &= My.Resources.String0039 & Format(PTime, "yyyy/MM/dd") & vbCrLf
             ShowInfo &= IIf(PKeyword = "", "", My.Resources.String0040 & PKeyword & vbCrLf)
             ShowInfo &= IIf(PMemo = "", "", My.Resources.String0041 & PMemo & vbCrLf)

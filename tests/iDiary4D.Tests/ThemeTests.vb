@@ -142,13 +142,13 @@ Public Class ThemeTests
         Main.btnProjEdit.PerformClick()
         Dim d = iDiary4D.My.MyProject.Forms.frm_AddDialog
         Assert.Equal("Alps", d.txtProjName.Text)
-        d.txtProjName.Text = "Dolomites"
+        d.txtProjName.Text = "Ann's Dolomites"
         d.txtProjmemo.Text = "hiking"
         d.Button2.PerformClick()
         Dim dt = UDB_ExecuteSQL("select * from UserProject where PPID=@p0", ppid)
-        Assert.Equal("Dolomites", dt.Rows(0)("PName"))
+        Assert.Equal("Ann's Dolomites", dt.Rows(0)("PName"))
         Assert.Equal("hiking", dt.Rows(0)("PMemo"))
-        Assert.Equal("Dolomites", Main.TreeViewTopic.Nodes(ppid.ToString).Text)
+        Assert.Equal("Ann's Dolomites", Main.TreeViewTopic.Nodes(ppid.ToString).Text)
         ' The theme itself stays selected, which an export names its folder after.
         Assert.Same(Main.TreeViewTopic.Nodes(ppid.ToString), Main.TreeViewTopic.SelectedNode)
     End Sub
