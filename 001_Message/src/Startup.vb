@@ -15,6 +15,7 @@ Public Class Startup
             Dim objReader As New System.IO.StreamReader(targetFile, Encoding.UTF8)
             Dim index As Integer = 0
             Dim strRead As String = objReader.ReadToEnd
+            objReader.Close()
             ' Only CRLF breaks lines; with LF-only text, the whole file counts as the first line.
             TextLine = Split(strRead, vbCrLf)
             If index = 0 Then
