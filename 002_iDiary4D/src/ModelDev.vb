@@ -261,8 +261,8 @@ Public Class TrackDataIterator
 
     Public Overrides Function Forward() As Object
         Dim temp As Object = Nothing
-        ' On the last record this returns Nothing and leaves current unchanged.
-        If current < trackdata.Count - 1 Then
+        ' On the last record this returns Nothing and moves current past the end.
+        If current < trackdata.Count Then
             current += 1
             temp = trackdata(current)
         End If
