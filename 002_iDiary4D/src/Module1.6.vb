@@ -30,12 +30,17 @@ Partial Module Module1
         Dim MemStrm As IO.Stream
 
         'read the stored thumbnail bytes from the original file
-        ReDim MemByte(inEnd - inStart)
-        FileGet(1, MemByte, inStart)
-        FileClose(1)
+        Try
+            ReDim MemByte(inEnd - inStart)
+            FileGet(1, MemByte, inStart)
+        Finally
+            FileClose(1)
+            File.SetAttributes(JpgFile, FileAttributes.ReadOnly)
+        End Try
 
         MemStrm = New IO.MemoryStream(MemByte)
         MemStrm.Read(MemByte, 0, MemByte.Length)
+        MemStrm.Position = 0
 
         backS = MemStrm
         MemStrm = Nothing
@@ -148,6 +153,7 @@ Partial Module Module1
             Pi.Dispose()
             backS = MyInfo
         Catch sa As Exception
+            If Pi IsNot Nothing Then Pi.Dispose()
             backS = MyInfo
         End Try
         Return backS
@@ -170,9 +176,10 @@ Partial Module Module1
             For inx = 0 To UBound(J) - 1
                 backS = backS & Chr(J(inx))
             Next
-            Replace(backS, vbLf, "")
+            backS = Replace(backS, vbLf, "")
             Pi.Dispose()
         Catch sa As Exception
+            If Pi IsNot Nothing Then Pi.Dispose()
             backS = ""
         End Try
         Return backS
@@ -198,6 +205,7 @@ Partial Module Module1
             ' A timestamp made only of spaces and colons counts as absent and returns empty.
             If nS = "" Then ReadJpgTime = ""
         Catch sa As Exception
+            If Pi IsNot Nothing Then Pi.Dispose()
             ReadJpgTime = ""
         End Try
     End Function
@@ -219,6 +227,7 @@ Partial Module Module1
             Pi.Dispose()
             ReadJpgCreateTime = backS
         Catch sa As Exception
+            If Pi IsNot Nothing Then Pi.Dispose()
             backS = ""
         End Try
         Return backS
@@ -240,6 +249,7 @@ Partial Module Module1
             ReadJpgOrientation = backS
             Pi.Dispose()
         Catch ex As Exception
+            If Pi IsNot Nothing Then Pi.Dispose()
             Dim LogStr, DataStr, SQLStr As String
             LogStr = ex.StackTrace & vbCrLf
             DataStr = ex.Message
@@ -255,12 +265,16 @@ Partial Module Module1
         objExifData = System.Drawing.Image.FromFile(strFilename)
         Dim TagID As TagNames
         TagID = TagNames.ExifDTOrig
-        Dim objPropItem As System.Drawing.Imaging.PropertyItem = objExifData.GetPropertyItem(TagID)
-        objExifData.Dispose()
+        Dim objPropItem As System.Drawing.Imaging.PropertyItem
+        Try
+            objPropItem = objExifData.GetPropertyItem(TagID)
+        Finally
+            objExifData.Dispose()
+        End Try
         Dim objText As New System.Text.ASCIIEncoding
 
         Dim strExifData As String = New String(objText.GetChars(objPropItem.Value))
-        ' Drops the trailing terminator. There is no Try, so a missing tag throws to the caller.
+        ' Drops the trailing terminator. A missing tag throws to the caller.
         strExifData = Mid(strExifData, 1, Len(strExifData) - 1)
         Return strExifData
 
@@ -279,6 +293,7 @@ Partial Module Module1
             ' 1-based position 5, so the "movi" tag is only found on a 4-byte boundary.
             Do While Chr(JBuffer(0)) & Chr(JBuffer(1)) & Chr(JBuffer(2)) & Chr(JBuffer(3)) <> "movi"
                 BPos += 4
+                If BPos + 3 > LOF(1) Then Throw New EndOfStreamException()
                 FileGet(1, JBuffer, BPos)
             Loop
             BPos += 4
@@ -291,6 +306,7 @@ Partial Module Module1
 
                 If BPos > 204800 Then
                     FileClose(1)
+                    File.SetAttributes(AviFile, FileAttributes.ReadOnly)
                     backStr = ""
                     If backStr = "" Then
                         backStr = ReadAudioTime(AviFile)
@@ -304,6 +320,7 @@ Partial Module Module1
             ' The stamp is taken from the second frame chunk, not the first.
             Do While Not (Chr(JBuffer(0)) & Chr(JBuffer(1)) & Chr(JBuffer(2)) & Chr(JBuffer(3)) = "00db" Or Chr(JBuffer(0)) & Chr(JBuffer(1)) & Chr(JBuffer(2)) & Chr(JBuffer(3)) = "00dc")
                 BPos += 4
+                If BPos + 3 > LOF(1) Then Throw New EndOfStreamException()
                 FileGet(1, JBuffer, BPos)
             Loop
             BPos += 4
@@ -353,6 +370,8 @@ Partial Module Module1
             backStr = YY & ":" & MM & ":" & DD & " " & HH & ":" & II & ":" & SS
         Catch ex As Exception
             'need access right of reading and writing
+            FileClose(1)
+            Try : File.SetAttributes(AviFile, FileAttributes.ReadOnly) : Catch : End Try
             Dim LogStr, DataStr, SQLStr As String
             LogStr = ex.StackTrace & vbCrLf
             DataStr = ex.Message
