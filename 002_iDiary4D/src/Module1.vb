@@ -157,7 +157,7 @@ Partial Module Module1
     Public ErrRpt As Boolean
     Public YR() As String
     Public TL_YR() As String
-    Public Declare Function OpenIcon Lib "user32" (ByVal hwnd As Long) As Long
+    Public Declare Function OpenIcon Lib "user32" (ByVal hwnd As IntPtr) As Integer
 
     Public mapLayerMax As Integer = 19
     Public mapLayerDiff As Integer = 0
