@@ -361,9 +361,9 @@ Partial Module ModulePTR
                                             coverEndTime(k) = endValidLogTime
                                             updateRecordTime = True
                                             frontTrackYr = coverEndRecTime(k).ToString("s").Substring(0, 4)
-                                            secTrackYr = CDate(GPSTable.Rows(0)("GPSTime")).ToString("s").Substring(0, 4)
-                                            resultStr = resultStr + "delete from GPSData" + frontTrackYr + " where GPSTime between '" + coverEndRecTime(k).ToString("s") + "' and '" + CDate(GPSTable.Rows(0)("GPSTime")).ToString("s") + "'; "
-                                            If frontTrackYr <> secTrackYr Then resultStr = resultStr + "delete from GPSData" + secTrackYr + " where GPSTime between '" + coverEndRecTime(k).ToString("s") + "' and '" + CDate(GPSTable.Rows(0)("GPSTime")).ToString("s") + "'; "
+                                            secTrackYr = CDate(GPSTable.Rows(GPSTable.Rows.Count - 1)("GPSTime")).ToString("s").Substring(0, 4)
+                                            resultStr = resultStr + "delete from GPSData" + frontTrackYr + " where GPSTime between '" + coverEndRecTime(k).ToString("s") + "' and '" + CDate(GPSTable.Rows(GPSTable.Rows.Count - 1)("GPSTime")).ToString("s") + "'; "
+                                            If frontTrackYr <> secTrackYr Then resultStr = resultStr + "delete from GPSData" + secTrackYr + " where GPSTime between '" + coverEndRecTime(k).ToString("s") + "' and '" + CDate(GPSTable.Rows(GPSTable.Rows.Count - 1)("GPSTime")).ToString("s") + "'; "
                                             If Not updated(k) Then resultStr = resultStr + "delete from GPSHistory where GPSID = " + coverGPSID(k) + "; "
                                             If k < overlapTracks - 1 Then
                                                 sectionIdx = k + 1
@@ -505,10 +505,10 @@ Partial Module ModulePTR
                                         updateRecordTime = False
                                     End If
 
-                                    ' Only the first ten points after the saved recording end are
-                                    ' checked for a fix. If none of them has X and Y, the tail
+                                    ' The points after the saved recording end are checked for a
+                                    ' fix in time order. If none of them has X and Y, the tail
                                     ' gets no entry.
-                                    executeStr = "Select * from GPSTemp where GPSTime > '" + coverEndRecTime(k).ToString("s") + "' and GPSTime <= '" + endLogTime.ToString("s") + "' order by GPSTime limit 10"
+                                    executeStr = "Select * from GPSTemp where GPSTime > '" + coverEndRecTime(k).ToString("s") + "' and GPSTime <= '" + endLogTime.ToString("s") + "' order by GPSTime"
                                     GPSTable = UDB_ExecuteSQL(executeStr)
                                     If GPSTable.Rows.Count > 0 Then
                                         Dim rowIdx As Integer
@@ -522,7 +522,7 @@ Partial Module ModulePTR
                                                     If onlyValid Then
                                                         resultStr = resultStr + "insert into GPSHistory (StartRecTime,EndRecTime,StartTime,EndTime,TimeZone,TimeZoneName,TZStdName,Status) values ('" + CDate(GPSTable.Rows(rowIdx)("GPSTime")).ToString("s") + "','" + endLogTime.ToString("s") + "','" + CDate(GPSTable.Rows(rowIdx)("GPSTime")).ToString("s") + "','" + endValidLogTime.ToString("s") + "'," & ZoneOffset & ",'" + CurrentTimeZoneName + "','" + TZstdName & "',0); "
                                                     Else
-                                                        resultStr = resultStr + "insert into GPSHistory (StartRecTime,EndRecTime,StartTime,EndTime,TimeZone,TimeZoneName,TZStdName,Status) values ('" + CDate(GPSTable.Rows(0)("GPSTime")).ToString("s") + "','" + endLogTime.ToString("s") + "','" + CDate(GPSTable.Rows(rowIdx)("GPSTime")).ToString("s") + "','" + endValidLogTime.ToString("s") + "'," & ZoneOffset & ",'" + CurrentTimeZoneName + "','" + TZstdName & "',0); "
+                                                        resultStr = resultStr + "insert into GPSHistory (StartRecTime,EndRecTime,StartTime,EndTime,TimeZone,TimeZoneName,TZStdName,Status) values ('" + CDate(GPSTable.Rows(0)("GPSTime")).ToString("s") + "','" + endValidLogTime.ToString("s") + "','" + CDate(GPSTable.Rows(rowIdx)("GPSTime")).ToString("s") + "','" + endValidLogTime.ToString("s") + "'," & ZoneOffset & ",'" + CurrentTimeZoneName + "','" + TZstdName & "',0); "
                                                     End If
 
                                                     If selectGPSID = "" Then
@@ -539,7 +539,7 @@ Partial Module ModulePTR
                                                         'key start
                                                         startValidTrackTime = GPSTable.Rows(rowIdx)("GPSTime")
                                                         If rowIdx > 0 Then
-                                                            resultStr = resultStr + "delete from GPSTemp where GPSTime >= '" + CDate(GPSTable.Rows(rowIdx)("GPSTime")).ToString("s") + "' and GPSTime < '" + CDate(GPSTable.Rows(rowIdx)("GPSTime")).ToString("s") + "';" & vbCrLf
+                                                            resultStr = resultStr + "delete from GPSTemp where GPSTime >= '" + CDate(GPSTable.Rows(0)("GPSTime")).ToString("s") + "' and GPSTime < '" + CDate(GPSTable.Rows(rowIdx)("GPSTime")).ToString("s") + "';" & vbCrLf
                                                         End If
                                                     Else
                                                         startValidTrackTime = GPSTable.Rows(0)("GPSTime")
@@ -554,6 +554,7 @@ Partial Module ModulePTR
                                         ' Points after the track's last valid fix are dropped from
                                         ' GPSTemp.
                                         resultStr = resultStr + "delete from GPSTemp where GPSTime > '" + endValidLogTime.ToString("s") + "' and GPSTime <= '" + endLogTime.ToString("s") + "';" & vbCrLf
+                                        endLogTime = endValidLogTime
                                     Else
                                         sectionIdx = k + 1
                                         Exit For
