@@ -320,10 +320,10 @@ FoundEndTimeI:
                                         coverEndTime(i) = tmpGPSRecEndRecTime
                                         newUpdated = True
                                         tmpGPSRecEndTimeYear = coverEndRecTime(i).ToString("s").Substring(0, 4)
-                                        tmpGPSRecEndRecTimeYear = CDate(tmpDT.Rows(0)("GPSTime")).ToString("s").Substring(0, 4)
-                                        updateGPSHistory &= "delete from GPSData" & tmpGPSRecEndTimeYear & " where GPSTime between '" & coverEndRecTime(i).ToString("s") & "' and '" & CDate(tmpDT.Rows(0)("GPSTime")).ToString("s") & "'; "
+                                        tmpGPSRecEndRecTimeYear = CDate(tmpDT.Rows(tmpDT.Rows.Count - 1)("GPSTime")).ToString("s").Substring(0, 4)
+                                        updateGPSHistory &= "delete from GPSData" & tmpGPSRecEndTimeYear & " where GPSTime between '" & coverEndRecTime(i).ToString("s") & "' and '" & CDate(tmpDT.Rows(tmpDT.Rows.Count - 1)("GPSTime")).ToString("s") & "'; "
                                         If tmpGPSRecEndTimeYear <> tmpGPSRecEndRecTimeYear Then
-                                            updateGPSHistory &= "delete from GPSData" & tmpGPSRecEndRecTimeYear & " where GPSTime between '" & coverEndRecTime(i).ToString("s") & "' and '" & CDate(tmpDT.Rows(0)("GPSTime")).ToString("s") & "'; "
+                                            updateGPSHistory &= "delete from GPSData" & tmpGPSRecEndRecTimeYear & " where GPSTime between '" & coverEndRecTime(i).ToString("s") & "' and '" & CDate(tmpDT.Rows(tmpDT.Rows.Count - 1)("GPSTime")).ToString("s") & "'; "
                                         End If
                                         ' An entry not yet rewritten has no valid part left and is
                                         ' dropped. A rewritten one keeps its row.
@@ -456,9 +456,9 @@ FoundHigherTimeI:
                                     focusGPSIDTmp &= coverGPSID(i) & ";"
                                     newUpdated = False
                                 End If
-                                ' Only the first ten points after the entry are examined. If none
+                                ' The points after the entry are examined in time order. If none
                                 ' of them has X and Y, no tail start is found.
-                                Query = "Select * from GPSTemp where GPSTime > '" & coverEndRecTime(i).ToString("s") & "' and GPSTime <= '" & tmpGPSRecEndTime.ToString("s") & "' order by GPSTime limit 10"
+                                Query = "Select * from GPSTemp where GPSTime > '" & coverEndRecTime(i).ToString("s") & "' and GPSTime <= '" & tmpGPSRecEndTime.ToString("s") & "' order by GPSTime"
                                 tmpDT = UDB_ExecuteSQL(Query)
                                 If tmpDT.Rows.Count > 0 Then
                                     For insertedI = 0 To tmpDT.Rows.Count - 1
