@@ -52,9 +52,9 @@ Partial Module ModulePTR
                     'Neu chua duoc phan bo thoi gian
                     logdata.CorrectionTime = DateAdd("s", -1 * diffSeconds, logdata.SystemTime)
                 End If
-                ' Points with no times at all are placed by index; points before startIndex get
-                ' earlier times.
-                If logdata.CorrectionTime.Ticks = 0 And logdata.SystemTime.Ticks = 0 Then
+                ' Points with no times at all are placed by index when the track has a corrected point;
+                ' points before startIndex get earlier times.
+                If logdata.CorrectionTime.Ticks = 0 And logdata.SystemTime.Ticks = 0 And startCorrectedTime.Ticks <> 0 Then
                     'Neu chua duoc phan bo thoi gian
                     logdata.CorrectionTime = DateAdd("s", (index - startIndex) * recCyr, startCorrectedTime)
                 End If
