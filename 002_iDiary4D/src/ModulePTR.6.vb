@@ -40,11 +40,11 @@ Partial Module ModulePTR
 
         For RowC = 0 To TrackDataList.Count - 1
             FirstGPSData = TrackDataList.Item(RowC).FirstSystemLog
+            If FirstGPSData Is Nothing Then Continue For
             LastGPSData = TrackDataList.Item(RowC).LastSystemLog
             ' A last log without a correction time falls back to its device time shifted by
             ' -CurrentTimeZone, e.g. 18:00 with zone 8 gives 10:00. IIf evaluates both branches.
             LastDate = IIf(LastGPSData.CorrectionTime.Ticks = 0, LastGPSData.SystemTime.AddHours(CurrentTimeZone * (-1)), LastGPSData.CorrectionTime)
-            If FirstGPSData Is Nothing Then Continue For
 
             Sql = ""
             GPSDataIterator = New TrackDataIterator(TrackDataList.Item(RowC))
@@ -155,7 +155,7 @@ Partial Module ModulePTR
                 tempLastDate = GPSData.CorrectionTime
                 GPSDataIterator.current = GPSDataIterator.Count - 1
                 GPSData = GPSDataIterator.CurrentItem
-                If GPSData.CorrectionTime = tempLastDate Then
+                If GPSData.CorrectionTime = tempLastDate And GPSData.CorrectionTime.Ticks <> 0 Then
                     GPSData.CorrectionTime = DateAdd("s", 1, GPSData.CorrectionTime)
                 End If
                 If GPSData.RecStatus = "" Then
