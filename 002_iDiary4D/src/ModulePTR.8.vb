@@ -420,7 +420,7 @@ Partial Module ModulePTR
                             px = IIf(px < prst.Count - 1, px + 1, px)
                         Else
                             If post.Count = z + 1 Then
-                                rst.Add(New PLRS_TrackData(trackdata.SubLogDataList(post(z), trackdata.Count - 1)))
+                                rst.Add(New PLRS_TrackData(trackdata.SubLogDataList(post(z), trackdata.Count - post(z))))
                             Else
                                 rst.Add(New PLRS_TrackData(trackdata.SubLogDataList(post(z), post(z + 1) - post(z))))
                             End If
@@ -525,7 +525,7 @@ Partial Module ModulePTR
                             px = IIf(px < pe.Count - 1, px + 1, px)
                         Else
                             If ps.Count = z + 1 Then
-                                rst.Add(New PLRS_TrackData(trackdata.SubLogDataList(ps(z), trackdata.Count - 1)))
+                                rst.Add(New PLRS_TrackData(trackdata.SubLogDataList(ps(z), trackdata.Count - ps(z))))
                             Else
                                 rst.Add(New PLRS_TrackData(trackdata.SubLogDataList(ps(z), ps(z + 1) - ps(z))))
                             End If
