@@ -35,8 +35,7 @@ Partial Module ModulePTR
                                 UDB_ExecuteSQL(sql)
                             Else
                                 ' If StartTime equals the stored start but EndTime ends earlier,
-                                ' neither this branch nor the next one runs, and the stored row is
-                                ' left unchanged.
+                                ' only the next branch runs, and it trims the stored row's start.
                                 If StartTime > dtGPSHistory.Rows(0).Item("StartTime") Then
                                     '要加入的軌跡開始時間比原有軌跡開始時間後
                                     sql = "select max(gpstime) as max from GPSTemp where gpstime >='" & CDate(dtGPSHistory.Rows(0).Item("StartTime")).ToString("s") & "'"
@@ -56,7 +55,7 @@ Partial Module ModulePTR
                                 ' The stored row now starts at the first GPSTemp point after
                                 ' EndTime. If no point exists there, min is DBNull and CDate
                                 ' throws.
-                                If StartTime < dtGPSHistory.Rows(0).Item("StartTime") Then
+                                If StartTime <= dtGPSHistory.Rows(0).Item("StartTime") Then
                                     '要加入的軌跡開始時間更原有軌跡開始時間還要早
                                     sql = "select min(gpstime) as min from GPSTemp where gpstime >='" & EndTime.AddSeconds(1).ToString("s") & "'"
                                     sql = sql & " and gpstime <='" & CDate(dtGPSHistory.Rows(0).Item("EndTime")).ToString("s") & "'"
