@@ -54,7 +54,8 @@ Public Class TransparentPictureBox
             Dim y = (Me.Height - _image.Height) \ 2
             e.Graphics.DrawImage(_image, x, y)
         End If
-        With CreateGraphics()
+        Using g As Drawing.Graphics = CreateGraphics()
+        With g
             ' InStr returns 0 when "TPIC" is absent, so only controls whose name contains it skip
             ' the blue frame.
             If InStr(Me.Name, "TPIC") <= 0 Then
@@ -66,6 +67,7 @@ Public Class TransparentPictureBox
                 .DrawRectangle(_OutlineColor, -1, -1, Width + 1, Height + 1)
             End If
         End With
+        End Using
     End Sub
 
     Protected Overrides Sub OnPaintBackground(ByVal e As PaintEventArgs)
