@@ -31,25 +31,29 @@ Public Class eMail
             from = txtFrom.Text
         End If
 
-        Dim Msg As System.Net.Mail.MailMessage
-        Msg = New System.Net.Mail.MailMessage(from, MailTo)
-        Msg.Subject = txtSubject.Text
-        Msg.Body = txtBody.Text
-        If ErrRpt Then
-            Msg.Attachments.Add(A)
-        End If
-
-        Dim mailobj As SmtpClient
-        mailobj = New SmtpClient("smtp.mailhost.example")
-
+        Dim Msg As System.Net.Mail.MailMessage = Nothing
+        Dim mailobj As SmtpClient = Nothing
         Try
+            Msg = New System.Net.Mail.MailMessage(from, MailTo)
+            Msg.Subject = txtSubject.Text
+            Msg.Body = txtBody.Text
+            If ErrRpt Then
+                Msg.Attachments.Add(A)
+            End If
+
+            mailobj = New SmtpClient("smtp.mailhost.example")
+
             mailobj.Send(Msg)
             Me.Close()
             ' Disposing the attachment closes the log file it opened.
             If Not A Is Nothing Then A.Dispose()
             MsgBox(My.Resources.String0553)
         Catch ex As Exception
-            MsgBox("Invalid host name, report fail to sent!")
+            MsgBox("Report failed to send: " & ex.Message)
+        Finally
+            If Not Msg Is Nothing Then Msg.Dispose()
+            If Not A Is Nothing Then A.Dispose()
+            If TypeOf mailobj Is IDisposable Then DirectCast(mailobj, IDisposable).Dispose()
         End Try
     End Sub
 
