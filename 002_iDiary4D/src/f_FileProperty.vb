@@ -84,7 +84,7 @@ Public Class f_FileProperty
 
 
         information &= My.Resources.String0001 & subfilename & vbNewLine
-        If Path.GetExtension(filename) = ".jpg" Then
+        If String.Equals(Path.GetExtension(filename), ".jpg", StringComparison.OrdinalIgnoreCase) Then
             information &= ReadJpgInfo(frm_main.fileList.SelectedItems(0).Name)
 
         Else
