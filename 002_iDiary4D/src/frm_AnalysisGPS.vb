@@ -569,10 +569,11 @@ Public Class frm_AnalysisGPS
             LV_Insert_Row_FC(count, AnalysisST, AnalysisET, RecST, RecET, AvedFVGSS, lessGPSRatio, noGPS, lessGPS, MoreGPS, SourceOK_cnt, PointCnt)
         Next
 
-        ' count equals the number of rows added, one per range. The average therefore includes
-        ' ranges shown as "?", which add nothing to the total.
-        AvefVGSS = Math.Round(TotalFVGSS / count, 0)
+        ' count equals the number of rows added, one per range. The average counts only the
+        ' ranges with a valid point, so ranges shown as "?" are left out.
+        AvefVGSS = Math.Round(TotalFVGSS / vgsscnt, 0)
         AvedFVGSS = AvefVGSS.ToString
+        If vgsscnt = 0 Then AvedFVGSS = "?"
 
         ' The summary ratio uses pooled counts, not the mean of the per-range ratios. Ranges of
         ' 90/100 and 10/20 valid give 100/120 = 83.3, not 70.
