@@ -58,7 +58,19 @@ Public Class frm_DIYClassEdit
 
         dt = UDB_ExecuteSQL(sql)
         ' The list is rebuilt from the table each time, so it reflects adds and deletes.
+        Dim oldControls(panelDIY.Controls.Count - 1) As Control
+        panelDIY.Controls.CopyTo(oldControls, 0)
         panelDIY.Controls.Clear()
+        For Each old As Control In oldControls
+            Dim oldImage As Image = old.BackgroundImage
+            Dim oldFont As Font = Nothing
+            If TypeOf old Is Label Then oldFont = old.Font
+            old.Dispose()
+            If oldImage IsNot Nothing AndAlso oldImage IsNot R1.Image AndAlso oldImage IsNot R2.Image AndAlso oldImage IsNot R3.Image AndAlso oldImage IsNot R4.Image AndAlso oldImage IsNot R5.Image Then
+                oldImage.Dispose()
+            End If
+            If oldFont IsNot Nothing Then oldFont.Dispose()
+        Next
         panelDIY.Refresh()
 
         index = S
