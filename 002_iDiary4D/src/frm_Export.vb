@@ -48,9 +48,9 @@ Public Class frm_Export
         If Not IO.Directory.Exists(txtExportPath.Text) Then IO.Directory.CreateDirectory(txtExportPath.Text)
         '記憶路徑
         Dim inifile As String = Application.StartupPath & "\User\" & UserID & "\plrs.ini"
-        ' The full path, including the folder name, is remembered, so the next browse opens inside
-        ' it.
-        SetINIKey(UserID, "FileExportPath", txtExportPath.Text, inifile)
+        ' The chosen parent folder, without the folder name, is remembered, so the next browse
+        ' opens beside it.
+        SetINIKey(UserID, "FileExportPath", FolderBrowserDialog1.SelectedPath, inifile)
         ' Index 0 holds the default folder name, so items start at 1; a numeric item is a GPSID
         ' and anything else is a video file path.
         For i As Integer = 1 To exportlist.Length - 1
