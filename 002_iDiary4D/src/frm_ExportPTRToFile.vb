@@ -60,7 +60,7 @@ Public Class frm_ExportPTRToFile
             FileCopy(Application.StartupPath & "\PTRLog_GARVOVIA.txt", txtExportPTRFile.Text)
             MsgBox(My.Resources.String0079)
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
         ' Closes the dialog whether the export finished or threw. Closed before it is disposed,
         ' so that Mono enables again the windows its ShowDialog disabled.
