@@ -164,11 +164,12 @@ Partial Public Class frm_FileTimeFix
             If TempDT2.Rows.Count > 0 Then
 
                 Dim curGPSTable As String
+                sql1 = ""
                 For x As Integer = 0 To TempDT2.Rows.Count - 1
                     ' The four characters after "gpsdata" in the table name give the yearly
                     ' suffix.
                     curGPSTable = TempDT2.Rows(x).Item("name").ToString.Substring(7, 4)
-                    sql1 = "delete from GPSData" & curGPSTable & " where PID='" & EscapeSqlText(FileDT.Rows(0).Item("PID")) & "' and FileName='" & EscapeSqlText(FileDT.Rows(0).Item("FileName")) & "';" & vbCrLf
+                    sql1 = sql1 & "delete from GPSData" & curGPSTable & " where PID='" & EscapeSqlText(FileDT.Rows(0).Item("PID")) & "' and FileName='" & EscapeSqlText(FileDT.Rows(0).Item("FileName")) & "';" & vbCrLf
                 Next
             End If
 
@@ -221,6 +222,7 @@ Partial Public Class frm_FileTimeFix
             ' The offset is added to each file's own stored FileTime, not to the shown time, so
             ' the spacing between the selected files is kept.
             Dim curtime2 As DateTime = ct1.AddSeconds(bytesSent)
+            res = MsgBoxResult.No
 
             If DT1.Rows(0).Item("MergeLevel") IsNot DBNull.Value And DT1.Rows(0).Item("X") IsNot DBNull.Value And DT1.Rows(0).Item("Y") IsNot DBNull.Value Then
                 If DT1.Rows(0).Item("MergeLevel") = 0 Then
