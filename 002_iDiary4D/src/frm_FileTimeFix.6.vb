@@ -152,7 +152,9 @@ Partial Public Class frm_FileTimeFix
                                     ' case. Files that are neither .jpg, .avi nor .mpg leave the
                                     ' previous preview as it was.
                                     If LCase(Strings.Right(DTInfo.Rows(0)("Filename"), 4)) = ".jpg" Then
+                                        Dim oldInfoImage As Image = PictureBoxInfo.Image
                                         PictureBoxInfo.Image = Image.FromFile(Application.StartupPath & "\User\" & UserID & "\File\" & DTInfo.Rows(0)("PID") & "\" & DTInfo.Rows(0)("Filename"))
+                                        If oldInfoImage IsNot Nothing Then oldInfoImage.Dispose()
                                         PictureBoxInfo.Visible = True
                                         AxWindowsMediaPlayer1.Visible = False
                                         AxWindowsMediaPlayer1.settings.autoStart = False
@@ -283,8 +285,10 @@ Partial Public Class frm_FileTimeFix
 
     Private Sub TransparentPictureBox1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TransparentPictureBox1.MouseUp
         ' A blank bitmap of the map size replaces the image shown while the map is recentred.
+        Dim oldBmp2 As Bitmap = bmp2
         bmp2 = New Bitmap(MapWidth, MapHeight)
         PictureBox1.Image = bmp2
+        If oldBmp2 IsNot Nothing AndAlso oldBmp2 IsNot TransparentPictureBox1.Image Then oldBmp2.Dispose()
         Cursor = Cursors.Default
 
 
