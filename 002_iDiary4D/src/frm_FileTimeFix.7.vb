@@ -31,7 +31,7 @@ Partial Public Class frm_FileTimeFix
             Dim doc = WebMap.Document
             ' One-shot located position: both centres take the page's locateX/locateY, so no pan
             ' offset results. Clearing locate stops later status changes from re-reading it.
-            If doc.All("locateX").GetAttribute("value") <> "" And locate = True Then
+            If Not doc Is Nothing AndAlso Not doc.All("locateX") Is Nothing AndAlso doc.All("locateX").GetAttribute("value") <> "" AndAlso locate = True Then
                 If doc.All("locateX").GetAttribute("value") <> "" Then
                     OldCenterX = doc.All("locateX").GetAttribute("value")
                     OldCenterY = doc.All("locateY").GetAttribute("value")
@@ -210,12 +210,14 @@ Partial Public Class frm_FileTimeFix
         ' Drawn outside Paint, so the next repaint of the box erases this border.
         Dim g As Graphics = PictureBoxInfo.CreateGraphics()
         g.DrawRectangle(Pens.Red, 0, 0, PictureBoxInfo.Width - 1, PictureBoxInfo.Height - 1)
+        g.Dispose()
         Application.DoEvents()
     End Sub
 
     Private Sub PictureBoxInfo_MouseLeave(ByVal sender As Object, ByVal e As EventArgs) Handles PictureBoxInfo.MouseLeave
         Dim g As Graphics = PictureBoxInfo.CreateGraphics()
         g.DrawRectangle(Pens.Silver, 0, 0, PictureBoxInfo.Width - 1, PictureBoxInfo.Height - 1)
+        g.Dispose()
         If BigSize = True Then
         Else
         End If
@@ -237,7 +239,9 @@ Partial Public Class frm_FileTimeFix
             ' = -1 means row 0 comes next.
             LabInfo3.Text = My.Resources.String0005 & DTInfo.Rows.Count & My.Resources.String0094 & PIC_Index + 2 & My.Resources.String0095
             LabInfo4.Text = DTInfo.Rows(PIC_Index + 1).Item("Filename") & My.Resources.String0008 & Format(DTInfo.Rows(PIC_Index + 1).Item("FileTime"), "yyyy/MM/dd HH:mm:ss")
+            Dim oldInfoImage As Image = PictureBoxInfo.Image
             PictureBoxInfo.Image = Image.FromFile(Application.StartupPath + "\User\" & UserID & "\File\" & DTInfo.Rows(PIC_Index + 1).Item("PID") & "\" & DTInfo.Rows(PIC_Index + 1).Item("Filename"))
+            If oldInfoImage IsNot Nothing Then oldInfoImage.Dispose()
             PIC_Index += 1
             ' After the last row the index goes back to -1 so the next tick shows row 0. With 3
             ' rows it runs -1, 0, 1, then resets. An empty table makes Rows throw on each tick,
@@ -337,7 +341,9 @@ Partial Public Class frm_FileTimeFix
 
             fc = getFileType(Extension)
             If fc = "pic" Then
+                Dim oldPreviewImage As Image = f_infoWindowFileFix.PictureBox1.Image
                 f_infoWindowFileFix.PictureBox1.Image = Image.FromFile(filelist.SelectedItems(0).Name)
+                If oldPreviewImage IsNot Nothing Then oldPreviewImage.Dispose()
                 f_infoWindowFileFix.PictureBox1.BringToFront()
                 f_infoWindowFileFix.PictureBox1.Visible = True
                 ' Keeps the player from starting on its own while a picture or document is shown.
@@ -378,9 +384,9 @@ Partial Public Class frm_FileTimeFix
         If e.Button = Windows.Forms.MouseButtons.Left Then
             If filelist.SelectedItems.Count > 0 Then
                 ' Own double-click check: a second left press on the same item within the system
-                ' double-click time opens the preview. clicktime starts at Date.MinValue, so the
-                ' first press never matches.
-                If Now.Subtract(clicktime).TotalMilliseconds < SystemInformation.DoubleClickTime And _
+                ' double-click time, not already reported by the list as a double click, opens the
+                ' preview. clicktime starts at Date.MinValue, so the first press never matches.
+                If e.Clicks = 1 And Now.Subtract(clicktime).TotalMilliseconds < SystemInformation.DoubleClickTime And _
                     filelist.SelectedItems(0).Name = clickfilename And e.Button = Windows.Forms.MouseButtons.Left Then
                     filelist_MouseDoubleClick(sender, e)
                 End If
