@@ -206,7 +206,10 @@ Partial Public Class frm_GPSTrack
     Private Sub MapResize()
         MapWidth = webMap.Width
         MapHeight = webMap.Height
+        Dim oldBmp As Bitmap = bmp
         bmp = New Bitmap(MapWidth, MapHeight)
+        If PictureBox1.Image Is oldBmp Then PictureBox1.Image = bmp
+        If oldBmp IsNot Nothing Then oldBmp.Dispose()
         ' Scripts are sent only once the page has finished and loadcheck has a value. Before that
         ' the page functions may not exist yet.
         If (webMap.StatusText = "完成" Or InStr(webMap.StatusText, "Done") > 0) And mapinit Then
@@ -247,7 +250,8 @@ Partial Public Class frm_GPSTrack
             statusTxt.Text = "查看軌跡資料 - 地圖載入中 - " & webMap.StatusText
             DrawPointCount = DrawPointCount + 1
             Dim doc As HtmlDocument = webMap.Document
-            If doc.All("locateX").GetAttribute("value") <> "" And locate = True Then
+            If doc Is Nothing Then Exit Sub
+            If Not doc.All("locateX") Is Nothing AndAlso doc.All("locateX").GetAttribute("value") <> "" And locate = True Then
                 If doc.All("locateX").GetAttribute("value") <> "" Then
                     OldCenterX = CDbl(doc.All("locateX").GetAttribute("value"))
                     OldCenterY = CDbl(doc.All("locateY").GetAttribute("value"))
