@@ -228,27 +228,29 @@ Partial Public Class frm_GPSTrack
                 SelectHeight = 0
                 btn_redo.Enabled = True
                 ' Undo holds the step that UndoIndex points at, so it runs before the index is
-                ' decremented. Redo increments first and then runs Redo(UndoIndex). Both arrays
+                ' decremented. Redo runs Redo(UndoIndex + 1) and then increments. Both arrays
                 ' are used from index 1 up to UndoSize.
                 UDB_ExecuteSQL(Undo(UndoIndex))
+                UndoIndex -= 1
                 System.Windows.Forms.Application.DoEvents()
                 DT = UDB_ExecuteSQL(GPSQueryStr & " order by GPSTime")
                 DT_Show = DT
                 lblStartTime.Text = Format(ToLocalTime(DT.Rows(0).Item("GPSTime"), 0), "yyyy/MM/dd HH:mm:ss")
                 lblEndTime.Text = Format(ToLocalTime(DT.Rows(DT.Rows.Count - 1).Item("GPSTime"), 0), "yyyy/MM/dd HH:mm:ss")
                 ' A step holding more than one statement also hides the three picture markers.
-                If InStr(Undo(UndoIndex), ";") > 0 Then
+                If InStr(Undo(UndoIndex + 1), ";") > 0 Then
                     pic0.Visible = False
                     pic1.Visible = False
                     pic2.Visible = False
                 End If
-                UndoIndex -= 1
                 frm_main.resetDTFile()
                 frm_main.showGPSHistory()
                 WebToPicturebox()
                 EndProcessing()
             End If
         Catch ex As Exception
+            EndProcessing()
+            MsgBox(ex.Message)
 
         End Try
     End Sub
@@ -257,15 +259,15 @@ Partial Public Class frm_GPSTrack
         DrawPointDone = False
         Try
             IsProcessing()
-            UndoIndex += 1
-            If UndoIndex = UndoSize Then btn_redo.Enabled = False
             SelectX = 0
             SelectY = 0
             SelectWidth = 0
             SelectHeight = 0
             btn_undo.Enabled = True
             System.Windows.Forms.Application.DoEvents()
-            UDB_ExecuteSQL(Redo(UndoIndex))
+            UDB_ExecuteSQL(Redo(UndoIndex + 1))
+            UndoIndex += 1
+            If UndoIndex = UndoSize Then btn_redo.Enabled = False
             DT = UDB_ExecuteSQL(GPSQueryStr & " order by GPSTime")
             DT_Show = DT
             lblStartTime.Text = Format(ToLocalTime(DT.Rows(0).Item("GPSTime"), 0), "yyyy/MM/dd HH:mm:ss")
@@ -281,6 +283,8 @@ Partial Public Class frm_GPSTrack
             EndProcessing()
 
         Catch ex As Exception
+            EndProcessing()
+            MsgBox(ex.Message)
 
         End Try
     End Sub
