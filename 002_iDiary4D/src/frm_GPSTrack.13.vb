@@ -132,7 +132,7 @@ Partial Public Class frm_GPSTrack
         ' appearing only in "select *".
         Dim PointQuery As String = GPSQueryStr.Replace("*", "min(x) as minx, min(y) as miny, max(x) as maxx, max(y) as maxy")
         Dim PointCoor As DataTable = UDB_ExecuteSQL(PointQuery)
-        If DT.Rows.Count = 0 Then
+        If PointCoor.Rows.Count = 0 OrElse IsDBNull(PointCoor.Rows(0)("minx")) Then
             Exit Sub
         End If
 
