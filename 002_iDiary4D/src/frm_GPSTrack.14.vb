@@ -129,6 +129,7 @@ Partial Public Class frm_GPSTrack
         DrawPoint()
         gra.DrawImage(newImage, SelectX, SelectY)
         gra.DrawRectangle(Pens.Red, SelectX, SelectY, PIC_Size, PIC_Size)
+        gra.Dispose()
         ' The box is used only while drawing, so it is collapsed again straight afterwards.
         TransparentPictureBox2.Left = 0
         TransparentPictureBox2.Top = 0
@@ -276,7 +277,9 @@ Partial Public Class frm_GPSTrack
             Dim ifplay As Boolean = False
             st = getFileType(ft2)
             If st = "pic" Then
+                Dim oldInfoImage As Image = f_infoWindowGPS.PictureBoxInfo.Image
                 f_infoWindowGPS.PictureBoxInfo.Image = System.Drawing.Bitmap.FromFile(ft3)
+                If oldInfoImage IsNot Nothing Then oldInfoImage.Dispose()
                 f_infoWindowGPS.PictureBoxInfo.BringToFront()
                 f_infoWindowGPS.PictureBoxInfo.Visible = True
                 f_infoWindowGPS.AxWindowsMediaPlayer1.settings.autoStart = False
@@ -375,6 +378,8 @@ Partial Public Class frm_GPSTrack
         Dim SP1 As New PointF(pic2.Left + 8, pic2.Top + 8)
         Dim SP2 As New PointF(pic1.Left + 8, pic1.Top + 8)
         Dim SPArray As PointF() = {SP, SP1, SP2}
+        pen.Dispose()
+        g.Dispose()
     End Sub
 
     Private Sub TPIC1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pic1.MouseDown, TPIC1.MouseDown
