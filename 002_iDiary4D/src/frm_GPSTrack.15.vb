@@ -113,6 +113,23 @@ Partial Public Class frm_GPSTrack
                     End If
                 End If
             End If
+            ' ST and ET may arrive in either order. The smaller one is always the lower bound, and
+            ' rows sort by GPSTime, so row 0 is the earliest point.
+            If ET > ST Then
+                sDr = DT.Select("GPSTime>='" & Format(ST, "yyyy/MM/dd HH:mm:ss") & "' and GPSTime<='" & Format(ET, "yyyy/MM/dd HH:mm:ss") & "'", "GPSTime")
+            Else
+                sDr = DT.Select("GPSTime>='" & Format(ET, "yyyy/MM/dd HH:mm:ss") & "' and GPSTime<='" & Format(ST, "yyyy/MM/dd HH:mm:ss") & "'", "GPSTime")
+            End If
+            If sDr.Length = 0 Then
+                EndProcessing()
+                OldPICSelectStartLeft = pic0.Left
+                OldPICSelectStartTop = pic0.Top
+                OldPICSelectEndLeft = pic1.Left
+                OldPICSelectEndTop = pic1.Top
+                OldPICSelectCenterLeft = pic2.Left
+                OldPICSelectCenterTop = pic2.Top
+                Exit Sub
+            End If
             ' Starting a new edit drops any redo history past this index.
             UndoIndex += 1
             UndoSize = UndoIndex
@@ -121,14 +138,6 @@ Partial Public Class frm_GPSTrack
             btn_undo.Enabled = True
             btn_redo.Enabled = False
             Undo(UndoIndex) = ""
-            ' ST and ET may arrive in either order. The smaller one is always the lower bound, and
-            ' rows sort by GPSTime, so row 0 is the earliest point.
-            If ET > ST Then
-                sDr = DT.Select("GPSTime>='" & Format(ST, "yyyy/MM/dd HH:mm:ss") & "' and GPSTime<='" & Format(ET, "yyyy/MM/dd HH:mm:ss") & "'", "GPSTime")
-            Else
-                sDr = DT.Select("GPSTime>='" & Format(ET, "yyyy/MM/dd HH:mm:ss") & "' and GPSTime<='" & Format(ST, "yyyy/MM/dd HH:mm:ss") & "'", "GPSTime")
-            End If
-            If sDr.Length = 0 Then Exit Sub
             ' First point shifted by the start offset, last point by the end offset.
             tx1 = sDr(0)("X") + dx
             ty1 = sDr(0)("Y") + dy
@@ -242,6 +251,8 @@ Partial Public Class frm_GPSTrack
 
         Dim drawpts() As Drawing.PointF = {p0, p1, p2}
         pts = drawpts
+        p.Dispose()
+        g.Dispose()
 
     End Sub
 
