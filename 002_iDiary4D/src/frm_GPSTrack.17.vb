@@ -45,7 +45,7 @@ Partial Public Class frm_GPSTrack
         End If
 
         oPICDT = UDB_ExecuteSQL(sSQL)
-        If oPICDT.Rows.Count > 0 Then
+        If oPICDT.Rows.Count > 0 AndAlso Not IsDBNull(oPICDT.Rows(0).Item("minx")) Then
             ' Centre is the midpoint of the bounding box, e.g. minx 121.0 and maxx 121.4 give
             ' 121.2.
             CenterX = (oPICDT.Rows(0).Item("maxx") + oPICDT.Rows(0).Item("minx")) / 2
@@ -146,6 +146,7 @@ Partial Public Class frm_GPSTrack
             ' Sorted by GPSTime, so index 0 and the last index are the first and last points in
             ' range.
             Dim DR() As DataRow = DT.Select("GPSTime >= '" & stime & "' and GPSTime <= '" & etime & "'", "GPSTime")
+            If DR.Length > 0 Then
             Dim pStartX As Integer, pStartY As Integer, pEndX As Integer, pEndY As Integer
             If (MapComp = "map") Then
                 pStartX = (MapWidth / 2 - PIC_Size / 2) + (DR(0).Item("X") - CenterX) * 1024 / pWidth(MapLayer)
@@ -183,6 +184,7 @@ Partial Public Class frm_GPSTrack
                 pic1.Top = pEndY - 1
                 pic1.Visible = True
                 pic1.BringToFront()
+            End If
             End If
         End If
         ' Mode 5 needs a selection with nonzero width and height.
@@ -236,6 +238,7 @@ Partial Public Class frm_GPSTrack
             End If
         End If
         ' Runs on every path, including when nothing was found.
+        mPen.Dispose()
         ResetMap()
     End Sub
 
