@@ -68,9 +68,10 @@ Partial Public Class frm_GPSTrack
                     End If
                 End If
 
-                Dim g As Graphics = Graphics.FromImage(bmp)
-                Dim p As New Pen(Color.Blue, 2)
-                g.DrawRectangle(p, X - 1, Y - 1, PIC_Size + 1, PIC_Size + 1)
+                Using g As Graphics = Graphics.FromImage(bmp)
+                Using p As New Pen(Color.Blue, 2)
+                    g.DrawRectangle(p, X - 1, Y - 1, PIC_Size + 1, PIC_Size + 1)
+                End Using
 
                 Dim DateString As String
                 ' Type 0 applies one global offset in hours to every point. Otherwise each row's
@@ -98,6 +99,7 @@ Partial Public Class frm_GPSTrack
                 g.DrawString(DateString, Me.Font, Brushes.Black, X + 15, Y + 1)
 
                 LastY = Y
+                End Using
             Catch ex As Exception
 
             End Try
