@@ -69,22 +69,26 @@ Partial Public Class frm_GPSTrack
                 sqlstr = "BEGIN;" & vbCrLf
                 sqlstr2 = "BEGIN;" & vbCrLf
                 For i = 0 To DT_PicDel.Rows.Count - 1
-                    ' If a field read throws, the fields after it keep the previous row's values,
-                    ' or the defaults on the first row.
+                    ' If a field read throws, the other fields after it keep the previous row's
+                    ' values, or the defaults on the first row; FileName, PID and flag start
+                    ' empty for each row, and a null one reads as empty.
+                    FileName = ""
+                    PID = ""
+                    flag = ""
                     Try
                         GPSTime = DT_PicDel.Rows(i).Item("GPSTime")
                         TimeZone = DT_PicDel.Rows(i).Item("TimeZone")
                         X = DT_PicDel.Rows(i).Item("X")
                         Y = DT_PicDel.Rows(i).Item("Y")
-                        Speed = DT.Rows(i).Item("Speed")
+                        Speed = DT_PicDel.Rows(i).Item("Speed")
                         SeaLevelAltitude = DT_PicDel.Rows(i).Item("SeaLevelAltitude")
                         Ang = DT_PicDel.Rows(i).Item("Ang")
                         SCount = DT_PicDel.Rows(i).Item("SCount")
                         Source = DT_PicDel.Rows(i).Item("Source")
                         ' Single quotes are doubled so the values fit inside SQL string literals.
-                        FileName = Replace(DT_PicDel.Rows(i).Item("FileName"), "'", "''")
-                        PID = Replace(DT_PicDel.Rows(i).Item("PID"), "'", "''")
-                        flag = Replace(DT_PicDel.Rows(i).Item("flag"), "'", "''")
+                        FileName = Replace(DT_PicDel.Rows(i).Item("FileName").ToString(), "'", "''")
+                        PID = Replace(DT_PicDel.Rows(i).Item("PID").ToString(), "'", "''")
+                        flag = Replace(DT_PicDel.Rows(i).Item("flag").ToString(), "'", "''")
                     Catch ex As Exception
 
                     End Try
