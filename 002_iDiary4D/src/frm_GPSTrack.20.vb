@@ -178,11 +178,14 @@ Partial Public Class frm_GPSTrack
             ' GPSTime in "s" format, which has no fractions. Example: a 100 s span with n = 4
             ' gives +25, +50 and +75 s.
             NewTime(t) = CDate(NewTimeStart).AddSeconds(Int(NewTimeEnd.Subtract(CDate(NewTimeStart)).TotalSeconds * t / (GPSRows.Length - 1 + NUDAddPic.Value)))
+            ' A time already used by an existing row or by the previous point is skipped.
+            If NewTime(t) > NewTime(t - 1) AndAlso Not TimeInRows(GPSRows, NewTime(t)) Then
             InsertSQL = InsertSQL & "insert into GPSdata (GPSTime,TimeZone,X,Y,Speed,SeaLevelAltitude,Ang,SCount,WriteTime,source,orgX,orgY,orgsource,IfModify) values ("
             ' Every row in one batch shares StartTime as WriteTime, and source and orgsource are
             ' both 99.
             InsertSQL = InsertSQL & "'" & NewTime(t).ToString("s") & "'," & TimeZone & "," & NewLng(t) & "," & NewLat(t) & "," & Speed & "," & SeaLevelAltitude & "," & Ang & "," & SCount & ",'" & StartTime.ToString("s") & "',99," & NewLng(t) & "," & NewLat(t) & ",99,'0');" & vbCrLf
             UndoString = UndoString & "Delete from GPSData where GPSTime='" & NewTime(t).ToString("s") & "';" & vbCrLf
+            End If
         Next
         InsertSQL = InsertSQL & "COMMIT;" & vbCrLf
         UndoString = UndoString & "COMMIT;" & vbCrLf
@@ -227,6 +230,13 @@ Partial Public Class frm_GPSTrack
         OldPICSelectCenterTop = pic2.Top
 
     End Sub
+
+    Private Function TimeInRows(ByVal Rows() As DataRow, ByVal T As Date) As Boolean
+        For Each R As DataRow In Rows
+            If CDate(R("GPSTime")).ToString("s") = T.ToString("s") Then Return True
+        Next
+        Return False
+    End Function
 
 
     Private Sub DTPAP1_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DTPAP1.ValueChanged
