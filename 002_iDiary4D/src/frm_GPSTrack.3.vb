@@ -136,7 +136,7 @@ Partial Public Class frm_GPSTrack
                     If xmin < -180 And xmax > 180 Then
                         rows = DT.Select("X>=" & xmin & " and X<=" & xmax & " and Y>=" & ymin & " and Y<=" & ymax, "GPSTime")
                     ElseIf xmin < -180 Then
-                        rows = DT.Select("(X>=" & -180 & " and X<=" & xmax & "or X>=" & xmax - (180 - xmin) & " and X<=" & 180 & ") and Y>=" & ymin & " and Y<=" & ymax, "GPSTime")
+                        rows = DT.Select("(X>=" & -180 & " and X<=" & xmax & "or X>=" & xmin + 360 & " and X<=" & 180 & ") and Y>=" & ymin & " and Y<=" & ymax, "GPSTime")
                     ElseIf xmax > 180 Then
                         rows = DT.Select("(X>=" & xmin & " and X<=" & 180 & "or X>=" & -180 & " and X<=" & -180 + (xmax - 180) & ") and Y>=" & ymin & " and Y<=" & ymax, "GPSTime")
 
@@ -158,7 +158,7 @@ Partial Public Class frm_GPSTrack
                 If xmin < -180 And xmax > 180 Then
                     rows = DT.Select("X>=" & xmin & " and X<=" & xmax & " and Y>=" & ymin & " and Y<=" & ymax & " and IfModify='' and (flag is null or flag <> 'L') ", "GPSTime")
                 ElseIf xmin < -180 Then
-                    rows = DT.Select("(X>=" & -180 & " and X<=" & xmax & "or X>=" & xmax - (180 - xmin) & " and X<=" & 180 & ") and Y>=" & ymin & " and Y<=" & ymax & " and IfModify='' and (flag is null or flag <> 'L')  ", "GPSTime")
+                    rows = DT.Select("(X>=" & -180 & " and X<=" & xmax & "or X>=" & xmin + 360 & " and X<=" & 180 & ") and Y>=" & ymin & " and Y<=" & ymax & " and IfModify='' and (flag is null or flag <> 'L')  ", "GPSTime")
                 ElseIf xmax > 180 Then
                     rows = DT.Select("(X>=" & xmin & " and X<=" & 180 & "or X>=" & -180 & " and X<=" & -180 + (xmax - 180) & ") and Y>=" & ymin & " and Y<=" & ymax & " and IfModify='' and (flag is null or flag <> 'L') ", "GPSTime")
 
@@ -169,7 +169,7 @@ Partial Public Class frm_GPSTrack
                 If xmin < -180 And xmax > 180 Then
                     rows = DT.Select("X>=" & xmin & " and X<=" & xmax & " and Y>=" & ymin & " and Y<=" & ymax & " and IfModify=''  and flag='L' ", "GPSTime")
                 ElseIf xmin < -180 Then
-                    rows = DT.Select("(X>=" & -180 & " and X<=" & xmax & "or X>=" & xmax - (180 - xmin) & " and X<=" & 180 & ") and Y>=" & ymin & " and Y<=" & ymax & " and IfModify=''  and flag='L' ", "GPSTime")
+                    rows = DT.Select("(X>=" & -180 & " and X<=" & xmax & "or X>=" & xmin + 360 & " and X<=" & 180 & ") and Y>=" & ymin & " and Y<=" & ymax & " and IfModify=''  and flag='L' ", "GPSTime")
                 ElseIf xmax > 180 Then
                     rows = DT.Select("(X>=" & xmin & " and X<=" & 180 & "or X>=" & -180 & " and X<=" & -180 + (xmax - 180) & ") and Y>=" & ymin & " and Y<=" & ymax & " and IfModify=''  and flag='L' ", "GPSTime")
                 End If
@@ -181,13 +181,15 @@ Partial Public Class frm_GPSTrack
                 If xmin < -180 And xmax > 180 Then
                     rows1 = DT.Select("X>=" & xmin & " and X<=" & xmax & " and Y>=" & ymin & " and Y<=" & ymax & " and not IfModify='' ", "GPSTime")
                 ElseIf xmin < -180 Then
-                    rows1 = DT.Select("(X>=" & -180 & " and X<=" & xmax & "or X>=" & xmax - (180 - xmin) & " and X<=" & 180 & ") and Y>=" & ymin & " and Y<=" & ymax & " and not IfModify='' ", "GPSTime")
+                    rows1 = DT.Select("(X>=" & -180 & " and X<=" & xmax & "or X>=" & xmin + 360 & " and X<=" & 180 & ") and Y>=" & ymin & " and Y<=" & ymax & " and not IfModify='' ", "GPSTime")
                 ElseIf xmax > 180 Then
                     rows1 = DT.Select("(X>=" & xmin & " and X<=" & 180 & "or X>=" & -180 & " and X<=" & -180 + (xmax - 180) & ") and Y>=" & ymin & " and Y<=" & ymax & " and not IfModify='' ", "GPSTime")
                 End If
                 drawGPSPointImage(rows1, xmin, xmax, pic_x, pic_y, g, time1, time2, pic)
 
             End If
+            pen.Dispose()
+            g.Dispose()
         End If
 
 
