@@ -505,7 +505,7 @@ Partial Public Class frm_GPSTrack
                         tX = (TransparentPictureBox2.Left - SelectMinX) * pGWidth(MapLayer + mapLayerDiff) / 1024   '位移字串 -m
                         ' Latitude offset is taken as the difference of two converted latitudes,
                         ' because pixel-to-latitude is not linear in this branch.
-                        tY = PixelToDegree(MapLayer, CenterY, SelectMinY, "N") - PixelToDegree(MapLayer, CenterY, TransparentPictureBox2.Top, "N")  '位移字串 -m
+                        tY = PixelToDegree(MapLayer, CenterY, MapHeight / 2 - TransparentPictureBox2.Top, "N") - PixelToDegree(MapLayer, CenterY, MapHeight / 2 - SelectMinY, "N")  '位移字串 -m
                     End If
 
 
