@@ -145,6 +145,7 @@ Partial Public Class frm_GPSTrack
         If DT.Rows.Count = 0 Then
             MsgBox("該軌跡段中已無任何軌跡點資料!!", MsgBoxStyle.Critical, "錯誤")
             Me.Dispose()
+            Exit Sub
 
         End If
 
