@@ -109,7 +109,11 @@ Public Class frm_ImportGPS_PTR
         Application.DoEvents()
         telneLio.PTR_IdPath = Application.StartupPath & "\user\" & UserID
         telneLio.PTR_LogFile = Application.StartupPath & "\IxraNia.txt"
-        telneLio.downloadSelectData()
+        Try
+            telneLio.downloadSelectData()
+        Catch ex As Exception
+            telneLio.setDownloadStatus("END")
+        End Try
         Thread.Sleep(1000)
         Timer1.Enabled = False
     End Sub
@@ -196,8 +200,14 @@ Public Class frm_ImportGPS_PTR
 
             ' The "s" format starts with a four-digit year. For example, 2015-03-02T10:00:00 gives
             ' 2015.
-            Dim minYear As Integer = CDate(DT_Temp.Rows(0).Item("minGPSTime")).ToString("s").Substring(0, 4)
-            Dim maxYear As Integer = CDate(DT_Temp.Rows(0).Item("maxGPSTime")).ToString("s").Substring(0, 4)
+            Dim minYear As Integer
+            Dim maxYear As Integer
+            Try
+                minYear = CDate(DT_Temp.Rows(0).Item("minGPSTime")).ToString("s").Substring(0, 4)
+                maxYear = CDate(DT_Temp.Rows(0).Item("maxGPSTime")).ToString("s").Substring(0, 4)
+            Catch ex As Exception
+                GoTo YearsDone
+            End Try
 
             ' Every year from min to max gets a table, even a year with no points in between.
             For year As Integer = minYear To maxYear
@@ -220,6 +230,7 @@ Public Class frm_ImportGPS_PTR
 
             ' GPSTemp is emptied only after every year has been copied.
             UDB_ExecuteSQL("Delete from GPSTemp")
+YearsDone:
 
             Application.DoEvents()
             ProgressBar1.Value = ProgressBar1.Maximum
@@ -280,7 +291,7 @@ EnterPTRAli:
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Critical, My.Resources.String0028)
         End Try
 
         ' Every path that leaves the Try normally, or through an exception, ends by disposing the
