@@ -19,6 +19,7 @@ Public Class frm_MergeProcess
     Private tzLocalName2 As String
     Private GoOn As Boolean = False
     Private RBLocalText As String
+    Private tzFileIndex As Integer
 
     Public Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' This guard runs before the caption check. With RBOthers checked and no zone chosen,
@@ -219,6 +220,7 @@ Public Class frm_MergeProcess
                 sqlstr = "select * from ImportFileRec where PID='" & Replace(Pname, "'", "''") & "' and Filename='" & Replace(tmpstr, "'", "''") & "'"
                 Dim dt As System.Data.DataTable = UDB_ExecuteSQL(sqlstr)
                 timemodify = 0 : imported = 0 : gpslink = 0
+                dt1 = Nothing
                 If dt.Rows.Count > 0 Then
 
                     If Not dt.Rows(0)("Filetime") Is DBNull.Value Then dt1 = CDate(dt.Rows(0)("Filetime"))
@@ -366,6 +368,7 @@ Public Class frm_MergeProcess
                         Me.UseWaitCursor = False '取消沙漏
                         Me.Button1.Text = My.Resources.String0556
                         Label3.Text = My.Resources.String0557
+                        tzFileIndex = i + 1
                         SelectTimeZone()
                         ' This is the pause between files: messages keep being pumped until the
                         ' String0556 click sets GoOn. The caption is String0556 meanwhile, so a
@@ -478,6 +481,7 @@ Public Class frm_MergeProcess
                 sqlstr = "select * from ImportFileRec where PID='" & Replace(Pname, "'", "''") & "' and Filename='" & Replace(tmpstr, "'", "''") & "'"
                 Dim dt As System.Data.DataTable = UDB_ExecuteSQL(sqlstr)
                 timemodify = 0 : imported = 0 : gpslink = 0
+                dt1 = Nothing
 
                 If dt.Rows.Count > 0 Then
                     If Not dt.Rows(0)("Filetime") Is DBNull.Value Then dt1 = CDate(dt.Rows(0)("Filetime"))
@@ -624,6 +628,7 @@ Public Class frm_MergeProcess
                         Me.UseWaitCursor = False '取消沙漏
                         Me.Button1.Text = My.Resources.String0556
                         Label3.Text = My.Resources.String0557
+                        tzFileIndex = i + 1
                         SelectTimeZone()
                         While (True)
                             Application.DoEvents()
@@ -697,12 +702,12 @@ Public Class frm_MergeProcess
 
     ''' <summary>
     ''' Offers up to two zones taken from track records that start or end within 12 hours either
-    ''' side of the first file's time. RBLocal1 gets the first zone that differs from
+    ''' side of the current file's time. RBLocal1 gets the first zone that differs from
     ''' dblLocalTimeZone, and RBLocal2 the next zone that differs from RBLocal1. Rows with an empty
     ''' zone name are passed over.
     ''' </summary>
     Private Sub SelectTimeZone()
-        Dim d As DateTime = CDate(GetFileTime(filelistall(0)))
+        Dim d As DateTime = CDate(GetFileTime(filelistall(tzFileIndex)))
         Dim dt As DataTable
         Dim tmpstr As String = "select startTime,endTime,TimeZone,TimeZoneName,TZstdName, GPSID from GPSHistory"
         Dim tmp, tmp2 As Integer
@@ -757,6 +762,7 @@ Public Class frm_MergeProcess
             RBOthers.Top = RBHome.Top + 20
             cboTimeZoneList.Top = RBHome.Top + 20
         End If
+        If (RBLocal1.Checked And Not RBLocal1.Visible) Or (RBLocal2.Checked And Not RBLocal2.Visible) Then RBHome.Checked = True
         Me.Label3.Left = 400
         Me.Label3.Visible = True
         Me.Timer1.Enabled = True
