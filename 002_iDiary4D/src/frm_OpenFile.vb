@@ -7,6 +7,7 @@ Public Class frm_OpenFile
         Dim tmpINIString As String
         Dim tmpWidth As String
         tmpINIString = Application.StartupPath & "\User\" & UserID & "\plrs.ini"
+        If Me.WindowState <> FormWindowState.Normal Then Exit Sub
         tmpWidth = Me.Width
         SetINIKey(UserID, "openFileWidth", tmpWidth, tmpINIString)
         tmpWidth = Me.Height
