@@ -79,10 +79,13 @@ Public Class frm_TimeAdjust
                   "-DateTimeOriginal=""" & setTime & """" & _
                   " """ & frm_main.fileList.SelectedItems(i).Name & """", AppWinStyle.Hide, True)
             ' Clears attributes such as read-only so the backup can be deleted.
-            IO.File.SetAttributes(frm_main.fileList.SelectedItems(i).Name & "_original", IO.FileAttributes.Normal)
-            IO.File.Delete(frm_main.fileList.SelectedItems(i).Name & "_original")
+            If IO.File.Exists(frm_main.fileList.SelectedItems(i).Name & "_original") Then
+                IO.File.SetAttributes(frm_main.fileList.SelectedItems(i).Name & "_original", IO.FileAttributes.Normal)
+                IO.File.Delete(frm_main.fileList.SelectedItems(i).Name & "_original")
+            End If
             ' Lets the progress bar repaint and lets Button2 be clicked during the loop.
             Application.DoEvents()
+            If AdjustDo = False Then Exit Sub
             ProgressBar1.Value += 1
         Next
         AdjustDo = False
@@ -97,6 +100,7 @@ Public Class frm_TimeAdjust
         ' confirmation.
         If AdjustDo = True Then
             If MsgBox("檔案時間校正進行中，是否取消時間校正？", vbQuestion + vbYesNo, "取消時間校正") = vbYes Then
+                AdjustDo = False
                 Me.Close()
             End If
         Else
