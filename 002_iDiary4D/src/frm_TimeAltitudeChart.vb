@@ -15,10 +15,11 @@ Public Class frm_TimeAltitudeChart
         ' These key names must match the ones read in Load, including the "TimeAltitue" spelling,
         ' or saved sizes are lost.
         Dim strFilePath As String = Application.StartupPath & "\User\" & UserID & "\" & "plrs.ini"
-        Call SetINIKey(UserID, "TimeAltitueWidth", CStr(Me.Width), strFilePath)
-        Call SetINIKey(UserID, "TimeAltitueHeight", CStr(Me.Height), strFilePath)
-        Call SetINIKey(UserID, "TimeAltitueStartX", CStr(Me.Location.X), strFilePath)
-        Call SetINIKey(UserID, "TimeAltitueStartY", CStr(Me.Location.Y), strFilePath)
+        Dim rcBounds As Rectangle = If(Me.WindowState = FormWindowState.Normal, Me.Bounds, Me.RestoreBounds)
+        Call SetINIKey(UserID, "TimeAltitueWidth", CStr(rcBounds.Width), strFilePath)
+        Call SetINIKey(UserID, "TimeAltitueHeight", CStr(rcBounds.Height), strFilePath)
+        Call SetINIKey(UserID, "TimeAltitueStartX", CStr(rcBounds.X), strFilePath)
+        Call SetINIKey(UserID, "TimeAltitueStartY", CStr(rcBounds.Y), strFilePath)
     End Sub
 
     Private Sub frm_TimeAltitudeChart_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -109,7 +110,7 @@ Public Class frm_TimeAltitudeChart
         ' Shrinks the previous mark back to a plain point before a new one is marked.
         If Not pntMarked Is Nothing Then
             pntMarked.MarkerStyle = MarkerStyle.Circle
-            pntMarked.MarkerSize = 1
+            pntMarked.MarkerSize = Chart1.Series("Altitude").MarkerSize
             pntMarked.MarkerColor = Color.Green
             pntMarked.Label = Nothing
         End If
@@ -225,7 +226,7 @@ Public Class frm_TimeAltitudeChart
 
         If Not pntMarked Is Nothing Then
             pntMarked.MarkerStyle = MarkerStyle.Circle
-            pntMarked.MarkerSize = 1
+            pntMarked.MarkerSize = Chart1.Series("Altitude").MarkerSize
             pntMarked.MarkerColor = Color.Green
             pntMarked.Label = Nothing
             pntMarked = Nothing
