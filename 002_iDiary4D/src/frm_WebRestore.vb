@@ -68,7 +68,7 @@ Public Class frm_WebRestore
                 IO.File.SetAttributes(ini, IO.FileAttributes.Normal)
                 ' Must run before ExtractArchive, which replaces plrs.ini; the copy keeps the
                 ' user's earlier notes, keywords and coordinates.
-                IO.File.Copy(ini, ini2)
+                IO.File.Copy(ini, ini2, True)
             End If
         End If
 
@@ -170,10 +170,12 @@ Public Class frm_WebRestore
             End Try
         Loop
         ProgressBar1.Maximum = fileCount
+        zipFSin.Close()
 
         ' Open the ZipInputStream
         zipFSin = New ZipInputStream(New IO.FileStream(zipFilename, IO.FileMode.Open, IO.FileAccess.Read))
 
+        Try
         ' Get the first entry
         zipFileEntry = zipFSin.GetNextEntry()
         Do While zipFileEntry Is Nothing = False
@@ -226,12 +228,14 @@ Public Class frm_WebRestore
             End Try
         Loop
 
+        Finally
         If Not zipFSin Is Nothing Then
             zipFSin.Close()
         End If
         If Not outStream Is Nothing Then
             outStream.Close()
         End If
+        End Try
     End Sub
 
     Private Function EntryTargetPath(ByVal baseDir As String, ByVal entryName As String) As String
