@@ -377,6 +377,10 @@ Partial Public Class frm_main
                     End If
                 End If
 
+            Else
+                ' No point precedes the file time, so only later points can place it.
+                GetXYType = 5
+                recTime = fileRecTime
             End If
 
             If startYear = recYear And startYear = endYear Then
@@ -507,7 +511,13 @@ Partial Public Class frm_main
             ' point's cycle grid. Example: recTime 10:00:00, recCycle 10 and file time 10:00:25
             ' give GPSTSec = 25 \ 10 + 1 = 3 and ABPoint = 10 - 5 = 5, so the next slot is
             ' 10:00:30. recCycle must be non-zero for the \ and Mod here.
-            ABPoint = recCycle - fileRecTime.Subtract(recTime).TotalSeconds Mod recCycle
+            If recCycle = 0 Then
+                ' A previous point stored with a zero cycle was the last one. It takes the gap to
+                ' the file as its cycle, and the file point keeps a zero cycle.
+                lastRecCycle = fileRecTime.Subtract(recTime).TotalSeconds
+            Else
+                ABPoint = recCycle - fileRecTime.Subtract(recTime).TotalSeconds Mod recCycle
+            End If
             If ABPoint = 0 Then
                 ' When the slot lands exactly on the grid, the file point uses up one more skipped
                 ' slot, and the following slot is a full cycle away.
@@ -746,9 +756,9 @@ SetFileXY:
                         If Not (GPSDTFound.Rows(recNext).Item("X") Is System.DBNull.Value) And Not (GPSDTFound.Rows(recNext).Item("Y") Is System.DBNull.Value) Then
                             x = GPSDTFound.Rows(recNext).Item("X")
                             y = GPSDTFound.Rows(recNext).Item("Y")
-                            z = GPSDTFound.Rows(recNext).Item("SeaLevelAltitude")
-                            speed = GPSDTFound.Rows(recNext).Item("Speed")
-                            ang = GPSDTFound.Rows(recNext).Item("Ang")
+                            z = If(IsDBNull(GPSDTFound.Rows(recNext).Item("SeaLevelAltitude")), 0, GPSDTFound.Rows(recNext).Item("SeaLevelAltitude"))
+                            speed = If(IsDBNull(GPSDTFound.Rows(recNext).Item("Speed")), 0, GPSDTFound.Rows(recNext).Item("Speed"))
+                            ang = If(IsDBNull(GPSDTFound.Rows(recNext).Item("Ang")), 0, GPSDTFound.Rows(recNext).Item("Ang"))
                             timezone = GPSDTFound.Rows(recNext).Item("TimeZone")
                             Exit For
                         End If
@@ -785,9 +795,9 @@ SetFileXY:
                             If Not (GPSDTBefore.Rows(recBefore).Item("X") Is System.DBNull.Value) And Not (GPSDTBefore.Rows(recBefore).Item("Y") Is System.DBNull.Value) Then
                                 x = GPSDTBefore.Rows(recBefore).Item("X")
                                 y = GPSDTBefore.Rows(recBefore).Item("Y")
-                                z = GPSDTBefore.Rows(recBefore).Item("SeaLevelAltitude")
-                                speed = GPSDTBefore.Rows(recBefore).Item("Speed")
-                                ang = GPSDTBefore.Rows(recBefore).Item("Ang")
+                                z = If(IsDBNull(GPSDTBefore.Rows(recBefore).Item("SeaLevelAltitude")), 0, GPSDTBefore.Rows(recBefore).Item("SeaLevelAltitude"))
+                                speed = If(IsDBNull(GPSDTBefore.Rows(recBefore).Item("Speed")), 0, GPSDTBefore.Rows(recBefore).Item("Speed"))
+                                ang = If(IsDBNull(GPSDTBefore.Rows(recBefore).Item("Ang")), 0, GPSDTBefore.Rows(recBefore).Item("Ang"))
                                 timezone = GPSDTBefore.Rows(recBefore).Item("TimeZone")
                                 Exit For
                             End If
@@ -814,9 +824,9 @@ SetFileXY:
                             If Not (GPSDTFound.Rows(recAfter).Item("X") Is System.DBNull.Value) And Not (GPSDTFound.Rows(recAfter).Item("Y") Is System.DBNull.Value) Then
                                 x = GPSDTFound.Rows(recAfter).Item("X")
                                 y = GPSDTFound.Rows(recAfter).Item("Y")
-                                z = GPSDTFound.Rows(recAfter).Item("SeaLevelAltitude")
-                                speed = GPSDTFound.Rows(recAfter).Item("Speed")
-                                ang = GPSDTFound.Rows(recAfter).Item("Ang")
+                                z = If(IsDBNull(GPSDTFound.Rows(recAfter).Item("SeaLevelAltitude")), 0, GPSDTFound.Rows(recAfter).Item("SeaLevelAltitude"))
+                                speed = If(IsDBNull(GPSDTFound.Rows(recAfter).Item("Speed")), 0, GPSDTFound.Rows(recAfter).Item("Speed"))
+                                ang = If(IsDBNull(GPSDTFound.Rows(recAfter).Item("Ang")), 0, GPSDTFound.Rows(recAfter).Item("Ang"))
                                 Exit For
                             End If
                         Next
