@@ -95,7 +95,7 @@ Partial Public Class frm_main
         If sql4 <> "" Then
             sql4 = sql4.Substring(0, sql4.Length - 1)
             ' sql3 collects statements and runs them in one call after the merge dialog.
-            sql9 = "Update ImportFileRec set x =" & myX & ", y = " & myY & ", ifGPSModify = 1 where filename in (" & sql4 & ") and PID='" & SqlText(Pname) & "'; "
+            sql9 = "Update ImportFileRec set x =" & myX.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", y = " & myY.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", ifGPSModify = 1 where filename in (" & sql4 & ") and PID='" & SqlText(Pname) & "'; "
             sql3 = sql9
         End If
 
@@ -164,17 +164,17 @@ Partial Public Class frm_main
                             a1 = UDB_ExecuteSQL(sql1)
                             If a1.Rows.Count > 0 Then
                                 Dim aTime3 As DateTime
-                                sql11 = "update GPSData" & myTimeYear & " set X=" & myX & " ,Y=" & myY & ", FileName = '" & SqlText(e1.Rows.Item(j).Item("FileName")) & "' where GPSTime ='"
+                                sql11 = "update GPSData" & myTimeYear & " set X=" & myX.ToString(System.Globalization.CultureInfo.InvariantCulture) & " ,Y=" & myY.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", FileName = '" & SqlText(e1.Rows.Item(j).Item("FileName")) & "' where GPSTime ='"
                                 aTime3 = e1.Rows.Item(j).Item("FileTime")
                                 myTimeYearTemp = aTime3.AddHours(-TimeZoneForFile)
                                 sql11 = sql11 & myTimeYearTemp.ToString("s") & "'; "
                             Else
                                 sql11 = "insert into GPSData" & myTimeYear & " (GPSTime,TimeZone,X,Y,Speed,SeaLevelAltitude,Ang,SCount,WriteTime,flag,source,orgX,orgY,orgSource,updateTime,IfModify,FileName,PID,RecCycle,IgnoreCount,OrgiCount)"
-                                sql11 = sql11 & " values ('" & CDate(e1.Rows.Item(j).Item("FileTime")).AddHours(-TimeZoneForFile).ToString("s") & "'," & TimeZoneForFile & "," & myX & "," & myY & ",0,0,0,0,'" & Now.ToString("s") & "',1,9," & myX & "," & myY & ",9,1,1,'" & SqlText(e1.Rows.Item(j).Item("FileName")) & "','" & SqlText(Pname) & "',1,0,0); "
+                                sql11 = sql11 & " values ('" & CDate(e1.Rows.Item(j).Item("FileTime")).AddHours(-TimeZoneForFile).ToString("s") & "'," & TimeZoneForFile & "," & myX.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & myY.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",0,0,0,0,'" & Now.ToString("s") & "',1,9," & myX.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & myY.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",9,1,1,'" & SqlText(e1.Rows.Item(j).Item("FileName")) & "','" & SqlText(Pname) & "',1,0,0); "
                             End If
                             sql3 = sql3 & sql11
 
-                            sql12 = "update ImportFileRec set x = " & myX & ", y = " & myY & ", GPSTime = '" & myDTMonitor.ToString("s") & "', ifGPSModify = 1, ifGPSLink = 1, MergeLevel = 0, GPSID = " & a.Rows.Item(0).Item("GPSID") & " where FileName = '" & SqlText(e1.Rows.Item(j).Item("FileName")) & "' and PID='" & SqlText(Pname) & "'; "
+                            sql12 = "update ImportFileRec set x = " & myX.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", y = " & myY.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", GPSTime = '" & myDTMonitor.ToString("s") & "', ifGPSModify = 1, ifGPSLink = 1, MergeLevel = 0, GPSID = " & a.Rows.Item(0).Item("GPSID") & " where FileName = '" & SqlText(e1.Rows.Item(j).Item("FileName")) & "' and PID='" & SqlText(Pname) & "'; "
                             sql3 = sql3 & sql12 & sql8
                         Else
                             ' The same steps as after EndTime, but StartTime is moved back to this
@@ -193,17 +193,17 @@ Partial Public Class frm_main
                                 a4 = UDB_ExecuteSQL(sql1)
                                 If a4.Rows.Count > 0 Then
                                     Dim aTime3 As DateTime
-                                    sql11 = "update GPSData" & myTimeYear & " set X=" & myX & " ,Y=" & myY & ", FileName = '" & SqlText(e1.Rows.Item(j).Item("FileName")) & "' where GPSTime ='"
+                                    sql11 = "update GPSData" & myTimeYear & " set X=" & myX.ToString(System.Globalization.CultureInfo.InvariantCulture) & " ,Y=" & myY.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", FileName = '" & SqlText(e1.Rows.Item(j).Item("FileName")) & "' where GPSTime ='"
                                     aTime3 = e1.Rows.Item(j).Item("FileTime")
                                     myTimeYearTemp = aTime3.AddHours(-TimeZoneForFile)
                                     sql11 = sql11 & myTimeYearTemp.ToString("s") & "'; "
                                 Else
                                     sql11 = "insert into GPSData" & myTimeYear & " (GPSTime,TimeZone,X,Y,Speed,SeaLevelAltitude,Ang,SCount,WriteTime,flag,source,orgX,orgY,orgSource,updateTime,IfModify,FileName,PID,RecCycle,IgnoreCount,OrgiCount)"
-                                    sql11 = sql11 & " values ('" & CDate(e1.Rows.Item(j).Item("FileTime")).AddHours(-TimeZoneForFile).ToString("s") & "'," & TimeZoneForFile & "," & myX & "," & myY & ",0,0,0,0,'" & Now.ToString("s") & "',1,9," & myX & "," & myY & ",9,1,1,'" & SqlText(e1.Rows.Item(j).Item("FileName")) & "','" & SqlText(Pname) & "',1,0,0); "
+                                    sql11 = sql11 & " values ('" & CDate(e1.Rows.Item(j).Item("FileTime")).AddHours(-TimeZoneForFile).ToString("s") & "'," & TimeZoneForFile & "," & myX.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & myY.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",0,0,0,0,'" & Now.ToString("s") & "',1,9," & myX.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & myY.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",9,1,1,'" & SqlText(e1.Rows.Item(j).Item("FileName")) & "','" & SqlText(Pname) & "',1,0,0); "
                                 End If
                                 sql3 = sql3 & sql11
 
-                                sql12 = "update ImportFileRec set x = " & myX & ", y = " & myY & ", GPSTime = '" & myDTMonitor.ToString("s") & "', ifGPSModify = 1, ifGPSLink = 1, MergeLevel = 0, GPSID = " & a.Rows.Item(0).Item("GPSID") & " where FileName = '" & SqlText(e1.Rows.Item(j).Item("FileName")) & "' and PID='" & SqlText(Pname) & "'; "
+                                sql12 = "update ImportFileRec set x = " & myX.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", y = " & myY.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", GPSTime = '" & myDTMonitor.ToString("s") & "', ifGPSModify = 1, ifGPSLink = 1, MergeLevel = 0, GPSID = " & a.Rows.Item(0).Item("GPSID") & " where FileName = '" & SqlText(e1.Rows.Item(j).Item("FileName")) & "' and PID='" & SqlText(Pname) & "'; "
                                 sql3 = sql3 & sql12 & sql8
                             Else
                                 ' The time lies inside the track's StartTime to EndTime, so the
@@ -222,7 +222,7 @@ Partial Public Class frm_main
                         End If
                     Else
                         sql9 = "Insert into GPSData" & myTimeYear & " (GPSTime,TimeZone,X,Y,Speed,SeaLevelAltitude,Ang,SCount,WriteTime,source,orgX,orgY,orgSource,updateTime,IfModify,FileName,PID,RecCycle,IgnoreCount,OrgiCount)"
-                        sql9 = sql9 & " values ('" & CDate(e1.Rows.Item(j).Item("FileTime")).AddHours(-TimeZoneForFile).ToString("s") & "'," & TimeZoneForFile & "," & myX & "," & myY & ",0,0,0,0,'" & Now.ToString("s") & "',9," & myX & "," & myY & ",9,1,1,'" & SqlText(e1.Rows.Item(j).Item("FileName")) & "','" & SqlText(Pname) & "',1,0,0); "
+                        sql9 = sql9 & " values ('" & CDate(e1.Rows.Item(j).Item("FileTime")).AddHours(-TimeZoneForFile).ToString("s") & "'," & TimeZoneForFile & "," & myX.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & myY.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",0,0,0,0,'" & Now.ToString("s") & "',9," & myX.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & myY.ToString(System.Globalization.CultureInfo.InvariantCulture) & ",9,1,1,'" & SqlText(e1.Rows.Item(j).Item("FileName")) & "','" & SqlText(Pname) & "',1,0,0); "
                         sql8 = "insert into GPSHistory (StartTime,EndTime,TimeZone,TimeZoneName,TZStdName,Status,Memo,StartRecTime,EndRecTime)"
                         sql8 = sql8 & " values ('" & CDate(e1.Rows.Item(j).Item("FileTime")).AddHours(-TimeZoneForFile).ToString("s") & "','" & CDate(e1.Rows.Item(j).Item("FileTime")).AddHours(-TimeZoneForFile).ToString("s") & "'," & TimeZoneForFile & ",'" & TimeZoneNameForFile & "','" & SelTimeZone & "',0,'from file data','" & CDate(e1.Rows.Item(j).Item("FileTime")).AddHours(-TimeZoneForFile).ToString("s") & "','" & CDate(e1.Rows.Item(j).Item("FileTime")).AddHours(-TimeZoneForFile).ToString("s") & "')"
                         ' This GPSHistory insert runs at once instead of going into sql3, because
@@ -235,7 +235,7 @@ Partial Public Class frm_main
                         If SelectedGPSHistory.Rows.Count > 0 Then
                             ' New track IDs are joined with ";" and become focusGPSID at the end.
                             gpsIDList &= SelectedGPSHistory.Rows.Item(0).Item("GPSID") & ";"
-                            sql9 = sql9 & "Update ImportFileRec set x = " & myX & ", y = " & myY & ", GPSTime = '" & CDate(e1.Rows.Item(j).Item("FileTime")).AddHours(-TimeZoneForFile).ToString("s") & "', ifGPSModify = 1, ifGPSLink = 1, MergeLevel = 0, GPSID = " & SelectedGPSHistory.Rows.Item(0).Item("GPSID") & " Where filename = '" & SqlText(e1.Rows.Item(j).Item("FileName")) & "' and PID='" & SqlText(Pname) & "';"
+                            sql9 = sql9 & "Update ImportFileRec set x = " & myX.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", y = " & myY.ToString(System.Globalization.CultureInfo.InvariantCulture) & ", GPSTime = '" & CDate(e1.Rows.Item(j).Item("FileTime")).AddHours(-TimeZoneForFile).ToString("s") & "', ifGPSModify = 1, ifGPSLink = 1, MergeLevel = 0, GPSID = " & SelectedGPSHistory.Rows.Item(0).Item("GPSID") & " Where filename = '" & SqlText(e1.Rows.Item(j).Item("FileName")) & "' and PID='" & SqlText(Pname) & "';"
                         End If
                         sql3 = sql3 & sql9
                         sql9 = ""
@@ -262,9 +262,13 @@ Partial Public Class frm_main
         End If
 
         '手动
-        sql1 = "Select * From ImportFileRec where filename in (" & sql2 & ") and PID='" & SqlText(Pname) & "'"
         ' Only files still in sql2 are read back, to redraw their icons.
-        b = UDB_ExecuteSQL(sql1)
+        If sql2 <> "" Then
+            sql1 = "Select * From ImportFileRec where filename in (" & sql2 & ") and PID='" & SqlText(Pname) & "'"
+            b = UDB_ExecuteSQL(sql1)
+        Else
+            b = New DataTable
+        End If
 
         For j = 0 To b.Rows.Count - 1
             Dim myType, myModitypy, myshowtype As Integer
