@@ -35,7 +35,7 @@ Partial Public Class frm_main
         ' is saved.
         If IsNumeric(lblCID.Text) Then
 
-            Dim daTable As System.Data.DataTable = UDB_ExecuteSQL("select * from DIYPOI Where Info = '" & txtDiy.Text.Replace("'", "''") & "' and CID = '" & lblCID.ToString() & "'")
+            Dim daTable As System.Data.DataTable = UDB_ExecuteSQL("select * from DIYPOI Where Info = '" & txtDiy.Text.Replace("'", "''") & "' and CID = '" & lblCID.Text & "'")
 
             If daTable.Rows.Count > 0 Then '判斷數據表內是否有重複的訊息
                 ' A duplicate note for this CID is saved only when the user answers Yes. No shows
