@@ -52,7 +52,7 @@ Partial Public Class frm_main
                 Try
                     ' If the script fails, the error is logged as main_028 and the rest of the
                     ' reset still runs.
-                    runScript("centermap(" & CenterX & "," & CenterY & ");", "centermap(" & CenterX & "," & CenterY & ");", True)
+                    runScript("centermap(" & CenterX.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & CenterY.ToString(System.Globalization.CultureInfo.InvariantCulture) & ");", "centermap(" & CenterX.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & CenterY.ToString(System.Globalization.CultureInfo.InvariantCulture) & ");", True)
                 Catch ex As Exception
                     Dim ErrorMsg, ErrorReason, errnum As String
                     ErrorMsg = ex.StackTrace & vbCrLf
@@ -135,14 +135,14 @@ Partial Public Class frm_main
                                     tempCX2 = dblCX2 + 360
                                 ElseIf CenterX < -180 Then
                                     tempCX1 = dblCX1 - 360
-                                    tempCX1 = dblCX1 - 360
+                                    tempCX2 = dblCX2 - 360
                                 End If
                                 ' Rows are sorted by GPSTime, so element 0 is the earliest point
                                 ' inside the box, not the one closest to the cursor.
-                                drFindTrack = dtTimeLimit.Select("X>=" & tempCX1 & " and X<=" & dblCX2 & " and Y>=" & dblCY1 & " and Y<=" & dblCY2, "GPSTime")
+                                drFindTrack = dtTimeLimit.Select("X>=" & tempCX1 & " and X<=" & tempCX2 & " and Y>=" & dblCY1 & " and Y<=" & dblCY2, "GPSTime")
                                 ' This keeps the same box, limited to rows with a file name or
                                 ' Flag 'L', for use together with openFileInfoX and openFileInfoY.
-                                openFileInfoDR = dtTimeLimit.Select("X>=" & tempCX1 & " and X<=" & dblCX2 & " and Y>=" & dblCY1 & " and Y<=" & dblCY2 & " and (not FileName is null or Flag = 'L')", "GPSTime")
+                                openFileInfoDR = dtTimeLimit.Select("X>=" & tempCX1 & " and X<=" & tempCX2 & " and Y>=" & dblCY1 & " and Y<=" & dblCY2 & " and (not FileName is null or Flag = 'L')", "GPSTime")
                                 If drFindTrack.Length <> 0 Then
 
                                     If IsOpen("f_infoWindowGPS") Then f_infoWindowGPS.Close()
@@ -422,13 +422,15 @@ Partial Public Class frm_main
                                     Exit Sub
 
                                 Else
-                                    lblGPSTimeInfo.Visible = False
-                                    If frmMainLoadFinish Then Me.Cursor = Cursors.Default
-                                    TPIC0.Visible = False
+                                    If Not (Not dtTrack Is Nothing And ShowTrack = True And IfOnPIC) Then
+                                        lblGPSTimeInfo.Visible = False
+                                        If frmMainLoadFinish Then Me.Cursor = Cursors.Default
+                                        TPIC0.Visible = False
+                                        IfOnPIC = False
+                                        InfoShowTime = ""
+                                    End If
                                     pic1.Visible = False
                                     pic2.Visible = False
-                                    IfOnPIC = False
-                                    InfoShowTime = ""
 
                                     For loopFilelist As Integer = 0 To fileList.Items.Count - 1
                                         fileList.Items(loopFilelist).SubItems(0).BackColor = Color.White
