@@ -34,7 +34,7 @@ Partial Public Class frm_main
             DrawRows = DTDIY.Select("X>=" & EWasEast & " and X<=" & EWasWest & " and Y>=" & EWaseS & " and Y<=" & EWaseN & " and (X<>0 and Y<>0)", "x")
         ElseIf EWasEast < -180 Then
             DrawRows = DTDIY.Select("( (X>=" & -180 & " and X<=" & EWasWest & ") or" &
-                                    " (X>=" & (EWasWest - (180 - EWasEast)) & " and X<=" & 180 & "))" &
+                                    " (X>=" & (180 + (EWasEast + 180)) & " and X<=" & 180 & "))" &
                                     " and Y>=" & EWaseS & " and Y<=" & EWaseN & " and (X<>0 and Y<>0) ", "x")
         ElseIf EWasWest > 180 Then
             ' The view runs past 180, so the overflow is taken from the -180 side. For example,
@@ -78,8 +78,9 @@ Partial Public Class frm_main
 
             ' Wrapped points are shifted by 360° so they land inside the east..west span and are
             ' drawn on the correct side.
-            If DrawRows(i).Item("X") > EWasWest Then DrawRows(i).Item("X") -= 360
-            If DrawRows(i).Item("X") < EWasEast Then DrawRows(i).Item("X") += 360
+            Dim PointX As Double = DrawRows(i).Item("X")
+            If PointX > EWasWest Then PointX -= 360
+            If PointX < EWasEast Then PointX += 360
 
             ' Icons are capped at 40 px. Smaller ones are enlarged 1.2×, so a 32 px icon becomes
             ' 38 px.
@@ -91,11 +92,11 @@ Partial Public Class frm_main
             If MapComp = "map" Then
                 ' The degree offset is converted to pixels, and half the icon size is subtracted
                 ' so the icon is centred on the point.
-                Shape2X = (MapWidth / 2 - PicSrcx / 2) + (DrawRows(i).Item("X") - centerX) * 1024 / pWidth(MapLayer)
+                Shape2X = (MapWidth / 2 - PicSrcx / 2) + (PointX - centerX) * 1024 / pWidth(MapLayer)
                 ' The sign is reversed because screen Y grows downward.
                 Shape2Y = (MapHeight / 2 - PicSrcy / 2) - (DrawRows(i).Item("Y") - centerY) * 1024 / pWidth(MapLayer)
             Else
-                Shape2X = (MapWidth / 2 - PicSrcx / 2) + (DrawRows(i).Item("X") - centerX) * 1024 / pGWidth(MapLayer + mapLayerDiff)
+                Shape2X = (MapWidth / 2 - PicSrcx / 2) + (PointX - centerX) * 1024 / pGWidth(MapLayer + mapLayerDiff)
                 If (DrawRows(i).Item("Y") - centerY) >= 0 Then
                     Shape2Y = (MapHeight / 2 - PicSrcy / 2) - DegreeToPixel(MapLayer, centerY, DrawRows(i).Item("Y") - centerY, "N")
                 Else
@@ -105,6 +106,7 @@ Partial Public Class frm_main
 
 
             gr.DrawImage(CImg, Shape2X, Shape2Y, PicSrcx, PicSrcy)
+            CImg.Dispose()
 
 
             ' A marker is outlined only when the whole icon lies inside the selection and EditMode
@@ -130,5 +132,7 @@ Partial Public Class frm_main
                 End If
             End If
         Next
+        pen1.Dispose()
+        gr.Dispose()
     End Sub
 End Class
