@@ -33,8 +33,10 @@ Partial Public Class frm_main
 
         ' The overlay is replaced with a blank bitmap before the mode checks, so the drawn box is
         ' erased even in "Add" and "Run".
+        Dim oldBmp2 As Image = bmp2
         bmp2 = New Bitmap(MapWidth, MapHeight)
         Me.TransparentPictureBox1.Image = bmp2
+        If oldBmp2 IsNot Nothing Then oldBmp2.Dispose()
 
         ' "Add" and "Run" return before p_MouseIsDown, ClickSelectNext and the selection rectangle
         ' are reset.
@@ -114,7 +116,7 @@ Partial Public Class frm_main
                 Try
                     ' A script failure is logged under "main_033" and panning goes on, so the old
                     ' center and the picture are still updated.
-                    runScript("centermap(" & CenterX & "," & CenterY & ");", "centermap(" & CenterX & "," & CenterY & ");", True)
+                    runScript("centermap(" & CenterX.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & CenterY.ToString(System.Globalization.CultureInfo.InvariantCulture) & ");", "centermap(" & CenterX.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & CenterY.ToString(System.Globalization.CultureInfo.InvariantCulture) & ");", True)
                 Catch ex As Exception
                     Dim err As String = ex.StackTrace & vbNewLine
                     Dim msg As String = ex.Message
@@ -180,11 +182,18 @@ Partial Public Class frm_main
                         SelectRows = dtTimeLimit.Select("X>=" & WE_S & " and X<=" & WE_E & " and Y>=" & NS_E & " and Y<=" & NS_S & "and Flag = 'L'", "GPSTime")
                     ElseIf EditMode = 9 Or EditMode = 10 Or EditMode = 8 Then
                         ' Modes 8, 9 and 10 take their bounds from TransparentPictureBox2 using
-                        ' the linear pWidth scale for every map type.
-                        NS_S = CenterY + (MapHeight / 2 - TransparentPictureBox2.Top) * pWidth(MapLayer) / 1024
-                        NS_E = CenterY + (MapHeight / 2 - TransparentPictureBox2.Bottom) * pWidth(MapLayer) / 1024
-                        WE_S = CenterX + (TransparentPictureBox2.Left - MapWidth / 2) * pWidth(MapLayer) / 1024
-                        WE_E = CenterX + (TransparentPictureBox2.Right - MapWidth / 2) * pWidth(MapLayer) / 1024
+                        ' the same scale as the current map type.
+                        If MapComp = "map" Then
+                            NS_S = CenterY + (MapHeight / 2 - TransparentPictureBox2.Top) * pWidth(MapLayer) / 1024
+                            NS_E = CenterY + (MapHeight / 2 - TransparentPictureBox2.Bottom) * pWidth(MapLayer) / 1024
+                            WE_S = CenterX + (TransparentPictureBox2.Left - MapWidth / 2) * pWidth(MapLayer) / 1024
+                            WE_E = CenterX + (TransparentPictureBox2.Right - MapWidth / 2) * pWidth(MapLayer) / 1024
+                        Else
+                            NS_S = PixelToDegree(MapLayer, CenterY, MapHeight / 2 - TransparentPictureBox2.Top, "N")
+                            NS_E = PixelToDegree(MapLayer, CenterY, MapHeight / 2 - TransparentPictureBox2.Bottom, "N")
+                            WE_S = CenterX + (TransparentPictureBox2.Left - MapWidth / 2) * pGWidth(MapLayer + mapLayerDiff) / 1024
+                            WE_E = CenterX + (TransparentPictureBox2.Right - MapWidth / 2) * pGWidth(MapLayer + mapLayerDiff) / 1024
+                        End If
 
                         SelectRows = DTDIY.Select("X>=" & WE_S & " and X<=" & WE_E & " and Y>=" & NS_E & " and Y<=" & NS_S, "x")
                     Else
@@ -341,7 +350,7 @@ Partial Public Class frm_main
                             Moving_X = (TransparentPictureBox2.Left - SelectMinX) * pGWidth(MapLayer + mapLayerDiff) / 1024
                             ' With the nonlinear vertical scale the offset is the difference of
                             ' two converted latitudes, not a pixel count times a factor.
-                            Moving_Y = PixelToDegree(MapLayer, CenterY, SelectMinY, "N") - PixelToDegree(MapLayer, CenterY, TransparentPictureBox2.Top, "N")
+                            Moving_Y = PixelToDegree(MapLayer, CenterY, MapHeight / 2 - TransparentPictureBox2.Top, "N") - PixelToDegree(MapLayer, CenterY, MapHeight / 2 - SelectMinY, "N")
                         End If
                     Else
 
