@@ -98,6 +98,7 @@ Partial Public Class frm_main
         Dim g As Graphics = Graphics.FromImage(bmp)
         g.DrawImage(bmp2, 0, 0)
         g.DrawImage(bmp3, 0, 0)
+        g.Dispose()
 
         PictureBox1.Image = bmp
         PictureBox1.Update()
@@ -197,6 +198,10 @@ Partial Public Class frm_main
             Dim c As Object = (New SolidBrush(Color.FromArgb(30, 255, 0, 0)))
             g.FillEllipse(c, mSearchX, mSearchY, mSize, mSize)
             g.DrawEllipse(b, mSearchX, mSearchY, mSize, mSize)
+            b.Dispose()
+            CType(c, SolidBrush).Dispose()
+            m.Dispose()
+            g.Dispose()
         End If
 
     End Sub
@@ -215,7 +220,7 @@ Partial Public Class frm_main
                 ' for the next drag.
                 If m_MouseIsDown = True Then
                     Me.Cursor = Cursors.Default
-                    runScript("centermap(" & CenterX & "," & CenterY & ");", "centermap(" & CenterX & "," & CenterY & ");", True)
+                    runScript("centermap(" & CenterX.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & CenterY.ToString(System.Globalization.CultureInfo.InvariantCulture) & ");", "centermap(" & CenterX.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & CenterY.ToString(System.Globalization.CultureInfo.InvariantCulture) & ");", True)
 
                     m_MouseIsDown = False
 
@@ -294,14 +299,14 @@ Partial Public Class frm_main
                 Dim doc As HtmlDocument = WebMap.Document
 
                 ' locate is cleared once the page reports a position in locateX.
-                If doc.All("locateX").GetAttribute("value") <> "" And locate = True Then
+                If doc IsNot Nothing AndAlso doc.All("locateX") IsNot Nothing AndAlso doc.All("locateX").GetAttribute("value") <> "" And locate = True Then
                     locate = False
                 End If
 
                 ' The first time loadcheck has a value, the page's size, zoom and centre are set
                 ' once, and mapinit stops this from running again. The zoom sent is MapLayer plus
                 ' mapLayerDiffMap.
-                If doc IsNot Nothing And doc.All("loadcheck") IsNot Nothing And mapinit = False Then
+                If doc IsNot Nothing AndAlso doc.All("loadcheck") IsNot Nothing And mapinit = False Then
                     If doc.All("loadcheck").GetAttribute("value") <> "" Then
                         runScript("mapResize(" & WebMap.Width & "," & WebMap.Height & ");ZoomTo(" & MapLayer + mapLayerDiffMap & ");centermap(" & CenterX & "," & CenterY & ");", "", True)
                         mapinit = True
@@ -309,12 +314,12 @@ Partial Public Class frm_main
                     End If
                 End If
 
-                If doc.All("locateX").GetAttribute("value") <> "" And UpdateMarkLocate = True Then
+                If doc IsNot Nothing AndAlso doc.All("locateX") IsNot Nothing AndAlso doc.All("locateY") IsNot Nothing AndAlso doc.All("locateX").GetAttribute("value") <> "" And UpdateMarkLocate = True Then
                     ' saveMarkPos gets the Y value first, then the X value.
                     saveMarkPos(doc.All("locateY").GetAttribute("value"), doc.All("locateX").GetAttribute("value"))
                 End If
 
-                If doc IsNot Nothing And doc.All("loadcheck") IsNot Nothing Then
+                If doc IsNot Nothing AndAlso doc.All("loadcheck") IsNot Nothing Then
                     If doc.All("loadcheck").GetAttribute("value") <> "" Then
                         WebToPicturebox()
                         EndProcessing()
