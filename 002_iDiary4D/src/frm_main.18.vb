@@ -313,8 +313,10 @@ Partial Public Class frm_main
                 ReDim Preserve exportlist(0)
                 exportlist(0) = nodeText
             Else
-                nodeName = TreeViewTopic.SelectedNode.Name
-                nodeText = TreeViewTopic.SelectedNode.Text
+                If TreeViewTopic.SelectedNode IsNot Nothing Then
+                    nodeName = TreeViewTopic.SelectedNode.Name
+                    nodeText = TreeViewTopic.SelectedNode.Text
+                End If
                 ReDim Preserve exportlist(0)
                 exportlist(0) = nodeText
             End If
