@@ -198,6 +198,7 @@ Partial Public Class frm_main
                         year0 = nextTime.ToString("s").Substring(0, 4)
                         Msg1 = Msg1 & "delete from GPSData" & year0 & " where GPSTime = '" & nextTime.ToString("s") & "'"
                         If preSource = 69 Then
+                            ignoreCount0 = GPSDT2.Rows(i - 1)("IgnoreCount")
                             year0 = preTime.ToString("s").Substring(0, 4)
                             Msg1 = Msg1 & "; update GPSData" & year0 & " set IgnoreCount = " & (ignoreCount0 + GPSDT2.Rows(i + 1)("IgnoreCount") + 1) & " where GPSTime = '" & preTime.ToString("s") & "'"
                         End If
