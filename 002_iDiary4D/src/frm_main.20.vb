@@ -101,15 +101,20 @@ Partial Public Class frm_main
                 sql1 = "select * from ImportFileRec where PID='" & dirSql & "' and Filename='" & fileSql & "'"
                 dt1 = UDB_ExecuteSQL(sql1)
                 ' The record is read before it is deleted, to get its FID and GPS-link flag.
-                d2 = dt1.Rows(0)("FID")
+                d2 = ""
                 ad = TreeviewSelectName
-                If dt1.Rows(0)("ifGPSLink") Then
-                    delGPSDataFromFile(a, x)
+                If dt1.Rows.Count > 0 Then
+                    d2 = dt1.Rows(0)("FID")
+                    If dt1.Rows(0)("ifGPSLink") Then
+                        delGPSDataFromFile(a, x)
+                    End If
                 End If
                 sql1 = "delete from ImportFileRec where PID='" & dirSql & "' and Filename='" & fileSql & "'"
                 dt1 = UDB_ExecuteSQL(sql1)
-                sql2 = "delete from LinkTable where FID=" & d2
-                dt2 = UDB_ExecuteSQL(sql2)
+                If d2 <> "" Then
+                    sql2 = "delete from LinkTable where FID=" & d2
+                    dt2 = UDB_ExecuteSQL(sql2)
+                End If
                 sql2 = "delete from FileShared where UserID='" & userSql & "' and filedir='" & dirSql & "' and filename='" & fileSql & "'"
                 dt2 = SDB_ExecuteSQL(sql2)
                 'delete gpsdata link file
