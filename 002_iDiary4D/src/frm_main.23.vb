@@ -57,14 +57,20 @@ Partial Public Class frm_main
                 For i = 0 To dt_projrec.Rows.Count - 1
                     Dim k As Integer = 0
                     ' Files are set to Normal first because Directory.Delete fails on read-only
-                    ' files. Only files directly in the folder are reset. This branch has no Try,
-                    ' so an I/O error ends the handler with the remaining rows and the ImportDir
-                    ' rows still present.
-                    Dim oFile() As String = System.IO.Directory.GetFiles(Application.StartupPath + "\User\" & UserID & "\File\" & dt_projrec.Rows(i)("DirName"), "*.*")
-                    For k = 0 To oFile.Length - 1
-                        System.IO.File.SetAttributes(oFile(k), IO.FileAttributes.Normal)
-                    Next
-                    System.IO.Directory.Delete(Application.StartupPath + "\User\" & UserID & "\File\" & dt_projrec.Rows(i)("DirName"), True)
+                    ' files. Only files directly in the folder are reset. An I/O error is logged,
+                    ' and the records of that folder and the remaining rows are still processed.
+                    Try
+                        Dim oFile() As String = System.IO.Directory.GetFiles(Application.StartupPath + "\User\" & UserID & "\File\" & dt_projrec.Rows(i)("DirName"), "*.*")
+                        For k = 0 To oFile.Length - 1
+                            System.IO.File.SetAttributes(oFile(k), IO.FileAttributes.Normal)
+                        Next
+                        System.IO.Directory.Delete(Application.StartupPath + "\User\" & UserID & "\File\" & dt_projrec.Rows(i)("DirName"), True)
+                    Catch ex As Exception
+                        Dim Stack As String = ex.StackTrace & vbCrLf
+                        Dim Msg As String = ex.Message
+                        Dim Lang As String = "main_045"
+                        Call collectErr(Stack, Msg, Lang)
+                    End Try
 
                     ' ImportFileRec.PID holds the folder's DirName. Single quotes are doubled for
                     ' the SQL literal.
@@ -263,8 +269,8 @@ Partial Public Class frm_main
             Call MapResize()
             Call FocusGPSHistory()
 
-            ' This runs once per completed initialization, because the timer stays off afterwards.
-            If activetab = "0" And Not First_PROJ Then
+            ' This runs only on the first completed initialization, while the first-run flag is set.
+            If activetab = "0" And First_PROJ Then
                 First_PROJ = False
                 Call OpenGPSData()
             End If
