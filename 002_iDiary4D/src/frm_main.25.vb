@@ -129,9 +129,9 @@ Partial Public Class frm_main
             If dttmp2.Rows.Count <> 0 Then
                 Dim img As Image = My.Resources.gpsFile02
                 Try
-                    Dim g As Graphics = Graphics.FromImage(img)
-                    Dim p As New Pen(Color.Silver)
-                    g.DrawRectangle(p, 0, 0, 95, 95)
+                    Using g As Graphics = Graphics.FromImage(img), p As New Pen(Color.Silver)
+                        g.DrawRectangle(p, 0, 0, 95, 95)
+                    End Using
                 Catch ex As Exception
                     Dim errlog As String
                     errlog = ex.StackTrace & vbCrLf
@@ -550,7 +550,7 @@ Partial Public Class frm_main
                 ' name. For example, "C:\a\photos\x.jpg" gives "photos".
                 dirfrom = Microsoft.VisualBasic.Left(dirfrom, dirfrom.LastIndexOf("\"c))
                 dirfrom = dirfrom.Substring(dirfrom.LastIndexOf("\"c) + 1)
-                ext = fileList.SelectedItems(i).Name.Substring(fileList.SelectedItems(0).Name.LastIndexOf("\"c) + 1)
+                ext = fileList.SelectedItems(i).Name.Substring(fileList.SelectedItems(i).Name.LastIndexOf("\"c) + 1)
                 If copyfilelist Is Nothing Then
                     ReDim copyfilelist(0)
                 Else
