@@ -30,8 +30,8 @@ Partial Public Class frm_main
             Try
                 Dim oCallBack As CopyProgressRoutine
                 oCallBack = AddressOf CopyProgress
-                CopyFileEx(copyfilelist(j), destfile, oCallBack, 0, 0, 0)
-                ' Transferred size grows only when CopyFileEx returns without throwing. The
+                If CopyFileEx(copyfilelist(j), destfile, oCallBack, 0, 0, 0) = 0 Then Throw New IO.IOException(destfile)
+                ' Transferred size grows only when CopyFileEx succeeds. The
                 ' fallback copy below never adds to it.
                 totalALLTransFileSize += GetFileSize(copyfilelist(j)) * 1024
                 System.IO.File.SetAttributes(destfile, IO.FileAttributes.ReadOnly)
@@ -44,6 +44,7 @@ Partial Public Class frm_main
             If llerr = True Then
                 Try
                     IO.File.Copy(copyfilelist(j), destfile)
+                    llerr = False
                     System.IO.File.SetAttributes(destfile, IO.FileAttributes.ReadOnly)
                 Catch ex As Exception
                     collectErr(ex.StackTrace + vbCrLf, ex.Message, "main_059")
@@ -68,7 +69,7 @@ Partial Public Class frm_main
                 destfileDT = UDB_ExecuteSQL(sql1)
                 ' The record is inserted only when the source has one and the destination folder
                 ' has none, so pasting the same file twice never duplicates the row.
-                If copyfileDT.Rows.Count > 0 And destfileDT.Rows.Count = 0 Then
+                If copyfileDT.Rows.Count > 0 And destfileDT.Rows.Count = 0 And llerr = False Then
                     Dim sql As String = ""
                     sql = "Insert into ImportFileRec (PID,Filename,FileTime,X,Y,Z,Speed,GPSTime,MergeLevel,IfGPSModify,IfTimeModify,myOwnFile,Memo,Keyword,origTime)"
                     ' Dates are written with the "s" pattern (yyyy-MM-ddTHH:mm:ss), so they do not
@@ -284,7 +285,7 @@ Partial Public Class frm_main
                 Try
                     l_Row = DTFile.Select("X>=" & CStr(GPSdegreeMinX) & " and X<=" & CStr(GPSdegreeMaxX) & " and Y>=" & CStr(GPSdegreeMinY) & " and Y<=" & CStr(GPSdegreeMaxY), "GPSTime")
                     If l_Row.Length <> 0 Then
-                        Dim TmpFilename As String = ""
+                        Dim TmpFilename As String = ","
                         For j As Integer = 0 To l_Row.Length - 1
                             ' Names are joined comma-terminated so each list item can be checked
                             ' with its trailing comma.
@@ -295,7 +296,7 @@ Partial Public Class frm_main
                         For j As Integer = 0 To fileList.Items.Count - 1
                             System.Windows.Forms.Application.DoEvents()
                             filename = fileList.Items.Item(j).Name.Substring(fileList.Items.Item(j).Name.LastIndexOf("\") + 1)
-                            If InStr(TmpFilename, filename & ",") > 0 Then
+                            If InStr(TmpFilename, "," & filename & ",") > 0 Then
                                 fileList.Items(j).Selected = True
                                 fileList.Items(j).EnsureVisible()
                                 fileList.Focus()
@@ -337,8 +338,13 @@ Partial Public Class frm_main
     End Sub
     Private Sub FileList_GPSLinkFile()
         panelFileList_FileArea.AutoScroll = False
-        panelFileList_FileArea.BackColor = Color.FromArgb(60)
-        panelFileList.BackColor = Color.FromArgb(100)
+        panelFileList_FileArea.BackColor = Color.FromArgb(60, 60, 60)
+        panelFileList.BackColor = Color.FromArgb(100, 100, 100)
+        Do While panelFileList_FileArea.Controls.Count > 0
+            Dim oldCtl As Control = panelFileList_FileArea.Controls(0)
+            If oldCtl.BackgroundImage IsNot Nothing Then oldCtl.BackgroundImage.Dispose()
+            oldCtl.Dispose()
+        Loop
         panelFileList_FileArea.Controls.Clear()
         panelFileList.Height = 100
         picFileList_right.Height = 100
@@ -371,6 +377,7 @@ Partial Public Class frm_main
             Dim newThumbnail As New Bitmap(LoadImgBig.Height, LoadImgBig.Width)
             Dim iGraphics As Graphics = Graphics.FromImage(newThumbnail)
             iGraphics.DrawImage(LoadImgBig, New PointF(0, 0))
+            iGraphics.Dispose()
             LoadImgBig.Dispose()
             panelFileList.Height = newThumbnail.Height + 10
             fileListpic.BackgroundImage = newThumbnail
