@@ -38,7 +38,7 @@ Partial Public Class frm_main
         ' limit of 3 keeps any further line breaks inside second(2), where they are flattened to
         ' two spaces.
         Dim second() As String = Split(sourcePic.Tag, vbCrLf, 3)
-        f_infoWindowGPS.LabInfo1.Text = second(0) & vbCrLf & second(1) & vbCrLf & IIf(second.Length > 2, Replace(second(2), vbCrLf, "  "), "")
+        f_infoWindowGPS.LabInfo1.Text = second(0) & vbCrLf & second(1) & vbCrLf & If(second.Length > 2, Replace(second(2), vbCrLf, "  "), "")
         f_infoWindowGPS.LabInfo1.AutoSize = True
         f_infoWindowGPS.LabInfo2.Visible = False
         f_infoWindowGPS.LabInfo3.Visible = False
@@ -157,10 +157,13 @@ Partial Public Class frm_main
         g.DrawString(sourcePic.Tag, Me.Font, Brushes.Black, 5, 5)
         ' The rectangle is one pixel smaller than the box so the border stays inside it.
         g.DrawRectangle(Pens.DarkGray, 0, 0, PicTopic.Width - 1, PicTopic.Height - 1)
+        g.Dispose()
         PicTopic.BackColor = Color.White
         PicTopic.BringToFront()
         PicTopic.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
+        Dim oldBack As Image = PicTopic.BackgroundImage
         PicTopic.BackgroundImage = bmp
+        If oldBack IsNot Nothing Then oldBack.Dispose()
         PicTopic.Top = panelFileList.Bounds.Top
         ' Converts the thumbnail's panel position to form coordinates by adding the splitter
         ' offset.
