@@ -141,6 +141,7 @@ Partial Public Class frm_main
             If dtLocation.Rows.Count = 0 Then
                 ' Leaving here keeps dtTrack as an empty table rather than Nothing, so the dtTrack
                 ' Is Nothing checks in the click handlers do not stop them.
+                If frmMainLoadFinish Then Me.Cursor = Cursors.Default
                 Exit Sub
             End If
 
@@ -174,6 +175,7 @@ Partial Public Class frm_main
                     dtTrack = UDB_ExecuteSQL(GPSQueryStr & " order by GPSTime")
                 End With
             Else
+                If frmMainLoadFinish Then Me.Cursor = Cursors.Default
                 Exit Sub
             End If
         End If
