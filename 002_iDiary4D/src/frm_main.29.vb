@@ -17,7 +17,7 @@ Partial Public Class frm_main
         If dtTrack Is Nothing Then Exit Sub
         Dim msgstr As String = My.Resources.String0286 + vbCrLf + My.Resources.String0287
         Dim queryStr As String
-        If MsgBox(msgstr, MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question, My.Resources.String0288) = MsgBoxResult.Yes Then
+        If MsgBox(msgstr, MsgBoxStyle.YesNo + MsgBoxStyle.Question, My.Resources.String0288) = MsgBoxResult.Yes Then
             Me.IsProcessing()
             Dim i, j As Integer
             Dim startTimeStr As String
@@ -43,7 +43,7 @@ Partial Public Class frm_main
             ' into one Begin/Commit batch.
             If YR.Length > 1 Then
                 For j = 1 To YR.Length - 1
-                    Sqlinsert += queryStr.Replace("GPSdata" + YR(0), "GPSdata" + YR(j))
+                    Sqlinsert += Replace(queryStr, "GPSdata" + YR(0), "GPSdata" + YR(j), , , CompareMethod.Text)
                 Next
             End If
             UDB_ExecuteSQL(Sqlinsert + "Commit;")
@@ -96,8 +96,10 @@ Partial Public Class frm_main
             End Try
 
 
-            lblStartTime.Text = Format(ToLocalTime(dtTrack.Rows(0).Item("GPSTime"), 0), "yyyy/MM/dd HH:mm:ss")
-            lblEndTime.Text = Format(ToLocalTime(dtTrack.Rows(dtTrack.Rows.Count - 1).Item("GPSTime"), 0), "yyyy/MM/dd HH:mm:ss")
+            If dtTrack.Rows.Count > 0 Then
+                lblStartTime.Text = Format(ToLocalTime(dtTrack.Rows(0).Item("GPSTime"), 0), "yyyy/MM/dd HH:mm:ss")
+                lblEndTime.Text = Format(ToLocalTime(dtTrack.Rows(dtTrack.Rows.Count - 1).Item("GPSTime"), 0), "yyyy/MM/dd HH:mm:ss")
+            End If
             IfEdit = False
             Call showGPSHistory()
             Call DrawRoute()
@@ -400,7 +402,7 @@ Partial Public Class frm_main
             ' and rows without a time are dropped.
             RunPOI = dt.Select("not GPSTime is null", "GPSTime")
 
-            If RunPOI.Length = 0 Then Exit Sub
+            If RunPOI.Length = 0 Then stopReplay() : Me.MinimumSize = New Size(700, 500) : Me.MaximumSize = New Size(0, 0) : Exit Sub
             Try
                 Dim picX, picY As Integer
                 If MapComp = "map" Then
@@ -446,14 +448,14 @@ Partial Public Class frm_main
             ' continues from the second point.
             RunPoint(RunIndex)
             RunIndex = 1
-            If RunMode = "Time" Then
+            If RunMode = "Time" AndAlso RunPOI.Length > 1 Then
                 If UseVideoTimer Then
                     ' The first interval is the time gap between the first two points divided by
                     ' the rate. For example, a 10 s gap at rate 2 gives 5000 ms. This needs at
-                    ' least two points, and two points with the same time give an interval of 0.
-                    Timer1.Interval = CDate(RunPOI(RunIndex).Item("GPSTime")).Subtract(CDate(RunPOI(RunIndex - 1).Item("GPSTime"))).TotalMilliseconds / getVideoRate()
+                    ' least two points, and the interval is kept at 1 ms or more.
+                    Timer1.Interval = Max(1, CDate(RunPOI(RunIndex).Item("GPSTime")).Subtract(CDate(RunPOI(RunIndex - 1).Item("GPSTime"))).TotalMilliseconds / getVideoRate())
                 Else
-                    Timer1.Interval = CDate(RunPOI(RunIndex).Item("GPSTime")).Subtract(CDate(RunPOI(RunIndex - 1).Item("GPSTime"))).TotalMilliseconds / getTrackSpeedByTime()
+                    Timer1.Interval = Max(1, CDate(RunPOI(RunIndex).Item("GPSTime")).Subtract(CDate(RunPOI(RunIndex - 1).Item("GPSTime"))).TotalMilliseconds / getTrackSpeedByTime())
                 End If
             End If
 
