@@ -479,7 +479,7 @@ Partial Public Class frm_main
         sFilePathTemp = FilePath
         lngIcoTemp = SHGetFileInfo(sFilePathTemp, 0, _
                                    typSHFileInfoTemp, _
-                                   System.Runtime.InteropServices.Marshal.SizeOf(typSHFileInfoTemp), 0)
+                                   System.Runtime.InteropServices.Marshal.SizeOf(typSHFileInfoTemp), &H100)
 
         GetLargeIcon = System.Drawing.Icon.FromHandle(typSHFileInfoTemp.hIcon)
     End Function
