@@ -192,6 +192,7 @@ Partial Public Class frm_main
                 myPen = New Pen(Color.Blue, 2)
                 ' The box is drawn one pixel outside the icon on every side.
                 g.DrawRectangle(myPen, tmpX - 1, tmpY - 1, PIC_Size + 1, PIC_Size + 1)
+                myPen.Dispose()
                 ' Type 0 uses one global offset. Otherwise each row's own TimeZone column is used,
                 ' in hours.
                 If intTimeZoneType = 0 Then
@@ -215,6 +216,7 @@ Partial Public Class frm_main
                 ' background.
                 g.FillRectangle(Brushes.White, tmpX + 15, tmpY, tmpTimeString.Length * 6, 15)
                 g.DrawString(tmpTimeString, Font, Brushes.Black, tmpX + 15, tmpY + 1)
+                g.Dispose()
                 lastTmpY = tmpY
             Catch ex As Exception
                 Call collectErr(ex.StackTrace + vbCrLf, ex.Message, "main_072")
