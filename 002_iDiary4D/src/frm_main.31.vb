@@ -140,7 +140,7 @@ Partial Public Class frm_main
                             If MapComp = "map" Then
                                 Img = pWidth(MapLayer) / 1024
                             Else
-                                Img = pGWidth(MapLayer) / 1024
+                                Img = pGWidth(MapLayer + mapLayerDiff) / 1024
                             End If
                             ' When start and end lie within five times Img of each other on both
                             ' axes, the marker is shifted 5 px so the two do not cover each other.
@@ -168,7 +168,7 @@ Partial Public Class frm_main
                     If SelectPICbyTime = True Then
                         '最近時間的所有圖檔
                         If DR1(i)("GPSTime") >= t1 And DR1(i)("GPSTime") <= t2 Then
-                            g.DrawRectangle(Pens.Red, x - 1, y - 1, PIC_Size + 1, PIC_Size + 1)
+                            g.DrawRectangle(Pens.Red, x - PIC_Size \ 2 - 1, y - PIC_Size \ 2 - 1, PIC_Size + 1, PIC_Size + 1)
                         End If
                     Else
                         g.DrawRectangle(Pens.Red, x - PIC_Size \ 2 - 1, y - PIC_Size \ 2 - 1, PIC_Size + 1, PIC_Size + 1)
