@@ -263,7 +263,7 @@ Partial Public Class frm_main
 
             ' Undo removes each generated point by its exact GPSTime, in the same table it was
             ' inserted into.
-            UndoString = UndoString & "Delete from GPSData" & TableStr & " where GPSTime='" & ArrTime(I).ToString("s") & "';" & vbCrLf
+            UndoString = UndoString & "Delete from GPSData" & TableStr & " where GPSTime='" & ArrTime(I).ToString("s") & "' and source=99 and WriteTime='" & WriteTime.ToString("s") & "';" & vbCrLf
         Next
 
         SQL = SQL & "COMMIT;" & vbCrLf
