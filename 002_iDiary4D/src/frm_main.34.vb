@@ -167,9 +167,9 @@ Partial Public Class frm_main
                         Try
                             If MapLayer = oldIndex Then
                                 ' A zoom command is sent only when the layer has changed.
-                                Me.runScript("centermap(" & CenterX & "," & CenterY & ");", "centermap(" & CenterX & "," & CenterY & ");", True)
+                                Me.runScript("centermap(" & Convert.ToString(CenterX, System.Globalization.CultureInfo.InvariantCulture) & "," & Convert.ToString(CenterY, System.Globalization.CultureInfo.InvariantCulture) & ");", "centermap(" & Convert.ToString(CenterX, System.Globalization.CultureInfo.InvariantCulture) & "," & Convert.ToString(CenterY, System.Globalization.CultureInfo.InvariantCulture) & ");", True)
                             Else
-                                Me.runScript("ZoomTo(" & MapLayer + mapLayerDiffMap & ");centermap(" & CenterX & "," & CenterY & ");", "ZoomTo(" & MapLayer + mapLayerDiff & ");centermap(" & CenterX & "," & CenterY & ");", True)
+                                Me.runScript("ZoomTo(" & MapLayer + mapLayerDiffMap & ");centermap(" & Convert.ToString(CenterX, System.Globalization.CultureInfo.InvariantCulture) & "," & Convert.ToString(CenterY, System.Globalization.CultureInfo.InvariantCulture) & ");", "ZoomTo(" & MapLayer + mapLayerDiff & ");centermap(" & Convert.ToString(CenterX, System.Globalization.CultureInfo.InvariantCulture) & "," & Convert.ToString(CenterY, System.Globalization.CultureInfo.InvariantCulture) & ");", True)
                             End If
                         Catch ex As Exception
                             Dim mStackTrace As String = ex.StackTrace + vbCrLf
@@ -191,11 +191,11 @@ Partial Public Class frm_main
                             CurrentX = MapWidth / 2 - PIC_Size / 2 + (fsX - CenterX) * 1024 / (pWidth(MapLayer))
                             CurrentY = MapHeight / 2 - (PIC_Size / 2) - ((fsY - CenterY) * 1024 / (pWidth(MapLayer)))
                         Else
-                            CurrentX = MapWidth / 2 - PIC_Size / 2 + (RunPOI(RunIndex)("X") - CenterX) * 1024 / (pGWidth(MapLayer + mapLayerDiff)) '150622 1024 Default
-                            If RunPOI(RunIndex)("Y") - CenterY >= 0 Then
-                                CurrentY = MapHeight / 2 - (PIC_Size / 2) - DegreeToPixel(MapLayer, CenterY, RunPOI(RunIndex)("Y") - CenterY, "N") '150714
+                            CurrentX = MapWidth / 2 - PIC_Size / 2 + (fsX - CenterX) * 1024 / (pGWidth(MapLayer + mapLayerDiff)) '150622 1024 Default
+                            If fsY - CenterY >= 0 Then
+                                CurrentY = MapHeight / 2 - (PIC_Size / 2) - DegreeToPixel(MapLayer, CenterY, fsY - CenterY, "N") '150714
                             Else
-                                CurrentY = MapHeight / 2 - (PIC_Size / 2) + DegreeToPixel(MapLayer, CenterY, CenterY - RunPOI(RunIndex)("Y"), "S") '150714
+                                CurrentY = MapHeight / 2 - (PIC_Size / 2) + DegreeToPixel(MapLayer, CenterY, CenterY - fsY, "S") '150714
                             End If
                         End If
 
