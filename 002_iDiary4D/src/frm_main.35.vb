@@ -298,6 +298,8 @@ Partial Public Class frm_main
             Dim CenterPoint3 As New PointF(pic1.Left + 8, pic1.Top + 8)
 
             Dim Parray() As PointF = {CenterPoint1, CenterPoint2, CenterPoint3}
+            p1.Dispose()
+            Graphic1.Dispose()
         End If
     End Sub
 
@@ -349,6 +351,8 @@ Partial Public Class frm_main
         Dim CenterPoint3 As New PointF(pic1.Left + 8, pic1.Top + 8)
 
         Dim Parray() As PointF = {CenterPoint1, CenterPoint2, CenterPoint3}
+        p1.Dispose()
+        Graphic1.Dispose()
     End Sub
     Private Sub TPIC2_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pic2.MouseDown, TPIC2.MouseDown
         p_MouseIsDown = True
