@@ -285,6 +285,7 @@ Partial Public Class frm_main
 
             If endCount > 0 And drawtype = 0 Then
                 If datetoModify = 0 Then datetoModify = 3
+                cdY = endCount + 1
                 If firstFoundNotdbNull Then
                     cyclec = insEndTime.Subtract(insGPSTime).TotalSeconds / (cdY - 1)
                 Else
@@ -391,7 +392,7 @@ Partial Public Class frm_main
                     addSql = addSql & "insert into GPSdata" & strErrC1 & " (GPSTime,TimeZone,X,Y,orgX,orgY,Speed,SeaLevelAltitude,Ang,SCount,WriteTime,source,orgSource,IfModify,ignoreCount,orgiCount,recStatus,recCycle) values ('" & NowTime.AddSeconds(seccyclec).ToString("s") & "'," & dtTrack.Rows(0)("TimeZone") & ", null, null, null, null, null, null, null, 0,'" & eTime.ToString("s") & "',99, 99, '0', " & allcycle - 1 & "," & allcycle - 1 & ", '" & recStatus & "'," & cyclec & ");" & vbNewLine
 
                     undoSql = undoSql & "delete from GPSData" & strErrL & " where GPSTime='" & NowTime.ToString("s") & "';" & vbNewLine
-                    undoSql = undoSql & "delete from GPSData" & insYR & " where GPSTime='" & NowTime.AddSeconds(cyclec).ToString("s") & "';" & vbNewLine
+                    undoSql = undoSql & "delete from GPSData" & strErrC1 & " where GPSTime='" & NowTime.AddSeconds(seccyclec).ToString("s") & "';" & vbNewLine
                     undoSql = undoSql & "update GPSdata" & strErrC2 & " set source = " & dtTrack.Rows(0)("orgSource") & ", ignoreCount = orgiCount Where GPSTime = '" & insGPSTime.ToString("s") & "';" & vbNewLine
 
                 Case Else
