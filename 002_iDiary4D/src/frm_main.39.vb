@@ -114,9 +114,9 @@ Partial Public Class frm_main
             End If
         Next
 
-        ' A largest gap of exactly 1 second leaves no whole second between the two points, so
+        ' A largest gap of 1 second or less leaves no whole second between the two points, so
         ' there is no room to add a photo there.
-        If maxSecondDiff = 1 Then
+        If maxSecondDiff <= 1 Then
             MsgBox(My.Resources.Resources.String0303, vbExclamation + vbOKOnly, My.Resources.Resources.String0028)
             Exit Sub
         End If
@@ -162,7 +162,7 @@ Partial Public Class frm_main
             MapMode = "Move"
         Else
             btnEditDIYPOI.Image = My.Resources.POI_Green
-            btnEditDIYPOI.Text = My.Resources.String0269
+            btnEditDIYPOI.ToolTipText = My.Resources.String0269
             MapMode = "Pan"
         End If
     End Sub
