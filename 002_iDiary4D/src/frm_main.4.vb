@@ -72,6 +72,9 @@ Partial Public Class frm_main
         ' A missing file returns before anything is added to IconsBig, so no tile exists under
         ' that path.
         If Not IO.File.Exists(strFileName) Then
+            gLargIcon.Dispose()
+            penBlack.Dispose()
+            DestroyIcon(shfi.hIcon)
             Exit Sub
         End If
         Try
@@ -119,7 +122,9 @@ Partial Public Class frm_main
                         ' folder, so each call overwrites the last one.
                         GhostscriptSharp.GhostscriptWrapper.GeneratePageThumb(pdfPath, nTimer, 1, 10, 10)
                         Using st As New FileStream(nTimer, FileMode.Open, FileAccess.Read)
-                            gLargeImage = Image.FromStream(st)
+                            Using img As Image = Image.FromStream(st)
+                                gLargeImage = New Bitmap(img)
+                            End Using
                         End Using
 
                     Catch ex As Exception
@@ -157,7 +162,7 @@ Partial Public Class frm_main
             ' it to the tile.
             If gLargeImage Is Nothing Then
                 If type = "video" Then
-                    Using shellItem As Object = ShellFile.FromFilePath(strFileName)
+                    Using shellItem As ShellFile = ShellFile.FromFilePath(strFileName)
 
                         gLargeImage = shellItem.Thumbnail.MediumBitmap
 
@@ -245,6 +250,10 @@ Partial Public Class frm_main
             Dim msgStr = ex.Message
             Dim locStr = "main_004"
             collectErr(errStr, msgStr, locStr)
+        Finally
+            gLargIcon.Dispose()
+            penBlack.Dispose()
+            DestroyIcon(shfi.hIcon)
         End Try
     End Sub
     ''' <summary>
@@ -329,6 +338,9 @@ Partial Public Class frm_main
                 ' Images larger than the tile are scaled down to fit. Smaller ones keep their size
                 ' and are centred without upscaling. For 800x600: 64x48 with H_paddingTM 8. For
                 ' 48x32: W_paddingTM 8 and H_paddingTM 16.
+                If gLargeImage Is Nothing Then
+                    gLargeImage = System.Drawing.Icon.FromHandle(shfi.hIcon).ToBitmap()
+                End If
                 If (gLargeImage.Width > GWidth) Or (gLargeImage.Height > GWidth) Then
                     If gLargeImage.Width > gLargeImage.Height Then
 
@@ -376,6 +388,10 @@ Partial Public Class frm_main
             Dim traceStr = ex.Message
             Dim locStr = "main_005"
             collectErr(errStr, traceStr, locStr)
+        Finally
+            gLargIcon.Dispose()
+            penBlack.Dispose()
+            DestroyIcon(shfi.hIcon)
         End Try
 
     End Sub
@@ -441,6 +457,9 @@ Partial Public Class frm_main
                 Dim H_paddingTM = 0
 
 
+                If gLargeImage Is Nothing Then
+                    gLargeImage = System.Drawing.Icon.FromHandle(shfi.hIcon).ToBitmap()
+                End If
                 If (gLargeImage.Width > GWidth) Or (gLargeImage.Height > GWidth) Then
                     If gLargeImage.Width > gLargeImage.Height Then
 
@@ -485,6 +504,10 @@ Partial Public Class frm_main
             Dim traceStr = ex.Message
             Dim locStr = "main_006"
             collectErr(errStr, traceStr, locStr)
+        Finally
+            gLargIcon.Dispose()
+            penBlack.Dispose()
+            DestroyIcon(shfi.hIcon)
         End Try
 
     End Sub
@@ -612,7 +635,6 @@ Partial Public Class frm_main
         If Not InitTheme Then
             SetINIKey(UserID, "focusProjValue", value, UserIniFile)
         End If
-        SetINIKey(UserID, "focusProjValue", value, UserIniFile)
     End Sub
 #End Region
 
