@@ -79,7 +79,9 @@ Partial Public Class frm_main
                         ' The stream is closed at End Using, so temp.jpg is not held open the way
                         ' Image.FromFile would hold it, and the next preview can overwrite it.
                         Using fs As New FileStream(fileExtension, FileMode.Open, FileAccess.Read)
-                            projIcon = Image.FromStream(fs)
+                            Using img As Image = Image.FromStream(fs)
+                                projIcon = New Bitmap(img)
+                            End Using
                         End Using
                     Catch ex As Exception
                         projIcon = Nothing
@@ -117,6 +119,7 @@ Partial Public Class frm_main
                     projIcon = Bitmap1.GetThumbnailImage(64, 64, Nothing, IntPtr.Zero)
                 End If
             End If
+            If SHFI.hIcon <> IntPtr.Zero Then DestroyIcon(SHFI.hIcon)
 
             projNode = getRootNode(TreeViewTopic.SelectedNode)
             ' The hover preview reads the same slot by root index, so the new cover is shown in
@@ -292,7 +295,9 @@ Partial Public Class frm_main
                         GhostscriptWrapper.GeneratePageThumb(tempFilename, fileExtension, 1, 10, 10)
 
                         Using fs As New FileStream(fileExtension, FileMode.Open, FileAccess.Read)
-                            pic = Image.FromStream(fs)
+                            Using img As Image = Image.FromStream(fs)
+                                pic = New Bitmap(img)
+                            End Using
                         End Using
                     Catch ex As Exception
                         Call collectErr(ex.StackTrace & vbCrLf, ex.Message, "main_901")
@@ -312,11 +317,11 @@ Partial Public Class frm_main
             End Try
 
             If pic Is Nothing Then
-                If filetype = "video" Then
+                If filetype = "video" AndAlso SHFI.hIcon <> IntPtr.Zero Then
                     Using theFile As Object = ShellFile.FromFilePath(fn)
                         pic = theFile.thumbnail.mediumbitmap
                     End Using
-                Else
+                ElseIf SHFI.hIcon <> IntPtr.Zero Then
 
                     Dim bitmap1 As Bitmap = Drawing.Icon.FromHandle(SHFI.hIcon).ToBitmap()       '取得主檔的 64x64 pixel 
                     pic = bitmap1.GetThumbnailImage(64, 64, Nothing, IntPtr.Zero)
@@ -324,6 +329,7 @@ Partial Public Class frm_main
                 End If
 
             End If
+            If SHFI.hIcon <> IntPtr.Zero Then DestroyIcon(SHFI.hIcon)
         End If
 
 
@@ -341,6 +347,7 @@ Partial Public Class frm_main
             ' The box is as wide as the wider of the text (plus 10) and the thumbnail.
             PicTopic.Width = IIf(pic Is Nothing, 0, IIf(projtipwidth > thumbWidth, projtipwidth, thumbWidth))
             PicTopic.Height = projtipheight + thumbHeight
+            pic.Dispose()
 
         Else
             GDI.DrawString(projToolTip(e.Node.Index), btnImportGPS.Font, Brushes.Black, 2, 5)
@@ -350,11 +357,14 @@ Partial Public Class frm_main
         GDI.DrawRectangle(Pens.DarkGray, 0, 0, PicTopic.Width - 1, PicTopic.Height - 1)
 
         Dim strsizeparent As SizeF = GDI.MeasureString(e.Node.Text, TreeViewTopic.Font)
+        GDI.Dispose()
         '--- 顯示方式為白底, 黑邊的tooltips
         PicTopic.BackColor = Color.White
         PicTopic.BringToFront()
         PicTopic.BackgroundImageLayout = ImageLayout.None
+        Dim oldBackground As Image = PicTopic.BackgroundImage
         PicTopic.BackgroundImage = bitmap
+        If oldBackground IsNot Nothing Then oldBackground.Dispose()
 
         '--- 顯示出底下還有多少空間 ,若不足時, 將輸出入方塊往上顯示)
         Dim Pictop As Integer = e.Node.Bounds.Bottom + TreeViewTopic.Top + TabDataCtrl.Top + 89 + PicTopic.Height
