@@ -147,7 +147,7 @@ Partial Public Class frm_main
 
         'if search gpx, select from filerec.filetime, otherwise, gpstime
         sql1 = "select A.FID As FID, ifnull(GPSID,0) As GPSID, ifnull(PPID,0) As PPID from ImportFileRec A left outer join linktable B on A.FID = B.FID "
-        sql2 = "Select count(*) as cnt, PID from ImportFileRec Where "
+        sql2 = "Select count(*) as cnt, PID from ImportFileRec "
 
         '加上地理self.AreaCode1範圍限制條件
         'set y = latitude = 24.0862618, x = longitude = 121.1736601
@@ -200,7 +200,8 @@ Partial Public Class frm_main
 
         '執行sql
         If whereString <> "" Then sql1 = sql1 & " where " & whereString
-        If whereString <> "" Then sql2 = sql2 & whereString & " group by PID"
+        If whereString <> "" Then sql2 = sql2 & " Where " & whereString
+        sql2 = sql2 & " group by PID"
 
 
         DTDir = UDB_ExecuteSQL(sql1)
@@ -293,10 +294,11 @@ Partial Public Class frm_main
                         sql1 = tmpstr
                     Else
                         sql1 = sql1 + " Union All "
-                        sql1 = sql1 & tmpstr.Replace("GPSData" + sYear, "GPSData" + i.ToString)
+                        sql1 = sql1 & "select GPSTime, FileName, PID From GPSData" + i.ToString + " where " + whereString
                     End If
                 End If
             Next
+            If tmpstr = "" Then sql1 = "select null as GPSTime, null as FileName, null as PID where 0"
             ' This ORDER BY applies to the whole UNION ALL result, not to the last year alone.
             sql1 = sql1 & " order by GPSTime"
 
