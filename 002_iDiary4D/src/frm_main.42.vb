@@ -40,16 +40,19 @@ Partial Public Class frm_main
                     ' Keys use the row index, so two topics with the same name still get distinct
                     ' nodes.
                     TreeViewSearch.Nodes("topic").Nodes.Add("topicname" & i, DTTopic.Rows(i)("PName"))
-                    ' Only the first PID group (Rows(0)) is added under each topic. Any further
-                    ' groups returned by this query are not listed.
+                    ' Each PID group returned by this query is added under the topic.
                     sql1 = "select count(*) as cnt, B.PID as PID from LinkTable A left outer join ImportFileRec B on A.FID = B.FID where PPID=" & DTTopic.Rows(i)("PPID") & " group by B.PID"
                     dt1 = UDB_ExecuteSQL(sql1)
                     If dt1.Rows.Count > 0 Then
-                        If dt1.Rows(0)("cnt") > 0 Then
-                            TreeViewSearch.Nodes("topic").Nodes("topicname" & i).Nodes.Add("topdir", My.Resources.String0312)
-                            TreeViewSearch.Nodes("topic").Nodes("topicname" & i).Nodes("topdir").Nodes.Add(dt1.Rows(0)("PID"), dt1.Rows(0)("PID") & "(" & dt1.Rows(0)("cnt") & ")")
-                            FoundItemsInTopic = True
-                        End If
+                        For Each dr1 As DataRow In dt1.Rows
+                            If dr1("cnt") > 0 Then
+                                If Not TreeViewSearch.Nodes("topic").Nodes("topicname" & i).Nodes.ContainsKey("topdir") Then
+                                    TreeViewSearch.Nodes("topic").Nodes("topicname" & i).Nodes.Add("topdir", My.Resources.String0312)
+                                End If
+                                TreeViewSearch.Nodes("topic").Nodes("topicname" & i).Nodes("topdir").Nodes.Add(dr1("PID"), dr1("PID") & "(" & dr1("cnt") & ")")
+                                FoundItemsInTopic = True
+                            End If
+                        Next
                     End If
                     sql1 = "select StartTime, EndTime, TimeZone from GPSLinkTable A left outer join GPSHistory B on A.GPSID = B.GPSID where A.PPID=" & DTTopic.Rows(i)("PPID") & " order by StartTime"
                     dt2 = UDB_ExecuteSQL(sql1)
