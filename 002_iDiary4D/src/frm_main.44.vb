@@ -44,6 +44,7 @@ Partial Public Class frm_main
             ProgressBar1.Visible = True
         End If
         If fileList.Height = 0 Then
+            ProgressBar1.Visible = False
         Else
             Dim bmp As New Bitmap(fileList.Width, fileList.Height)
             Dim dr As New Rectangle(0, 0, fileList.Width, fileList.Height)
@@ -81,7 +82,7 @@ Partial Public Class frm_main
                 If DTFile.Rows(i).Item("IfGPSModify") = True Then
                     GPSstatus = 2
                 ElseIf Not DTFile.Rows(i).Item("X") Is DBNull.Value And Not DTFile.Rows(i).Item("Y") Is DBNull.Value Then
-                    If DTFile.Rows(i).Item("Y") <> 0 And DTFile.Rows(i).Item("Y") <> 0 Then
+                    If DTFile.Rows(i).Item("X") <> 0 And DTFile.Rows(i).Item("Y") <> 0 Then
                         GPSstatus = 1
                     End If
                 End If
@@ -159,6 +160,8 @@ Partial Public Class frm_main
             Next
             ProgressBar1.Visible = False
             PictureBoxMask.SendToBack()
+            If PictureBoxMask.Image Is bmp Then PictureBoxMask.Image = Nothing
+            bmp.Dispose()
         End If
     End Sub
     Private Sub listGPS(ByVal cls As String)
@@ -469,9 +472,10 @@ Partial Public Class frm_main
         ' mode is still switched on and saved.
         Dim ts As String = InputBox(My.Resources.String0322 & vbCr & My.Resources.String0323, , MergeHour.ToString)
         If ts <> "" Then
-            ' Decimal.Parse uses the current culture and throws on non-numeric input. The value is
-            ' rounded to 2 places, so 1.256 becomes 1.26.
-            MergeHour = Math.Round(Decimal.Parse(ts), 2)
+            ' Decimal.TryParse uses the current culture; non-numeric input keeps the current
+            ' MergeHour. The value is rounded to 2 places, so 1.256 becomes 1.26.
+            Dim parsedHour As Decimal
+            If Decimal.TryParse(ts, parsedHour) Then MergeHour = Math.Round(parsedHour, 2)
         End If
         ts_MergeAuto.Checked = True
         ts_MergeSelect.Checked = False
