@@ -13,10 +13,11 @@ Partial Public Class frm_main
     Private Sub ts_zoom_out_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ts_zoom_out.Click
         ' Recentres on the last mouse position, using the current layer's scale. The Y offset is
         ' subtracted because screen Y grows downward.
-        CenterX = CenterX + (oldex - TransparentPictureBox1.Width / 2) * pWidth(MapLayer) / 1024
         If MapComp = "map" Then
+            CenterX = CenterX + (oldex - TransparentPictureBox1.Width / 2) * pWidth(MapLayer) / 1024
             CenterY = CenterY - (oldey - TransparentPictureBox1.Height / 2) * pWidth(MapLayer) / 1024
         Else
+            CenterX = CenterX + (oldex - TransparentPictureBox1.Width / 2) * pGWidth(MapLayer + mapLayerDiff) / 1024
             If oldey < MapHeight / 2 Then
                 ' Non-"map" latitude goes through PixelToDegree, using "N" above the centre and
                 ' "S" below it.
@@ -26,7 +27,7 @@ Partial Public Class frm_main
             End If
         End If
         ' The map is rebuilt at the new layer before the trackbar is moved to match it.
-        MapLayer = TrackbarZoom.Value - 1
+        MapLayer = Max(TrackbarZoom.Value - 1, TrackbarZoom.Minimum)
         Application.DoEvents()
         ResetMap()
         TrackbarZoom.Value = MapLayer
@@ -327,8 +328,10 @@ Partial Public Class frm_main
             End If
 
             ' A new blank bitmap clears the old track drawing before the redraw.
+            Dim oldBmp As Image = bmp2
             bmp2 = New Bitmap(MapWidth, MapHeight)
             TransparentPictureBox1.Image = bmp2
+            If oldBmp IsNot Nothing Then oldBmp.Dispose()
 
             If MapMode = "Pan" Then
                 If e.Delta > 0 Then
@@ -374,8 +377,10 @@ Partial Public Class frm_main
 
         '步伐=每一步點距的平均值除10000
         '經緯度=X/1024*步伐
+        Dim oldBmp As Image = bmp2
         bmp2 = New Bitmap(MapWidth, MapHeight)
         TransparentPictureBox1.Image = bmp2
+        If oldBmp IsNot Nothing Then oldBmp.Dispose()
 
         '先把勾選過的somedata更新起來
 
