@@ -52,7 +52,9 @@ Partial Public Class frm_main
             Select Case filetype
                 Case "pic"
 
+                    Dim oldImage As Image = f_infoWindowGPS.PictureBoxInfo.Image
                     f_infoWindowGPS.PictureBoxInfo.Image = Image.FromFile(PathFileNameCurrent)
+                    If oldImage IsNot Nothing Then oldImage.Dispose()
                     f_infoWindowGPS.PictureBoxInfo.BringToFront()
                     f_infoWindowGPS.PictureBoxInfo.Visible = True
                     Try
