@@ -341,11 +341,12 @@ ShowManual:
         Try
             Dim myRequest As WebRequest = WebRequest.Create(myURL)
             myRequest.Timeout = 5000
-            Dim myResponse2 As WebResponse = myRequest.GetResponse
-            myResponse = myResponse2.GetResponseStream
-            Dim sr As New System.IO.StreamReader(myResponse, System.Text.Encoding.UTF8)
-            Response = sr.ReadToEnd
-            myResponse2.Close()
+            Using myResponse2 As WebResponse = myRequest.GetResponse
+                myResponse = myResponse2.GetResponseStream
+                Using sr As New System.IO.StreamReader(myResponse, System.Text.Encoding.UTF8)
+                    Response = sr.ReadToEnd
+                End Using
+            End Using
         Catch ex As Exception
             Dim msg As String = ex.StackTrace & vbCrLf
             Dim Message As String = ex.Message
@@ -366,11 +367,12 @@ ShowManual:
             Dim myRequest As WebRequest = WebRequest.Create(Gkey_URL)
             myRequest.Timeout = 10000
             Application.DoEvents()
-            Dim myResponse As WebResponse = myRequest.GetResponse
-            Dim myResponseStream As System.IO.Stream = myResponse.GetResponseStream
-            Dim sr As New System.IO.StreamReader(myResponseStream, System.Text.Encoding.UTF8)
-            Gkey = sr.ReadToEnd
-            myResponse.Close()
+            Using myResponse As WebResponse = myRequest.GetResponse
+                Dim myResponseStream As System.IO.Stream = myResponse.GetResponseStream
+                Using sr As New System.IO.StreamReader(myResponseStream, System.Text.Encoding.UTF8)
+                    Gkey = sr.ReadToEnd
+                End Using
+            End Using
         Catch ex As Exception
             Timer_GetGKey.Interval = 2000
             Timer_GetGKey.Enabled = True
@@ -401,6 +403,7 @@ ShowManual:
                 ieLangSplit = Split(ieLanResult, ",")
                 mLanguage = Trim(ieLangSplit(0))
             End If
+            keyIeIn.Close()
         End If
         Return mLanguage
     End Function
@@ -512,6 +515,10 @@ ShowManual:
                 Exit Sub
             End Try
             UpToDateVer = GetINIKey("GARVOVIA", "UptoDateVer", "", versionFile)
+            If UpToDateVer = "" Then
+                MsgBox(My.Resources.String0500, MsgBoxStyle.Information, My.Resources.String0011)
+                Exit Sub
+            End If
             '************ This part is for real version of releasing ******************
             For i As Integer = 0 To 1
                 UpToDateVer = Strings.Left(UpToDateVer, UpToDateVer.LastIndexOf("."c)) & UpToDateVer.Substring(UpToDateVer.LastIndexOf("."c) + 1).PadLeft(4 * (i + 1), "0"c)
