@@ -21,6 +21,7 @@ Partial Public Class frm_main
 
     Private Sub recordFormMainStyle()
         Dim ConfigPath As String
+        Dim savedWindowState As FormWindowState = Me.WindowState
         ' With no user, nothing is saved, because the settings path is built from UserID.
         If UserID = "" Then
             Exit Sub
@@ -46,9 +47,9 @@ Partial Public Class frm_main
         End If
 
 
-        ' Both branches above leave the form Normal, so this always writes 0
-        ' (FormWindowState.Normal).
-        SetINIKey(UserID, "MainWindowState", Me.WindowState, ConfigPath)
+        ' Both branches above leave the form Normal, so the state taken before them is
+        ' written.
+        SetINIKey(UserID, "MainWindowState", savedWindowState, ConfigPath)
         SetINIKey(UserID, "VSplit0", leftPanelWidth0, ConfigPath)
         SetINIKey(UserID, "VSplit1", leftPanelWidth1, ConfigPath)
         SetINIKey(UserID, "VSplit2", leftPanelWidth2, ConfigPath)
