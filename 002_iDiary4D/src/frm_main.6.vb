@@ -305,7 +305,9 @@ Partial Public Class frm_main
                             ' Renders page 1 of the PDF into temp.jpg in the startup folder.
                             GhostscriptSharp.GhostscriptWrapper.GeneratePageThumb(fn2, tempimg, 1, 10, 10)
                             Using fs As New FileStream(tempimg, FileMode.Open, FileAccess.Read)
-                                ThumbImg = Image.FromStream(fs)
+                                Using srcImg As Image = Image.FromStream(fs)
+                                    ThumbImg = New Bitmap(srcImg)
+                                End Using
                             End Using
                         Catch ex As Exception
                             ThumbImg = Nothing
@@ -334,11 +336,15 @@ Partial Public Class frm_main
                     End Try
                 End Try
                 ' Falls back to the file's shell icon, scaled to 32x32.
-                If ThumbImg Is Nothing = True Then
-                    Dim bm As Bitmap
-                    bm = System.Drawing.Icon.FromHandle(shfi.hIcon).ToBitmap
-                    ThumbImg = bm.GetThumbnailImage(32, 32, Nothing, Nothing)
+                If ThumbImg Is Nothing AndAlso shfi.hIcon <> IntPtr.Zero Then
+                    Using ico As Icon = System.Drawing.Icon.FromHandle(shfi.hIcon)
+                        Using bm As Bitmap = ico.ToBitmap
+                            ThumbImg = bm.GetThumbnailImage(32, 32, Nothing, Nothing)
+                        End Using
+                    End Using
                 End If
+                If ThumbImg Is Nothing Then ThumbImg = My.Resources.bullet_Red
+                If shfi.hIcon <> IntPtr.Zero Then DestroyIcon(shfi.hIcon)
                 projToolTipImgURL(projToolTipImgURL.Length - 1) = fn
                 projToolTipImg(projToolTipImg.Length - 1) = ThumbImg
             Else
