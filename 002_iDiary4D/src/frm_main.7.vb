@@ -17,7 +17,7 @@ Partial Public Class frm_main
         recCount = 0
         TreeViewDir.Nodes.Clear()
         'Depth 1 - Year
-        sql1 = "select DID, DirTime from ImportDir where DirKeyWord = null or DirKeyWord = ''"
+        sql1 = "select DID, DirTime from ImportDir where DirKeyWord is null or DirKeyWord = ''"
         tmp = UDB_ExecuteSQL(sql1)
         If tmp.Rows.Count > 0 Then
             sql1 = ""
@@ -38,6 +38,7 @@ Partial Public Class frm_main
             Dim str2 As String = ex.Message
             Dim src As String = "main_012"
             collectErr(str1, str2, src)
+            Exit Sub
         End Try
 
         For i = 0 To tmp.Rows.Count - 1
