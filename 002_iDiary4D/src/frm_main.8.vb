@@ -271,8 +271,8 @@ nextstep:
             rightPanel.Panel2Collapsed = False
             btnShowFilePanel.Checked = FilePanel
             rightPanel.Panel1Collapsed = Not (btnShowFilePanel.Checked)
-            IIf(btnShowFilePanel.Checked, btnShowFilePanel.Text = My.Resources.String0167, btnShowFilePanel.Text = My.Resources.String0168)
-            IIf(btnShowFilePanel.Checked, btnShowFilePanel.ToolTipText = My.Resources.String0388, btnShowFilePanel.ToolTipText = My.Resources.String0387)
+            If btnShowFilePanel.Checked Then btnShowFilePanel.Text = My.Resources.String0167 Else btnShowFilePanel.Text = My.Resources.String0168
+            If btnShowFilePanel.Checked Then btnShowFilePanel.ToolTipText = My.Resources.String0388 Else btnShowFilePanel.ToolTipText = My.Resources.String0387
             btnShowFilePanel.Visible = True
             btnShowMapPanel.Visible = False
 
@@ -289,8 +289,8 @@ nextstep:
             rightPanel.Panel1Collapsed = False
             btnShowMapPanel.Checked = MapPanel
             rightPanel.Panel2Collapsed = Not (MapPanel)
-            IIf(MapPanel, btnShowMapPanel.Text = My.Resources.String0169, btnShowMapPanel.Text = My.Resources.String0170)
-            IIf(MapPanel, btnShowMapPanel.ToolTipText = My.Resources.String0325, btnShowMapPanel.ToolTipText = My.Resources.String0389)
+            If MapPanel Then btnShowMapPanel.Text = My.Resources.String0169 Else btnShowMapPanel.Text = My.Resources.String0170
+            If MapPanel Then btnShowMapPanel.ToolTipText = My.Resources.String0325 Else btnShowMapPanel.ToolTipText = My.Resources.String0389
             btnShowMapPanel.Visible = True
             btnShowFilePanel.Visible = False
             btn_SetCoverFile.Visible = False
@@ -305,8 +305,8 @@ nextstep:
             rightPanel.Panel1Collapsed = False
             btnShowMapPanel.Checked = MapPanel0
             rightPanel.Panel2Collapsed = Not (MapPanel0)
-            IIf(MapPanel0, btnShowMapPanel.Text = My.Resources.String0169, btnShowMapPanel.Text = My.Resources.String0170)
-            IIf(MapPanel0, btnShowMapPanel.ToolTipText = My.Resources.String0325, btnShowMapPanel.ToolTipText = My.Resources.String0389)
+            If MapPanel0 Then btnShowMapPanel.Text = My.Resources.String0169 Else btnShowMapPanel.Text = My.Resources.String0170
+            If MapPanel0 Then btnShowMapPanel.ToolTipText = My.Resources.String0325 Else btnShowMapPanel.ToolTipText = My.Resources.String0389
             btnShowMapPanel.Visible = True
             btnShowFilePanel.Visible = False
             First_PROJ = True
