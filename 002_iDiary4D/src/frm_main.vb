@@ -34,7 +34,7 @@ Partial Public Class frm_main
     ''' exception keeps the window frozen and makes the next lock call fail, so the unlock belongs
     ''' in a Finally block.
     ''' </summary>
-    Private Declare Function LockWindowUpdate Lib "user32" (ByVal hwndLock As Long) As Long
+    Private Declare Function LockWindowUpdate Lib "user32" (ByVal hwndLock As IntPtr) As Integer
     Dim timerFolderPath As String
     Dim routeDistance As Double
     Dim avgPointSpan As Double
