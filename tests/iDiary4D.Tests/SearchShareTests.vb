@@ -65,10 +65,19 @@ Public Class SearchShareTests
         UDB_ExecuteSQL("update ImportFileRec set Keyword='lake', FileTime='2024-05-01T15:00:00' where FID=@p0", lake)
         Dim other = ThemeTests.AddFile("Trip", "b.jpg")
         UDB_ExecuteSQL("update ImportFileRec set Memo='city', FileTime='2024-05-02T10:00:00' where FID=@p0", other)
-        ThemeTests.AddFile("Home", "lake.jpg")
+        Dim home = ThemeTests.AddFile("Home", "lake.jpg")
         Dim ppid = ThemeTests.AddTheme("Lake days")
         UDB_ExecuteSQL("insert into LinkTable(PPID,FID) values (@p0,@p1)", ppid, lake)
         UDB_ExecuteSQL("update UserProject set PTime='2024-05-01T00:00:00', PTimeE='2024-05-03T00:00:00'")
+        ' A range of 0 km limits nothing, so every album is found, and the theme lists each album of
+        ' its files.
+        UDB_ExecuteSQL("insert into LinkTable(PPID,FID) values (@p0,@p1)", ppid, home)
+        Main.chkRangeLimit.Checked = True
+        Main.txtRange.Text = "0"
+        Click(Main.btnStartSearch)
+        Main.chkRangeLimit.Checked = False
+        Assert.Equal({"Home", "Trip"}, Found("dir").OrderBy(Function(n) n).ToArray())
+        Assert.Equal({"Home", "Trip"}, Main.TreeViewSearch.Nodes("topic").Nodes(0).Nodes("topdir").Nodes.Cast(Of TreeNode).Select(Function(n) n.Name).OrderBy(Function(n) n).ToArray())
         ' The keyword is looked for in keywords, memos and file names, and in the themes of the
         ' files found.
         Main.chkKeywordLimit.Checked = True
