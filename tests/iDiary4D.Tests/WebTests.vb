@@ -242,22 +242,28 @@ Public Class WebTests
         Assert.True(File.Exists(Path.ChangeExtension(log, ".bak")))
     End Sub
 
-    ' Help without a log opens the mail window; an empty sender and text still go out, from the user.
+    ' Help without a log opens the mail window; a sender that is no address is refused with the
+    ' reason and the window stays; an empty sender and text still go out, from the user.
     <Fact>
     Public Sub MailWithEmptySenderAndTextGoesOutFromTheUser()
         StartAs("kate")
         Dim log = Path.Combine(Application.StartupPath, "forGARVOVIA.txt")
         If File.Exists(log) Then File.Delete(log)
         Dim before = Mails().Count
+        Dim refused As Exception = Nothing
         WhenShown([Step]("eMail", Sub(f)
                                       Dim m = CType(f, eMail)
+                                      m.txtFrom.Text = "kate@"
+                                      refused = Record.Exception(Sub() m.btnSend.PerformClick())
                                       m.txtFrom.Text = ""
                                       m.txtSubject.Text = ""
                                       m.txtBody.Text = ""
                                       m.btnSend.PerformClick()
                                   End Sub))
-        Answer("OK")
+        Answer("OK", "OK")
         Main.ts_Help.PerformClick()
+        Assert.Null(refused)
+        Assert.StartsWith("Report failed to send: ", Shown(0).Split("|"c)(1))
         Assert.Equal(before + 1, Mails().Count)
         Dim mail = Mails().Last()
         Assert.Contains("From: kate@mail.sender.example", mail)
