@@ -53,7 +53,7 @@ Public Class eMail
         Finally
             If Not Msg Is Nothing Then Msg.Dispose()
             If Not A Is Nothing Then A.Dispose()
-            If TypeOf mailobj Is IDisposable Then DirectCast(mailobj, IDisposable).Dispose()
+            If Not mailobj Is Nothing Then mailobj.Dispose()
         End Try
     End Sub
 
