@@ -16,15 +16,6 @@ Partial Module Module1
 #Region "Public Parameter"
 
     Public garvoviaPTR As PTRDownloaderEXE.PTRDownloader
-    ''' <summary>
-    ''' The logger's downloader as frm_ImportGPS_PTR names it: the one resetGarvoviaPTR makes, so the
-    ''' session choice of frm_PTRDownload (PTR_DownloadIndex) reaches the import.
-    ''' </summary>
-    Public ReadOnly Property telneLio As PTRDownloaderEXE.PTRDownloader
-        Get
-            Return garvoviaPTR
-        End Get
-    End Property
 
 #End Region
 

@@ -54,10 +54,10 @@ Public Class frm_ImportGPS_PTR
 
         Try
 
-            telneLio.PTR_IdPath = Application.StartupPath & "\user\" & UserID
-            telneLio.getPtrParameter()
+            garvoviaPTR.PTR_IdPath = Application.StartupPath & "\user\" & UserID
+            garvoviaPTR.getPtrParameter()
 
-            DeviceId = telneLio.PTR_DeviceID
+            DeviceId = garvoviaPTR.PTR_DeviceID
 
             ' Without a device ID, PTRId stays "" and the form stays open with only the message
             ' shown.
@@ -92,10 +92,10 @@ Public Class frm_ImportGPS_PTR
         Application.DoEvents()
 
         Try
-            telneLio.PTR_IdPath = Application.StartupPath & "\user\" & UserID
-            telneLio.PTR_LogFile = Application.StartupPath & "\IxraNia.txt"
-            telneLio.getInfoList()
-            telneLio.downloadAllData()
+            garvoviaPTR.PTR_IdPath = Application.StartupPath & "\user\" & UserID
+            garvoviaPTR.PTR_LogFile = Application.StartupPath & "\IxraNia.txt"
+            garvoviaPTR.getInfoList()
+            garvoviaPTR.downloadAllData()
         Catch ex As Exception
 
         End Try
@@ -107,12 +107,12 @@ Public Class frm_ImportGPS_PTR
 
     Private Sub downloadSelectPTRData()
         Application.DoEvents()
-        telneLio.PTR_IdPath = Application.StartupPath & "\user\" & UserID
-        telneLio.PTR_LogFile = Application.StartupPath & "\IxraNia.txt"
+        garvoviaPTR.PTR_IdPath = Application.StartupPath & "\user\" & UserID
+        garvoviaPTR.PTR_LogFile = Application.StartupPath & "\IxraNia.txt"
         Try
-            telneLio.downloadSelectData()
+            garvoviaPTR.downloadSelectData()
         Catch ex As Exception
-            telneLio.setDownloadStatus("END")
+            garvoviaPTR.setDownloadStatus("END")
         End Try
         Thread.Sleep(1000)
         Timer1.Enabled = False
@@ -150,20 +150,20 @@ Public Class frm_ImportGPS_PTR
 
             ' The UI thread spins here until the downloader reports "END". DoEvents keeps the form
             ' responsive and lets Button2 set Cancelled.
-            telneLio.setDownloadStatus("START")
+            garvoviaPTR.setDownloadStatus("START")
             Application.DoEvents()
 
-            While telneLio.getDownloadStatus() <> "END"
-                While telneLio.getDownloadRecIndex() < telneLio.getDownloadRecTotal()
-                    ProgressBar1.Maximum = telneLio.getDownloadRecTotal()
-                    ProgressBar1.Value = telneLio.getDownloadRecIndex()
+            While garvoviaPTR.getDownloadStatus() <> "END"
+                While garvoviaPTR.getDownloadRecIndex() < garvoviaPTR.getDownloadRecTotal()
+                    ProgressBar1.Maximum = garvoviaPTR.getDownloadRecTotal()
+                    ProgressBar1.Value = garvoviaPTR.getDownloadRecIndex()
                     Application.DoEvents()
                     ' Cancel is only noticed while records are still outstanding, which means
                     ' while the index is below the total.
                     If Cancelled = True Then
                         ' Marking the status "END" also ends the outer wait loop for the
                         ' downloader.
-                        telneLio.setDownloadStatus("END")
+                        garvoviaPTR.setDownloadStatus("END")
                         MsgBox(My.Resources.String0551, MsgBoxStyle.Information, My.Resources.String0011)
                         Me.Dispose()
                         Exit Sub
@@ -171,7 +171,7 @@ Public Class frm_ImportGPS_PTR
                 End While
             End While
 
-            If telneLio.getDownloadRecTotal = 0 Then
+            If garvoviaPTR.getDownloadRecTotal = 0 Then
                 MsgBox(My.Resources.String0150)
                 Me.Close()
                 Exit Sub
@@ -407,18 +407,18 @@ EnterPTRAli:
             Timer1.Interval = 1
             Timer1.Enabled = True
 
-            telneLio.setDownloadStatus("START")
+            garvoviaPTR.setDownloadStatus("START")
             Application.DoEvents()
 
-            While telneLio.getDownloadStatus() <> "END"
-                While telneLio.getDownloadRecIndex() < telneLio.getDownloadRecTotal()
-                    ProgressBar1.Maximum = telneLio.getDownloadRecTotal()
-                    ProgressBar1.Value = telneLio.getDownloadRecIndex()
+            While garvoviaPTR.getDownloadStatus() <> "END"
+                While garvoviaPTR.getDownloadRecIndex() < garvoviaPTR.getDownloadRecTotal()
+                    ProgressBar1.Maximum = garvoviaPTR.getDownloadRecTotal()
+                    ProgressBar1.Value = garvoviaPTR.getDownloadRecIndex()
                     Application.DoEvents()
                 End While
             End While
 
-            If telneLio.getDownloadRecTotal = 0 Then
+            If garvoviaPTR.getDownloadRecTotal = 0 Then
                 MsgBox(My.Resources.String0150)
                 Me.Close()
                 Exit Sub
