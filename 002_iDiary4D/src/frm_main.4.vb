@@ -69,15 +69,12 @@ Partial Public Class frm_main
         gLargIcon.PixelOffsetMode = Drawing2D.PixelOffsetMode.HighSpeed
         gLargIcon.InterpolationMode = Drawing2D.InterpolationMode.Low
 
-        ' A missing file returns before anything is added to IconsBig, so no tile exists under
-        ' that path.
-        If Not IO.File.Exists(strFileName) Then
-            gLargIcon.Dispose()
-            penBlack.Dispose()
-            DestroyIcon(shfi.hIcon)
-            Exit Sub
-        End If
         Try
+            ' A missing file returns before anything is added to IconsBig, so no tile exists under
+            ' that path.
+            If Not IO.File.Exists(strFileName) Then
+                Exit Sub
+            End If
             Dim ext As String = Path.GetExtension(strFileName)
             Dim type = getFileType(ext)
             Dim image_width = 0

@@ -119,7 +119,7 @@ Partial Public Class frm_main
                     projIcon = Bitmap1.GetThumbnailImage(64, 64, Nothing, IntPtr.Zero)
                 End If
             End If
-            If SHFI.hIcon <> IntPtr.Zero Then DestroyIcon(SHFI.hIcon)
+            DestroyIcon(SHFI.hIcon)
 
             projNode = getRootNode(TreeViewTopic.SelectedNode)
             ' The hover preview reads the same slot by root index, so the new cover is shown in
@@ -329,7 +329,7 @@ Partial Public Class frm_main
                 End If
 
             End If
-            If SHFI.hIcon <> IntPtr.Zero Then DestroyIcon(SHFI.hIcon)
+            DestroyIcon(SHFI.hIcon)
         End If
 
 

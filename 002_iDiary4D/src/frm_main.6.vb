@@ -344,7 +344,7 @@ Partial Public Class frm_main
                     End Using
                 End If
                 If ThumbImg Is Nothing Then ThumbImg = My.Resources.bullet_Red
-                If shfi.hIcon <> IntPtr.Zero Then DestroyIcon(shfi.hIcon)
+                DestroyIcon(shfi.hIcon)
                 projToolTipImgURL(projToolTipImgURL.Length - 1) = fn
                 projToolTipImg(projToolTipImg.Length - 1) = ThumbImg
             Else
