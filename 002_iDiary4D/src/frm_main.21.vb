@@ -211,10 +211,10 @@ Partial Public Class frm_main
                             myOwnFile = 1
                         End If
 
-                        ' Unlike the contiguous path, the icon keeps the row's IfGPSLink state.
-                        If GPSDataTable.Rows(GPSFile).Item("IfGPSLink") = True Then
-                            ifGPSLdFile = 1
-                        End If
+                        ' As in the contiguous path, the file's link to the track is cleared,
+                        ' and ifGPSLdFile stays 0 for its icon.
+                        sql1 = "update ImportFileRec set MergeLevel = null, ifGPSLink=0, GPSID = null where PID='" & GPSDataTable.Rows(GPSFile).Item("PID").ToString().Replace("'", "''") & "' and FileName='" & GPSDataTable.Rows(GPSFile).Item("FileName").ToString().Replace("'", "''") & "'"
+                        UDB_ExecuteSQL(sql1)
 
                         fileName = Application.StartupPath & "\User\" & UserID & "\File\" & GPSDataTable.Rows(GPSFile).Item("PID") & "\" & GPSDataTable.Rows(GPSFile).Item("FileName")
                         IconsBig.Images.RemoveByKey(fileName)
@@ -224,8 +224,12 @@ Partial Public Class frm_main
                     sql2 = "delete from GPSData" + StartDay & " where GPSTime>='" + StartTime.ToString("s") & "' and GPSTime<='" + EndTime.ToString("s") & "';" & vbCrLf
                     If StartDay <> EndDay Then sql2 += sql2.Replace("GPSData" + StartDay, "GPSData" + EndDay)
                     UDB_ExecuteSQL(sql2)
+                    sql2 = "delete from FlagMark where GPSTime>='" + StartTime.ToString("s") & "' and GPSTime<='" + EndTime.ToString("s") & "'"
+                    UDB_ExecuteSQL(sql2)
 
                     sql1 = "delete from GPSHistory where GPSID=" + ListViewGPSData.SelectedItems(0).Name
+                    UDB_ExecuteSQL(sql1)
+                    sql1 = "delete from GPSLinkTable where GPSID=" + ListViewGPSData.SelectedItems(0).Name
                     UDB_ExecuteSQL(sql1)
                     ListViewGPSData.SelectedItems(0).Remove() : Application.DoEvents()
                     ProgressBar2.Value += 1

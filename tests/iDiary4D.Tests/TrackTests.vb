@@ -200,6 +200,9 @@ Public Class TrackTests
         Assert.Equal(2, CInt(UDB_ExecuteSQL("select GPSID from GPSHistory").Rows(0)(0)))
         Assert.Equal(6, UDB_ExecuteSQL("select * from GPSData2012").Rows.Count)
         Assert.Equal(1, Main.ListViewGPSData.Items.Count)
+        Dim f = UDB_ExecuteSQL("select * from ImportFileRec").Rows(0)
+        Assert.Equal(DBNull.Value, f("GPSID"))
+        Assert.False(CBool(f("ifGPSLink")))
     End Sub
     <Fact>
     Public Sub OpeningTracksDrawsOneTrackAtMostInStd()
