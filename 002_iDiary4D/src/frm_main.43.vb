@@ -81,7 +81,7 @@ Partial Public Class frm_main
                     End If
 
                     If chkTimeLimitSpace.Checked Then
-                        sqlDir = sqlDir & " and (filetime >='" & Me.txtStartDate.Value.ToString("yyyy/MM/dd") & Me.txtStartTime.Value.ToString("Thh:mm:ss") & "' and filetime <='" & Me.txtEndDate.Value.ToString("yyyy/MM/dd") & Me.txtEndTime.Value.ToString("Thh:mm:ss") & "' and filetime not null)"
+                        sqlDir = sqlDir & " and (filetime >='" & Me.txtStartDate.Value.ToString("yyyy-MM-dd") & Me.txtStartTime.Value.ToString("THH:mm:ss") & "' and filetime <='" & Me.txtEndDate.Value.ToString("yyyy-MM-dd") & Me.txtEndTime.Value.ToString("THH:mm:ss") & "' and filetime not null)"
                     End If
 
                     If chkKeywordLimit.Checked And txtKeyWord.Text <> "" Then
@@ -299,7 +299,7 @@ Partial Public Class frm_main
                         ' 2020-01-02 reads GPSData2019 and GPSData2020. Only the start and end
                         ' years are ever queried.
                         If tbnGPS <> endGPStbnGPS Then
-                            sql2 = sql2 & " Union all " & sql2.Replace("GPSData" & starGPStbnGPS, "GPSData" & endGPStbnGPS)
+                            sql2 = sql2 & " Union all " & Replace(sql2, "GPSData" & starGPStbnGPS, "GPSData" & endGPStbnGPS, Compare:=CompareMethod.Text)
                         End If
 
                         GPSQueryStr = sql2

@@ -121,6 +121,16 @@ Public Class SearchShareTests
         Main.txtSpeedMin.Text = "50"
         Click(Main.btnStartSearch)
         Assert.Equal({high}, Found("gps"))
+        ' A theme's track across the new year reads its points from the tables of both years.
+        AddGPSTable("2023")
+        Dim gpsid = ThemeTests.AddTrack("2023-12-31T23:30:00", "2024-01-01T00:30:00")
+        For Each t In {"2023-12-31T23:30:00", "2024-01-01T00:30:00"}
+            UDB_ExecuteSQL("insert into GPSData" & t.Substring(0, 4) & "(GPSTime,TimeZone,X,Y,Speed) values (@p0,0,@p1,@p2,80)", t, Field("CenterX"), Field("CenterY"))
+        Next
+        UDB_ExecuteSQL("insert into GPSLinkTable(PPID,GPSID) values (@p0,@p1)", ThemeTests.AddTheme("New year"), gpsid)
+        Click(Main.btnStartSearch)
+        Main.TreeViewSearch.SelectedNode = Main.TreeViewSearch.Nodes("topic").Nodes(0).Nodes("topgps").Nodes(0)
+        Assert.Equal(2, DirectCast(Field("dtTrack"), DataTable).Rows.Count)
     End Sub
 
     <Fact>
