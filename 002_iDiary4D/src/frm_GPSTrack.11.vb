@@ -276,6 +276,14 @@ Partial Public Class frm_GPSTrack
         IsProcessing()
         t1 = lblStartTime.Text
         t2 = lblEndTime.Text
+        ' The labels hold local time, as in the range bars' MouseUp.
+        If intTimeZoneType = 0 Then
+            t1 = t1.AddHours(-dblLocalTimeZone)
+            t2 = t2.AddHours(-dblLocalTimeZone)
+        Else
+            t1 = t1.AddHours(-frm_main.TimeZoneHourForGpsTrack)
+            t2 = t2.AddHours(-frm_main.TimeZoneHourForGpsTrack)
+        End If
 
         If btn_closeGPS4.Text = "關閉衛星數4以下" Then
 

@@ -289,7 +289,14 @@ Public Class TrackTests
     <Fact>
     Public Sub TheTrackWindowEditsTheTrackThroughTheGPSDataView()
         UserWithTracks("win")
+        ' Each track in its own zone, 8 hours east: the window's times are the track's local times.
+        UDB_ExecuteSQL("update GPSHistory set TimeZone=8")
+        intTimeZoneType = 1
+        Main.showGPSHistory()
         Dim w = OpenTrackWindow()
+        Assert.Equal(6, CType(Field(w, "DT"), DataTable).Rows.Count)
+        ' Showing the points under 4 satellites as well keeps the points of the time shown.
+        w.btn_closeGPS4.PerformClick()
         Assert.Equal(6, CType(Field(w, "DT"), DataTable).Rows.Count)
         ' Mode 6: the box around the third and fourth points, as the mouse leaves it, then OK.
         SetField(w, "DT_PicDel", UDB_ExecuteSQL("select * from GPSData where GPSTime in ('2012-05-01T02:00:20','2012-05-01T02:00:30')"))
