@@ -187,7 +187,11 @@ Public Class frm_ImportFile
                 btnAddFile.Enabled = True
 
             Catch ex As Exception
+                collectErr(ex.StackTrace & vbCrLf, ex.Message, "ImportFile002")
                 PictureBoxMask.SendToBack()
+                ProgressBar1.Visible = False
+                ListView1.Enabled = True
+                btnAddFile.Enabled = True
             End Try
 
         End If

@@ -208,6 +208,14 @@ Public Class AlbumTests
         Assert.Contains("a.jpg", asked)
         Assert.Equal(1, Forms.frm_ImportFile.ListView1.Items.Count)
         Assert.Equal(second.Replace("/", "\"), filelistall(0))
+        ' A picked file that is gone before it is listed leaves the list and the add button usable.
+        Dim gone = MakeJpg(TempDir(), "gone.jpg")
+        Dim remove As System.ComponentModel.CancelEventHandler = Sub() File.Delete(gone)
+        AddHandler Forms.frm_ImportFile.OpenFileDialog1.FileOk, remove
+        PickFiles(gone)
+        Forms.frm_ImportFile.btnAddFile.PerformClick()
+        RemoveHandler Forms.frm_ImportFile.OpenFileDialog1.FileOk, remove
+        Assert.True(Forms.frm_ImportFile.btnAddFile.Enabled)
         Forms.frm_ImportFile.Close()
     End Sub
 
