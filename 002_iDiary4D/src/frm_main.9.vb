@@ -334,8 +334,8 @@ Partial Public Class frm_main
         Dim p As Point
         p = CType(CType(sender, TreeView).PointToClient(New Point(e.X, e.Y)), Point)
         Dim destination As TreeNode = tv.GetNodeAt(p)
-        ' If inside another node
-        If destination Is TreeviewSelectNode Or destination.Level = 0 Then
+        ' No drop over the album the files come from, over a year node or where no node lies.
+        If destination Is Nothing OrElse destination Is TreeviewSelectNode OrElse destination.Level = 0 Then
             e.Effect = DragDropEffects.None
         ElseIf TreeViewDir.SelectedNode.Parent.Text.Contains(My.Resources.Resources.String0066) And TreeViewDir.SelectedNode.Parent.Text.Contains(My.Resources.Resources.String0165) Then
             e.Effect = DragDropEffects.None

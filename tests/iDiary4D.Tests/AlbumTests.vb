@@ -434,6 +434,11 @@ Public Class AlbumTests
         Raise("fileList_AfterLabelEdit", New LabelEditEventArgs(0, "moved memo"))
         Dim items = Forms.frm_main.fileList.SelectedItems.Cast(Of ListViewItem).ToArray()
         Dim data As New DataObject("System.Windows.Forms.ListViewItem()", items)
+        ' Below the last album no node takes the files.
+        Dim below = Forms.frm_main.TreeViewDir.PointToScreen(New Point(5, Forms.frm_main.TreeViewDir.ClientSize.Height - 2))
+        Dim empty As New DragEventArgs(data, 0, below.X, below.Y, DragDropEffects.Move, DragDropEffects.Move)
+        GetType(frm_main).GetMethod("TreeView1_DragOver", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Forms.frm_main, {Forms.frm_main.TreeViewDir, empty})
+        Assert.Equal(DragDropEffects.None, empty.Effect)
         Dim target = AlbumNode("Other")
         Dim screen = Forms.frm_main.TreeViewDir.PointToScreen(New Point(target.Bounds.X + 5, target.Bounds.Y + 5))
         Dim over As New DragEventArgs(data, 0, screen.X, screen.Y, DragDropEffects.Move, DragDropEffects.Move)
