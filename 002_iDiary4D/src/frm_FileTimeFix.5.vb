@@ -72,13 +72,15 @@ Partial Public Class frm_FileTimeFix
 
 		ProgressBar1.Visible = False
 		' orgFileTime holds the time of the last .jpg in the list; if no file ends in ".jpg" it
-		' stays empty and CDate fails.
-		lblFileTime.Text = orgFileTime
-		lblFixedTime.Text = orgFileTime
+		' stays empty and the times shown are left as they are.
+		If orgFileTime <> "" Then
+			lblFileTime.Text = orgFileTime
+			lblFixedTime.Text = orgFileTime
 
-		origFileTime.Value= CDate(orgFileTime)
-		txtSDate.Value= CDate(orgFileTime)
-		FileTime = orgFileTime
+			origFileTime.Value= CDate(orgFileTime)
+			txtSDate.Value= CDate(orgFileTime)
+			FileTime = orgFileTime
+		End If
 
 		MsgBox(My.Resources.String0092, MsgBoxStyle.Information, My.Resources.String0011)
 	End Sub

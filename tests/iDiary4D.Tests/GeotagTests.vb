@@ -243,6 +243,14 @@ Public Class GeotagTests
         Assert.Equal("2012:05:01 03:00:20", ExifTime(a))
         Assert.Equal("2012/05/01 03:00:20", w.lblFileTime.Text)
         w.Dispose()
+        ' A video alone gets its recorded time back as well.
+        Dim v = Photo("trip", "v.avi", #5/1/2012 3:00:40 AM#)
+        UDB_ExecuteSQL("update ImportFileRec set FileTime='2012-05-01T02:00:40', IfTimeModify=1 where FileName='v.avi'")
+        w = FileTimeFix(v)
+        Answer("Yes", "OK")
+        TrackTests.Run(w, "btnUndoOrig_Click", w.btnUndoOrig, EventArgs.Empty)
+        Assert.Equal(#5/1/2012 3:00:40 AM#, CDate(FileRec("v.avi")("FileTime")))
+        w.Dispose()
     End Sub
     <Fact>
     Public Sub InSelectModeAFileAfterTheTrackIsAddedToItsEndWhenTheUserSaysSo()
