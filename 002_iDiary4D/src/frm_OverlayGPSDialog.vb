@@ -34,13 +34,14 @@ Public Class frm_OverlayGPSDialog
                 onlyValid = False
             End If
         Else
+            ' The height is read before the width is set, since SizeChanged then saves the size.
+            Dim tmpHeight As String = GetINIKey(UserID, "OverlayGPSHeight", "", tmpINIString)
             If GetINIKey(UserID, "OverlayGPSWidth", "", tmpINIString) <> "" Then
                 tmpWidth = GetINIKey(UserID, "OverlayGPSWidth", "", tmpINIString)
                 Me.Width = tmpWidth
             End If
-            If GetINIKey(UserID, "OverlayGPSHeight", "", tmpINIString) <> "" Then
-                tmpWidth = GetINIKey(UserID, "OverlayGPSHeight", "", tmpINIString)
-                Me.Height = tmpWidth
+            If tmpHeight <> "" Then
+                Me.Height = tmpHeight
             End If
 
             If GetINIKey(UserID, "OverlayGPSStartX", "", tmpINIString) <> "" And GetINIKey(UserID, "OverlayGPSStartY", "", tmpINIString) <> "" Then
@@ -181,9 +182,9 @@ Public Class frm_OverlayGPSDialog
     Private Sub frm_OverlayGPSDialog_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
         Dim iniPath As String
         iniPath = Application.StartupPath & "\User\" & UserID & "\plrs.ini"
-        ' This also runs when Load restores the saved size. Minimized and maximized sizes are
-        ' never stored.
-        If Me.WindowState = FormWindowState.Normal Then
+        ' This also runs when Load restores the saved size, but not while the hidden form is
+        ' built with the designer's size. Minimized and maximized sizes are never stored.
+        If Me.WindowState = FormWindowState.Normal And Me.Visible Then
             SetINIKey(UserID, "OverlayGPSWidth", Me.Width, iniPath)
             SetINIKey(UserID, "OverlayGPSHeight", Me.Height, iniPath)
         End If

@@ -55,6 +55,7 @@ Public Class GpsImportTests
                                If d Is Nothing Then Exit Sub
                                t.Stop()
                                OverlapShown += 1
+                               OverlapSize = d.Size
                                d.chkSelect.Checked = overwrite
                                d.CheckBox1.Checked = onlyValid
                                d.CheckBox2.Checked = applyAll
@@ -64,6 +65,7 @@ Public Class GpsImportTests
         Return t
     End Function
     Friend Shared OverlapShown As Integer
+    Friend Shared OverlapSize As Drawing.Size
 
     ' A new user logged in, coordinates read as encoded or plain (ts_Encode / ts_NotEncode).
     Friend Shared Sub Login(id As String, encoded As Boolean)
@@ -155,8 +157,13 @@ Public Class GpsImportTests
         Assert.Equal(1, OverlapShown)
         Assert.Equal(5, Points.Rows.Count)
 
+        ' The dialog opens at the size it was given last.
+        Dim ini = Path.Combine(Application.StartupPath, "User", UserID, "plrs.ini")
+        SetINIKey(UserID, "OverlayGPSWidth", "500", ini)
+        SetINIKey(UserID, "OverlayGPSHeight", "400", ini)
         AnswerOverlap(False)
         Import(later)
+        Assert.Equal(New Drawing.Size(500, 400), OverlapSize)
         Assert.Equal(7, Points.Rows.Count)
         Assert.Equal(121.5002, CDbl(XAt("2012-05-01 02:00:10")), 6)
         Assert.Equal(122.5006, CDbl(XAt("2012-05-01 02:00:30")), 6)
