@@ -23,7 +23,7 @@ Public Class f_InfoWindow
             Call SetINIKey(UserID, "infoFileStartX", Me.Location.X.ToString, fileINI)
             Call SetINIKey(UserID, "infoFileStartY", Me.Location.Y.ToString, fileINI)
         End If
-        Call SetINIKey(UserID, "InfoWindowState", WindowState.ToString, fileINI)
+        Call SetINIKey(UserID, "InfoWindowState", CInt(WindowState).ToString, fileINI)
         Me.Dispose()
     End Sub
 
