@@ -137,7 +137,7 @@ Partial Public Class frm_FileTimeFix
         If MaxWest < -180 And MaxEast > 180 Then
             DTBK = dtTimeLimit.Select("X>=" & MaxWest & " and X<=" & MaxEast & " and Y>=" & MaxSouth & " and Y<=" & MaxNorth & " and (X<>0 and Y<>0)", "GPSTime")
         ElseIf MaxWest < -180 Then
-            DTBK = dtTimeLimit.Select("(X>=" & -180 & " and X<=" & MaxEast & "or X>=" & MaxEast - (180 - MaxWest) & " and X<=" & 180 & ") and Y>=" & MaxSouth & " and Y<=" & MaxNorth & " and (X<>0 and Y<>0)", "GPSTime")
+            DTBK = dtTimeLimit.Select("(X>=" & -180 & " and X<=" & MaxEast & "or X>=" & MaxWest + 360 & " and X<=" & 180 & ") and Y>=" & MaxSouth & " and Y<=" & MaxNorth & " and (X<>0 and Y<>0)", "GPSTime")
         ElseIf MaxEast > 180 Then
             ' Past the east edge, points are stored with negative X. MaxEast 185 therefore also
             ' takes X from -180 to -175.
