@@ -28,10 +28,16 @@ Partial Module Module1
             FileGet(1, [byte], readbyte)
             readbyte = readbyte + 32
         End While
-        ' Loads the block after the one holding the first match without advancing readbyte. The
-        ' search below then looks for a later FF D8, not the one already found.
+        ' Loads the block after the one holding the first match. The search below then looks for
+        ' a later FF D8, not the one already found.
         FileGet(1, [byte], readbyte)
+        readbyte = readbyte + 32
         Do Until ahex & Hex([byte](0)) = "FFD8" Or Hex([byte](0)) & Hex([byte](1)) = "FFD8" Or Hex([byte](1)) & Hex([byte](2)) = "FFD8" Or Hex([byte](2)) & Hex([byte](3)) = "FFD8" Or Hex([byte](3)) & Hex([byte](4)) = "FFD8" Or Hex([byte](4)) & Hex([byte](5)) = "FFD8" Or Hex([byte](5)) & Hex([byte](6)) = "FFD8" Or Hex([byte](6)) & Hex([byte](7)) = "FFD8" Or Hex([byte](7)) & Hex([byte](8)) = "FFD8" Or Hex([byte](8)) & Hex([byte](9)) = "FFD8" Or Hex([byte](9)) & Hex([byte](10)) = "FFD8" Or Hex([byte](10)) & Hex([byte](11)) = "FFD8" Or Hex([byte](11)) & Hex([byte](12)) = "FFD8" Or Hex([byte](12)) & Hex([byte](13)) = "FFD8" Or Hex([byte](13)) & Hex([byte](14)) = "FFD8" Or Hex([byte](14)) & Hex([byte](15)) = "FFD8" Or Hex([byte](15)) & Hex([byte](16)) = "FFD8" Or Hex([byte](16)) & Hex([byte](17)) = "FFD8" Or Hex([byte](17)) & Hex([byte](18)) = "FFD8" Or Hex([byte](18)) & Hex([byte](19)) = "FFD8" Or Hex([byte](19)) & Hex([byte](20)) = "FFD8" Or Hex([byte](20)) & Hex([byte](21)) = "FFD8" Or Hex([byte](21)) & Hex([byte](22)) = "FFD8" Or Hex([byte](22)) & Hex([byte](23)) = "FFD8" Or Hex([byte](23)) & Hex([byte](24)) = "FFD8" Or Hex([byte](24)) & Hex([byte](25)) = "FFD8" Or Hex([byte](25)) & Hex([byte](26)) = "FFD8" Or Hex([byte](26)) & Hex([byte](27)) = "FFD8" Or Hex([byte](27)) & Hex([byte](28)) = "FFD8" Or Hex([byte](28)) & Hex([byte](29)) = "FFD8" Or Hex([byte](29)) & Hex([byte](30)) = "FFD8" Or Hex([byte](30)) & Hex([byte](31)) = "FFD8"
+            ' Without a second FF D8 up to the end of the file there is no thumbnail.
+            If EOF(1) Then
+                FileClose(1)
+                Return Nothing
+            End If
             ahex = Hex([byte](31))
             FileGet(1, [byte], readbyte)
             readbyte = readbyte + 32
@@ -110,6 +116,7 @@ Partial Module Module1
         ' bytes as the start marker is not seen.
         readbyte = readbyte + 32
         FileGet(1, [byte], readbyte)
+        readbyte = readbyte + 32
         ' Stops at the first FF D9 after that point.
         Do Until ahex & Hex([byte](0)) = "FFD9" Or Hex([byte](0)) & Hex([byte](1)) = "FFD9" Or Hex([byte](1)) & Hex([byte](2)) = "FFD9" Or Hex([byte](2)) & Hex([byte](3)) = "FFD9" Or Hex([byte](3)) & Hex([byte](4)) = "FFD9" Or Hex([byte](4)) & Hex([byte](5)) = "FFD9" Or Hex([byte](5)) & Hex([byte](6)) = "FFD9" Or Hex([byte](6)) & Hex([byte](7)) = "FFD9" Or Hex([byte](7)) & Hex([byte](8)) = "FFD9" Or Hex([byte](8)) & Hex([byte](9)) = "FFD9" Or Hex([byte](9)) & Hex([byte](10)) = "FFD9" Or Hex([byte](10)) & Hex([byte](11)) = "FFD9" Or Hex([byte](11)) & Hex([byte](12)) = "FFD9" Or Hex([byte](12)) & Hex([byte](13)) = "FFD9" Or Hex([byte](13)) & Hex([byte](14)) = "FFD9" Or Hex([byte](14)) & Hex([byte](15)) = "FFD9" Or Hex([byte](15)) & Hex([byte](16)) = "FFD9" Or Hex([byte](16)) & Hex([byte](17)) = "FFD9" Or Hex([byte](17)) & Hex([byte](18)) = "FFD9" Or Hex([byte](18)) & Hex([byte](19)) = "FFD9" Or Hex([byte](19)) & Hex([byte](20)) = "FFD9" Or Hex([byte](20)) & Hex([byte](21)) = "FFD9" Or Hex([byte](21)) & Hex([byte](22)) = "FFD9" Or Hex([byte](22)) & Hex([byte](23)) = "FFD9" Or Hex([byte](23)) & Hex([byte](24)) = "FFD9" Or Hex([byte](24)) & Hex([byte](25)) = "FFD9" Or Hex([byte](25)) & Hex([byte](26)) = "FFD9" Or Hex([byte](26)) & Hex([byte](27)) = "FFD9" Or Hex([byte](27)) & Hex([byte](28)) = "FFD9" Or Hex([byte](28)) & Hex([byte](29)) = "FFD9" Or Hex([byte](29)) & Hex([byte](30)) = "FFD9" Or Hex([byte](30)) & Hex([byte](31)) = "FFD9"
             ahex = Hex([byte](31))
