@@ -159,16 +159,24 @@ Partial Module Module1
         Dim newimg As New Bitmap(JpgFile & "_tmp")
 
         Try
-            ' Both items must already exist. Otherwise the Catch logs Module1_012 and JpgFile
-            ' keeps its old content, though it is still set ReadOnly.
+            ' The positions and their references (items 1 and 3) must already exist. Otherwise
+            ' the Catch logs Module1_012 and JpgFile keeps its old content, though it is still
+            ' set ReadOnly.
             Dim pro_lat As PropertyItem = newimg.GetPropertyItem(2)
             Dim pro_lng As PropertyItem = newimg.GetPropertyItem(4)
+            Dim pro_latRef As PropertyItem = newimg.GetPropertyItem(1)
+            Dim pro_lngRef As PropertyItem = newimg.GetPropertyItem(3)
 
-            pro_lat.Value = enc.GetBytes(lat.ToString & vbNullChar)
+            ' Written as MakeLat and _GPSLat read them: the rationals, and the sign as S or W.
+            pro_lat.Value = MakeGPSBytes(lat)
             newimg.SetPropertyItem(pro_lat)
+            pro_latRef.Value = enc.GetBytes(IIf(lat < 0, "S", "N") & vbNullChar)
+            newimg.SetPropertyItem(pro_latRef)
 
-            pro_lng.Value = enc.GetBytes(lng.ToString & vbNullChar)
+            pro_lng.Value = MakeGPSBytes(lng)
             newimg.SetPropertyItem(pro_lng)
+            pro_lngRef.Value = enc.GetBytes(IIf(lng < 0, "W", "E") & vbNullChar)
+            newimg.SetPropertyItem(pro_lngRef)
 
             newimg.Save(JpgFile)
             newimg.Dispose()
@@ -260,6 +268,22 @@ Partial Module Module1
         second = CDbl(sec1) / CDbl(sec2) / 3600.0
 
         Return degree + minutes + second
+    End Function
+
+    ''' <summary>
+    ''' The reverse of MakeLat for the size of degree: whole degrees and minutes over 1, and
+    ''' seconds in hundredths over 100. For example, -25.041667 gives 25/1, 2/1 and 3000/100.
+    ''' </summary>
+    Public Function MakeGPSBytes(ByVal degree As Double) As Byte()
+        Dim Bytes(23) As Byte
+        Dim deg As UInteger = Math.Floor(Math.Abs(degree))
+        Dim min As UInteger = Math.Floor((Math.Abs(degree) - deg) * 60)
+        Dim sec As UInteger = Math.Round(((Math.Abs(degree) - deg) * 60 - min) * 6000)
+        Dim parts() As UInteger = {deg, 1, min, 1, sec, 100}
+        For i As Integer = 0 To 5
+            BitConverter.GetBytes(parts(i)).CopyTo(Bytes, i * 4)
+        Next
+        Return Bytes
     End Function
 
     ''' <summary>
