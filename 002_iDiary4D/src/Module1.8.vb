@@ -97,9 +97,8 @@ Partial Module Module1
             File.SetAttributes(mFile, FileAttributes.Normal)
             Proc.StartInfo.WorkingDirectory = mDir
             Proc.StartInfo.FileName = mExtFile
+            ' The component keeps the started program, so CloseOtherFile can end it.
             Proc.Start()
-            ' Close frees the component's handle; the started program keeps running.
-            Proc.Close()
         Catch ex As System.ComponentModel.Win32Exception
             Dim exStr As String = ex.StackTrace + vbCrLf
             Dim exMsg As String = ex.Message
@@ -129,6 +128,8 @@ Partial Module Module1
         Try
             ' Any exception, for example when no process is running, is logged and not rethrown.
             Proc.Kill()
+            ' Close frees the component's handle.
+            Proc.Close()
         Catch ex As Exception
             Dim exStr As String = ex.StackTrace + vbCrLf
             Dim exMsg As String = ex.Message
