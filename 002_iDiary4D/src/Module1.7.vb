@@ -590,7 +590,8 @@ Partial Module Module1
     Public Function SQL_Execute(ByVal sql As String) As DataTable
 
         Dim conn As String
-        conn = "Provider=SQLOLEDB; Data Source=203.0.113.10; Initial Catalog=PLRS;User ID=sa;Password=YOUR_PASSWORD"
+        ' The server's address and account are settings of the installation (app.config).
+        conn = Configuration.ConfigurationManager.ConnectionStrings("PLRS").ConnectionString
         Dim da As OleDbDataAdapter = New OleDbDataAdapter(sql, conn)
         Dim dt As DataTable = New DataTable
         da.Fill(dt)
