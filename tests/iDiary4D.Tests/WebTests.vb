@@ -74,10 +74,15 @@ Public Class WebTests
     Private Shared Sub WhenShown(ParamArray steps() As KeyValuePair(Of String, Action(Of Form)))
         Dim todo As New List(Of KeyValuePair(Of String, Action(Of Form)))(steps)
         Dim t As New Timer With {.Interval = 100}
+        Dim seen = 0
         AddHandler t.Tick, Sub()
                                If todo.Count = 0 Then t.Stop() : Return
                                Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Name = todo(0).Key AndAlso x.Visible)
                                If f Is Nothing Then Return
+                               ' A window pumps messages while it is shown; it is answered once it waits for the user.
+                               seen += 1
+                               If seen < 2 Then Return
+                               seen = 0
                                Dim act = todo(0).Value
                                todo.RemoveAt(0)
                                f.BeginInvoke(act, f)    ' not within the tick: Mono fires no timer again during its own tick
