@@ -107,12 +107,13 @@ Partial Module ModulePTR
                     itrX.current = 0
                     X = itrX.CurrentItem
 
-                    ' When the first cover range is kept, points up to its recorded end are
-                    ' skipped. The loop stops at the second-last point, so i ends equal to X's
-                    ' index and the last point is never skipped.
+                    ' When the track starts inside the first cover range and that range is
+                    ' kept, points up to its recorded end are skipped. The loop stops at the
+                    ' second-last point, so i ends equal to X's index and the last point is
+                    ' never skipped.
                     If IfOverWrite = 0 Then
                         If coverOverwrite(0) = False Then
-                            If X.CorrectionTime <= overlapEndRecTime(0) Then
+                            If X.CorrectionTime >= overlapStartRecTime(0) And X.CorrectionTime <= overlapEndRecTime(0) Then
                                 For i = itrX.current To itrX.Count - 2
                                     If X.CorrectionTime > overlapEndRecTime(0) Then Exit For
 

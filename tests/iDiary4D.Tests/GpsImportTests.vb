@@ -174,6 +174,13 @@ Public Class GpsImportTests
         Assert.Equal(7, Points.Rows.Count)
         Assert.Equal(121.5001, CDbl(XAt("2012-05-01 02:00:05")), 6)
         Assert.Equal(122.5002, CDbl(XAt("2012-05-01 02:00:10")), 6)
+
+        ' A log that starts before the stored points keeps them and adds its own around them.
+        AnswerOverlap(False)
+        Import(WriteLog("around.txt", Track(-2, 8, dx:=2)))
+        Assert.Equal(11, Points.Rows.Count)
+        Assert.Equal(123.4999, CDbl(XAt("2012-05-01 01:59:55")), 6)
+        Assert.Equal(122.5002, CDbl(XAt("2012-05-01 02:00:10")), 6)
     End Sub
 
     ' "Only valid" overwrites only between the new log's valid fixes and drops its points outside
