@@ -26,7 +26,8 @@ Public Class ThemeTests
         AccountTests.CreateFirstUser(id, "pw")
         Main.TabDataCtrl.SelectedIndex = 0
         ' What the logout clears of the last user's tracks and files, as another test may have
-        ' left them.
+        ' left them, with the listing of its files still pending.
+        Main.TimerListFile.Enabled = False
         GPS_YR = ""
         GPSQueryStr = ""
         For Each f In {"dtTrack", "dtTimeLimit", "DTFile"}
