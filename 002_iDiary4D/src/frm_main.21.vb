@@ -213,8 +213,7 @@ Partial Public Class frm_main
 
                         ' As in the contiguous path, the file's link to the track is cleared,
                         ' and ifGPSLdFile stays 0 for its icon.
-                        sql1 = "update ImportFileRec set MergeLevel = null, ifGPSLink=0, GPSID = null where PID='" & GPSDataTable.Rows(GPSFile).Item("PID").ToString().Replace("'", "''") & "' and FileName='" & GPSDataTable.Rows(GPSFile).Item("FileName").ToString().Replace("'", "''") & "'"
-                        UDB_ExecuteSQL(sql1)
+                        UDB_ExecuteSQL("update ImportFileRec set MergeLevel = null, ifGPSLink=0, GPSID = null where PID=@p0 and FileName=@p1", GPSDataTable.Rows(GPSFile).Item("PID").ToString(), GPSDataTable.Rows(GPSFile).Item("FileName").ToString())
 
                         fileName = Application.StartupPath & "\User\" & UserID & "\File\" & GPSDataTable.Rows(GPSFile).Item("PID") & "\" & GPSDataTable.Rows(GPSFile).Item("FileName")
                         IconsBig.Images.RemoveByKey(fileName)
@@ -224,13 +223,11 @@ Partial Public Class frm_main
                     sql2 = "delete from GPSData" + StartDay & " where GPSTime>='" + StartTime.ToString("s") & "' and GPSTime<='" + EndTime.ToString("s") & "';" & vbCrLf
                     If StartDay <> EndDay Then sql2 += sql2.Replace("GPSData" + StartDay, "GPSData" + EndDay)
                     UDB_ExecuteSQL(sql2)
-                    sql2 = "delete from FlagMark where GPSTime>='" + StartTime.ToString("s") & "' and GPSTime<='" + EndTime.ToString("s") & "'"
-                    UDB_ExecuteSQL(sql2)
+                    UDB_ExecuteSQL("delete from FlagMark where GPSTime>=@p0 and GPSTime<=@p1", StartTime.ToString("s"), EndTime.ToString("s"))
 
                     sql1 = "delete from GPSHistory where GPSID=" + ListViewGPSData.SelectedItems(0).Name
                     UDB_ExecuteSQL(sql1)
-                    sql1 = "delete from GPSLinkTable where GPSID=" + ListViewGPSData.SelectedItems(0).Name
-                    UDB_ExecuteSQL(sql1)
+                    UDB_ExecuteSQL("delete from GPSLinkTable where GPSID=@p0", CInt(ListViewGPSData.SelectedItems(0).Name))
                     ListViewGPSData.SelectedItems(0).Remove() : Application.DoEvents()
                     ProgressBar2.Value += 1
                 Next

@@ -194,6 +194,8 @@ Public Class TrackTests
         Main.showGPSHistory()
         UDB_ExecuteSQL("insert into ImportFileRec(PID,FileName,FileTime,myOwnFile,X,Y,GPSID,ifGPSLink,MergeLevel) values('a','p.jpg','2012-05-01T06:00:20',1,121.5,25.03,3,1,1)")
         UDB_ExecuteSQL("update GPSData2012 set FileName='p.jpg', PID='a' where GPSTime='2012-05-01T06:00:20'")
+        UDB_ExecuteSQL("insert into FlagMark(GPSTime) values ('2012-05-01T06:00:10')")
+        UDB_ExecuteSQL("insert into GPSLinkTable(PPID,GPSID) values (1,3)")
         SelectTracks(0, 2)
         Answer("Yes")
         Main.ts_DelGPSData.PerformClick()
@@ -203,6 +205,8 @@ Public Class TrackTests
         Dim f = UDB_ExecuteSQL("select * from ImportFileRec").Rows(0)
         Assert.Equal(DBNull.Value, f("GPSID"))
         Assert.False(CBool(f("ifGPSLink")))
+        Assert.Equal(0, UDB_ExecuteSQL("select * from FlagMark").Rows.Count)
+        Assert.Equal(0, UDB_ExecuteSQL("select * from GPSLinkTable").Rows.Count)
     End Sub
     <Fact>
     Public Sub OpeningTracksDrawsOneTrackAtMostInStd()
