@@ -277,13 +277,8 @@ Partial Public Class frm_GPSTrack
         t1 = lblStartTime.Text
         t2 = lblEndTime.Text
         ' The labels hold local time, as in the range bars' MouseUp.
-        If intTimeZoneType = 0 Then
-            t1 = t1.AddHours(-dblLocalTimeZone)
-            t2 = t2.AddHours(-dblLocalTimeZone)
-        Else
-            t1 = t1.AddHours(-frm_main.TimeZoneHourForGpsTrack)
-            t2 = t2.AddHours(-frm_main.TimeZoneHourForGpsTrack)
-        End If
+        t1 = ToGMTTime(t1)
+        t2 = ToGMTTime(t2)
 
         If btn_closeGPS4.Text = "關閉衛星數4以下" Then
 
