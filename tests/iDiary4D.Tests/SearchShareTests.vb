@@ -257,8 +257,10 @@ Public Class SearchShareTests
         Assert.Equal(1, poi.Rows.Count)
         Assert.Equal(cls.Rows(0)("CID"), poi.Rows(0)("CID"))
         Assert.Equal("Old hut", poi.Rows(0)("Info"))
-        Assert.Equal(CDbl(Field("CenterX")), CDbl(poi.Rows(0)("X")), 3)
-        Assert.Equal(CDbl(Field("CenterY")), CDbl(poi.Rows(0)("Y")), 3)
+        ' Within half a thousandth of a degree: rounding both to three places fails on a centre
+        ' such as 25.0305, which the pixel of the point misses by a little.
+        Assert.Equal(CDbl(Field("CenterX")), CDbl(poi.Rows(0)("X")), 0.0005)
+        Assert.Equal(CDbl(Field("CenterY")), CDbl(poi.Rows(0)("Y")), 0.0005)
         ' The same text in the same category again is asked about; No keeps one.
         Answer("No", "OK")
         AddPoint("Huts", "Old hut", 20)
