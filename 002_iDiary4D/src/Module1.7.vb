@@ -522,7 +522,7 @@ Partial Module Module1
             ' on every row.
             Dim mCount3 As Integer = Int(gDT.Rows.Count / 100)
             Dim mCount2 As Integer = 0
-            Dim mYear As String = "2000"
+            Dim mYear As String = ""
 
             For i As Integer = 0 To gDT.Rows.Count - 1
                 Dim mT1 As Date = gDT.Rows(i).Item("gpstime")

@@ -94,7 +94,8 @@ Partial Module ModulePTR
                 Dim CurrentTrackLogEnd As PLRS_LogData = TrackDataList(itemTrack).LastSystemLog()
                 ' Without a correction time, the system time is moved back by the device time
                 ' zone, e.g. 10:00 with zone 8 gives 02:00.
-                Dim CurrentTrackEndTime As Date = IIf(CurrentTrackLogEnd.CorrectionTime.Ticks = 0, CurrentTrackLogEnd.SystemTime.AddHours(deviceTimeZone * -1), CurrentTrackLogEnd.CorrectionTime)
+                Dim CurrentTrackEndTime As Date
+                If CurrentTrackLogEnd IsNot Nothing Then CurrentTrackEndTime = IIf(CurrentTrackLogEnd.CorrectionTime.Ticks = 0, CurrentTrackLogEnd.SystemTime.AddHours(deviceTimeZone * -1), CurrentTrackLogEnd.CorrectionTime)
 
                 If CurrentTrackLog1st IsNot Nothing Then
 
@@ -109,8 +110,8 @@ Partial Module ModulePTR
 
                     ' When the track starts inside the first cover range and that range is
                     ' kept, points up to its recorded end are skipped. The loop stops at the
-                    ' second-last point, so i ends equal to X's index and the last point is
-                    ' never skipped.
+                    ' second-last point, so the last point is never skipped. X's index,
+                    ' itrX.current, is where the track's points start.
                     If IfOverWrite = 0 Then
                         If coverOverwrite(0) = False Then
                             If X.CorrectionTime >= overlapStartRecTime(0) And X.CorrectionTime <= overlapEndRecTime(0) Then
@@ -126,7 +127,7 @@ Partial Module ModulePTR
                     X.WriteToDb = True
                     X.RecStatus = "S"
                     Dim TrackStartTime As Date = X.SystemTime
-                    Dim firstGPSDataIndex As Integer = i
+                    Dim firstGPSDataIndex As Integer = itrX.current
 
                     itrX.current = firstGPSDataIndex + 1
                     X = itrX.CurrentItem

@@ -114,6 +114,8 @@ Public Class frm_OverlayGPSDialog
                 coverOverwrite(i) = False
             End If
         Next
+        ' Apply-to-all takes the boxes as they are now, not as they were when it was ticked.
+        If CheckBox2.Checked Then CheckBox2_CheckedChanged(CheckBox2, e)
         Me.DialogResult = Windows.Forms.DialogResult.Yes
 
     End Sub
@@ -151,7 +153,7 @@ Public Class frm_OverlayGPSDialog
     Private Sub CheckBox2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox2.CheckedChanged
         Dim chk As System.Windows.Forms.CheckBox
         If CheckBox2.Checked = True Then
-            If chkSelect.Checked Then
+            If chkSelect.Checked And Panel2.Controls.OfType(Of CheckBox)().All(Function(c) c.Checked) Then
                 If CheckBox1.Checked Then
                     DoAll = 1
                 Else

@@ -48,7 +48,8 @@ Public Class GpsImportTests
 
     ' Answers the next overlap dialog: all stored ranges ticked (overwrite) or none (keep), the
     ' "only valid" and "apply to all" boxes, then Yes, or Cancel. Returns the waiting timer.
-    Friend Shared Function AnswerOverlap(overwrite As Boolean, Optional onlyValid As Boolean = False, Optional applyAll As Boolean = False, Optional cancel As Boolean = False) As Timer
+    Friend Shared Function AnswerOverlap(overwrite As Boolean, Optional onlyValid As Boolean = False, Optional applyAll As Boolean = False, Optional cancel As Boolean = False,
+                                         Optional thenOverwrite As Boolean? = Nothing) As Timer
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()
                                Dim d = Application.OpenForms.OfType(Of frm_OverlayGPSDialog).FirstOrDefault(Function(f) f.Visible)
@@ -59,6 +60,7 @@ Public Class GpsImportTests
                                d.chkSelect.Checked = overwrite
                                d.CheckBox1.Checked = onlyValid
                                d.CheckBox2.Checked = applyAll
+                               If thenOverwrite.HasValue Then d.chkSelect.Checked = thenOverwrite.Value
                                If cancel Then d.btnCancel.PerformClick() Else d.btnYes.PerformClick()
                            End Sub
         t.Start()
@@ -207,6 +209,25 @@ Public Class GpsImportTests
         Assert.Equal(121.5, CDbl(XAt("2012-05-01 02:00:00")), 6)
         Assert.Equal(123.5002, CDbl(XAt("2012-05-01 02:00:10")), 6)
         Assert.Equal(122.5004, CDbl(XAt("2012-05-01 02:00:20")), 6)
+
+        ' Unticked again after "apply to all", the ranges are kept here and in the later overlaps.
+        AnswerOverlap(True, applyAll:=True, thenOverwrite:=False)
+        Import(WriteLog("fourth.txt", Track(0, 4, dx:=3)), WriteLog("fifth.txt", Track(1, 3, dx:=4)))
+        Assert.Equal(2, OverlapShown)
+        Assert.Equal(123.5002, CDbl(XAt("2012-05-01 02:00:10")), 6)
+    End Sub
+
+    ' A database of the time of a single GPSData table has it split into tables by year at login.
+    <Fact>
+    Public Sub AnOldGPSDataTableIsSplitByYearAtLogin()
+        Login("gps10", False)
+        Import(WriteLog("plain.txt", Track(0, 4)))
+        UDB_ExecuteSQL("drop view GPSData; create table GPSData as select * from GPSData2012; drop table GPSData2012")
+        UDB_ExecuteSQL("insert into GPSData(GPSTime,X,Y) values ('2000-03-04T05:06:07',121.5,25.03)")
+        UserDBConnection()
+        Assert.Equal(1, UDB_ExecuteSQL("select * from GPSData2000").Rows.Count)
+        Assert.Equal(5, Points.Rows.Count)
+        Assert.Equal(0, UDB_ExecuteSQL("select * from sqlite_master where type='table' and name='GPSData'").Rows.Count)
     End Sub
 
     <Fact>
@@ -241,13 +262,15 @@ Public Class GpsImportTests
     <Fact>
     Public Sub MarkersSplitTheLogIntoTracks()
         Login("gps8", False)
-        Import(WriteLog("sections.txt", Track(0, 2).Concat(Track(3, 5)).Concat({Pt(6, StartRec), Pt(7), Pt(8, Closed)})))
+        Import(WriteLog("sections.txt", Track(0, 1).Concat(Track(2, 5)).Concat({Pt(6, StartRec), Pt(7), Pt(8, Closed)})))
         Dim h = UDB_ExecuteSQL("select StartRecTime, EndRecTime from GPSHistory order by StartRecTime")
         Assert.Equal(3, h.Rows.Count)
-        Assert.Equal(#2012-05-01 02:00:10#, CDate(h.Rows(0)("EndRecTime")))
-        Assert.Equal(#2012-05-01 02:00:15#, CDate(h.Rows(1)("StartRecTime")))
+        Assert.Equal(#2012-05-01 02:00:05#, CDate(h.Rows(0)("EndRecTime")))
+        Assert.Equal(#2012-05-01 02:00:10#, CDate(h.Rows(1)("StartRecTime")))
         Assert.Equal(#2012-05-01 02:00:35#, CDate(h.Rows(2)("EndRecTime")))
         Assert.Equal(8, Points.Rows.Count)
+        ' A track after one of two points starts at its own first point.
+        Assert.Equal("S", Points.Select("GPSTime = #2012-05-01 02:00:10#")(0)("recStatus"))
     End Sub
 
     ' A point without correction time takes the device clock less the offset of the first
