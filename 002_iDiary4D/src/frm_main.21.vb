@@ -49,9 +49,9 @@ Partial Public Class frm_main
                 StartDay = StartTime.ToString("s").Substring(0, 4)
                 EndDay = EndTime.ToString("s").Substring(0, 4)
                 sql2 = "select * from GPSData" & StartDay & ",ImportFileRec where GPSData" & StartDay & ".GPSTime>='" + StartTime.ToString("s") + "' and GPSData" & StartDay & ".GPSTime<='" + EndTime.ToString("s") + "' and GPSData" & StartDay & ".FileName=ImportFileRec.FileName and GPSData" & StartDay & ".PID=ImportFileRec.PID "
-                ' A range crossing into the next year repeats the same query against the end
-                ' year's table and unions the two results.
-                If StartDay <> EndDay Then sql2 = sql2 & " Union All " + sql2.Replace("GPSData" + StartDay, "GPSData" + EndDay)
+                ' A range crossing into another year is queried through the GPSData view, which
+                ' joins every year's table.
+                If StartDay <> EndDay Then sql2 = sql2.Replace("GPSData" + StartDay, "GPSData")
                 FileTable = UDB_ExecuteSQL(sql2)
                 '--------------删除每一张链接对象-------------------------------
                 DataTableNo = (FileTable.Rows.Count - 1) / 20 + 1
@@ -116,10 +116,10 @@ Partial Public Class frm_main
                 Next
                 Me.fileList.Refresh() : Application.DoEvents()
 
-                ' Statements are joined with ";" so the second year's delete runs in the same
-                ' call.
+                ' Across years the delete goes through the GPSData view, whose trigger deletes from
+                ' each year's table.
                 sql2 = "delete from GPSData" + StartDay & " where GPSTime>='" + StartTime.ToString("s") & "' and GPSTime<='" + EndTime.ToString("s") & "';" & vbCrLf
-                If StartDay <> EndDay Then sql2 += sql2.Replace("GPSData" + StartDay, "GPSData" + EndDay)
+                If StartDay <> EndDay Then sql2 = sql2.Replace("GPSData" + StartDay, "GPSData")
                 UDB_ExecuteSQL(sql2)
 
                 ' FlagMark has no per-year table, so one time-range delete covers it.

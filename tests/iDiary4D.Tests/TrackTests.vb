@@ -185,6 +185,15 @@ Public Class TrackTests
         Assert.Equal(DBNull.Value, f("GPSID"))
         Assert.False(CBool(f("ifGPSLink")))
         Assert.Equal(1, Main.ListViewGPSData.Items.Count)
+        ' Tracks of three years deleted together take the middle year's points too.
+        ImportLog(Track(#6/1/2010#, 3))
+        ImportLog(Track(#6/1/2011#, 3))
+        Main.showGPSHistory()
+        SelectTracks(0, 1, 2)
+        Answer("Yes")
+        Main.ts_DelGPSData.PerformClick()
+        Assert.Equal(0, UDB_ExecuteSQL("select * from GPSHistory").Rows.Count)
+        Assert.Equal(0, UDB_ExecuteSQL("select * from GPSData").Rows.Count)
     End Sub
 
     <Fact>
