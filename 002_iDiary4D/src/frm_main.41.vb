@@ -157,7 +157,7 @@ Partial Public Class frm_main
             End If
             ' The squared planar distance in degrees is compared with the squared radius, so no
             ' square root is needed. Longitude and latitude degrees are weighted equally here.
-            whereString = "(x - " & x & ") * (x - " & x & ") +  (y - " & y & ") * (y - " & y & ") < " & (radRange * radRange)
+            whereString = "(x - " & x.ToString(Globalization.CultureInfo.InvariantCulture) & ") * (x - " & x.ToString(Globalization.CultureInfo.InvariantCulture) & ") +  (y - " & y.ToString(Globalization.CultureInfo.InvariantCulture) & ") * (y - " & y.ToString(Globalization.CultureInfo.InvariantCulture) & ") < " & (radRange * radRange).ToString(Globalization.CultureInfo.InvariantCulture)
         End If
 
         '加上時間範圍限制條件
@@ -248,7 +248,7 @@ Partial Public Class frm_main
         'set y = latitude = 24.0862618, x = longitude = 121.1736601
         If chkRangeLimit.Checked = True Then
             If range > 0 Then
-                whereString = String.Concat("((x - " & x & ") * (x - " & x & ") + (y - ", y & ") * (y - " & y & ") < ", (radRange * radRange) & ")")
+                whereString = String.Concat("((x - " & x.ToString(Globalization.CultureInfo.InvariantCulture) & ") * (x - " & x.ToString(Globalization.CultureInfo.InvariantCulture) & ") + (y - ", y.ToString(Globalization.CultureInfo.InvariantCulture) & ") * (y - " & y.ToString(Globalization.CultureInfo.InvariantCulture) & ") < ", (radRange * radRange).ToString(Globalization.CultureInfo.InvariantCulture) & ")")
             End If
         End If
 

@@ -65,7 +65,7 @@ Partial Public Class frm_main
                 End If
             End If
 
-            dirRange = IIf(Me.txtRange.Text = "", 0, Me.txtRange.Text) * 1000
+            dirRange = IIf(Me.txtRange.Text = "" Or Not IsNumeric(Me.txtRange.Text), 0, Me.txtRange.Text) * 1000
             Dim sqlDir As String = ""
             Dim degreeR As Double = dirRange / 1000 / 111.3195
             If type = "" Then
@@ -77,7 +77,7 @@ Partial Public Class frm_main
                 If type = "topdir" Or type = "dir" Then
                     If dirRange > 0 Then
 
-                        sqlDir = sqlDir & " and (x - " & searchCenterX & ") * (x - " & searchCenterX & ") +  (y - " & searchCenterY & ") * (y - " & searchCenterY & ") < " & (degreeR * degreeR)
+                        sqlDir = sqlDir & " and (x - " & searchCenterX.ToString(Globalization.CultureInfo.InvariantCulture) & ") * (x - " & searchCenterX.ToString(Globalization.CultureInfo.InvariantCulture) & ") +  (y - " & searchCenterY.ToString(Globalization.CultureInfo.InvariantCulture) & ") * (y - " & searchCenterY.ToString(Globalization.CultureInfo.InvariantCulture) & ") < " & (degreeR * degreeR).ToString(Globalization.CultureInfo.InvariantCulture)
                     End If
 
                     If chkTimeLimitSpace.Checked Then
@@ -237,7 +237,7 @@ Partial Public Class frm_main
                         ' Comparing squared distances avoids a square root. The radius is
                         ' converted from km to degrees at 111.3195 km per degree. For example, 5
                         ' km gives 0.0449 degrees, compared as 0.00202.
-                        sqlDir = sqlDir & " and (x - " & searchCenterX & ") * (x - " & searchCenterX & ") +  (y - " & searchCenterY & ") * (y - " & searchCenterY & ") < " & (degreeR * degreeR)
+                        sqlDir = sqlDir & " and (x - " & searchCenterX.ToString(Globalization.CultureInfo.InvariantCulture) & ") * (x - " & searchCenterX.ToString(Globalization.CultureInfo.InvariantCulture) & ") +  (y - " & searchCenterY.ToString(Globalization.CultureInfo.InvariantCulture) & ") * (y - " & searchCenterY.ToString(Globalization.CultureInfo.InvariantCulture) & ") < " & (degreeR * degreeR).ToString(Globalization.CultureInfo.InvariantCulture)
                     End If
 
                     If chkTimeLimitSpace.Checked Then

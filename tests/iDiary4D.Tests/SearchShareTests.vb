@@ -104,11 +104,22 @@ Public Class SearchShareTests
         OpenSearch("sam")
         Dim near = AddTrack(1, 0.001, 100, 5)
         Dim high = AddTrack(2, 1.0, 3000, 80)
-        ' Within 1 km of the map centre.
+        Dim photo = ThemeTests.AddFile("Trip", "a.jpg")
+        UDB_ExecuteSQL("update ImportFileRec set X=@p0, Y=@p1 where FID=@p2", CDbl(Field("CenterX")) + 0.001, Field("CenterY"), photo)
+        ' Within 1 km of the map centre, also where a comma is the decimal separator; the album
+        ' found lists the photo.
         Main.chkRangeLimit.Checked = True
         Main.txtRange.Text = "1"
-        Click(Main.btnStartSearch)
-        Assert.Equal({near}, Found("gps"))
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("fr-FR")
+        Try
+            Click(Main.btnStartSearch)
+            Assert.Equal({near}, Found("gps"))
+            Main.TreeViewSearch.SelectedNode = Main.TreeViewSearch.Nodes("dir").Nodes("Trip")
+            Assert.Equal({"a.jpg"}, Main.fileList.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray())
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
         Main.chkRangeLimit.Checked = False
         ' At least 2000 m high.
         Main.chkZ.Checked = True
