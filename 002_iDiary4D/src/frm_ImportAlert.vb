@@ -152,12 +152,13 @@ Public Class frm_ImportAlert
             sourcefile = filelistall(i)
             ' The file is read through the path as picked and keeps a lower-cased name in the album.
             filename = LCase(Strings.Right(filelistall(i), Strings.Len(filelistall(i)) - Strings.InStrRev(filelistall(i), "\")))
-            ' The loop keeps asking until the name is at most 50 characters long.
+            ' The loop keeps asking until the name is at most 50 characters long and not empty,
+            ' which is what Cancel gives.
             If filename.Length > 50 Then
                 MsgBox(filename & My.Resources.String0554)
-                Do While filename.Length > 50
+                Do While filename.Length > 50 Or filename = ""
                     filename = InputBox(My.Resources.String0555, My.Resources.String0011)
-                    If filename.Length <= 50 Then Exit Do
+                    If filename.Length <= 50 And filename <> "" Then Exit Do
                 Loop
             End If
             destfile = Application.StartupPath + "\User\" + UserID + "\File\" + pname + "\" + filename

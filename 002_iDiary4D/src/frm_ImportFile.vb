@@ -343,6 +343,7 @@ Public Class frm_ImportFile
         ' for the file.
         Dim ret As IntPtr = SHGetFileInfo(strFileName, 0, SHFI, Marshal.SizeOf(SHFI), SHGFI_ICON)
         bitmap = Icon.FromHandle(SHFI.hIcon).ToBitmap()
+        DestroyIcon(SHFI.hIcon)
         ' The key is the full path, and it must equal the ImageKey given to the list item
         ' (foundfile) for the icon to show.
         Icons32.Images.Add(strFileName.ToString, bitmap)
@@ -421,6 +422,7 @@ Public Class frm_ImportFile
 
         Catch ex As Exception
         End Try
+        DestroyIcon(SHFI.hIcon)
     End Sub
 
     Private Sub ListView1_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ListView1.MouseClick

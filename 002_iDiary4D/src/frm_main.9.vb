@@ -270,10 +270,10 @@ Partial Public Class frm_main
             ' are copied before File.Move, and then both databases are pointed at the new folder.
             If tmpString <> destDir Then
 
-                SetINIKey(fileList.SelectedItems.Item(j).Text, "memo", GetINIKey(srcDir, "memo", "", srcIniFile), destIniFile)
-                SetINIKey(fileList.SelectedItems.Item(j).Text, "keyword", GetINIKey(srcDir, "keyword", "", srcIniFile), destIniFile)
-                SetINIKey(fileList.SelectedItems.Item(j).Text, "lat", GetINIKey(srcDir, "lat", "", srcIniFile), destIniFile)
-                SetINIKey(fileList.SelectedItems.Item(j).Text, "lng", GetINIKey(srcDir, "lng", "", srcIniFile), destIniFile)
+                SetINIKey(srcDir, "memo", GetINIKey(srcDir, "memo", "", srcIniFile), destIniFile)
+                SetINIKey(srcDir, "keyword", GetINIKey(srcDir, "keyword", "", srcIniFile), destIniFile)
+                SetINIKey(srcDir, "lat", GetINIKey(srcDir, "lat", "", srcIniFile), destIniFile)
+                SetINIKey(srcDir, "lng", GetINIKey(srcDir, "lng", "", srcIniFile), destIniFile)
 
                 System.IO.File.Move(fileList.SelectedItems.Item(j).Name, destFile)
                 sql1 = "update ImportFileRec set PID='" & tmpString.Replace("'", "''") & "' where PID='" & destDir.Replace("'", "''") & "' and Filename='" & srcDir.Replace("'", "''") & "'"
@@ -387,7 +387,7 @@ Partial Public Class frm_main
 
                 basedir = Application.StartupPath & "\User\" & UserID & "\file\" & tmp3
                 inifile = basedir & "\plrs.ini"
-                tmp = fileList.SelectedItems.Item(i).Text
+                tmp = fileList.SelectedItems.Item(i).Name.Substring(fileList.SelectedItems.Item(i).Name.LastIndexOf("\"c) + 1)
                 tmp2 = ""
                 ' Clears the keyword in plrs.ini and in ImportFileRec for each selected file.
                 SetINIKey(tmp, "keyword", tmp2, inifile)

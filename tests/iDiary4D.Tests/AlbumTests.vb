@@ -432,6 +432,11 @@ Public Class AlbumTests
         WaitFor(Function() Forms.frm_main.fileList.Items.Count = 3)
         SelectFiles("a.jpg")
         Raise("fileList_AfterLabelEdit", New LabelEditEventArgs(0, "moved memo"))
+        ' Listed again, the file shows its name and memo.
+        Forms.frm_main.TreeViewDir.SelectedNode = AlbumNode("Other")
+        Forms.frm_main.TreeViewDir.SelectedNode = AlbumNode("Trip")
+        WaitFor(Function() Forms.frm_main.fileList.Items.Cast(Of ListViewItem).Any(Function(i) i.Text.EndsWith("moved memo")))
+        SelectFiles("a.jpg")
         Dim items = Forms.frm_main.fileList.SelectedItems.Cast(Of ListViewItem).ToArray()
         Dim data As New DataObject("System.Windows.Forms.ListViewItem()", items)
         ' Below the last album no node takes the files.
@@ -606,15 +611,29 @@ Public Class AlbumTests
         Dim doc = Path.Combine(src, "notes.txt")
         File.WriteAllText(doc, "hello")
         File.SetLastWriteTime(doc, New Date(2018, 1, 2, 3, 4, 5))
+        ' A name of over 50 characters is asked for again until one is given; Cancel gives none.
+        Dim longName = MakeJpg(src, New String("l"c, 51) & ".jpg", "-DateTimeOriginal=2019:05:07 07:08:09")
+        Dim names As New Queue(Of String)({Nothing, "short.jpg"})
+        Dim rename As New Timer With {.Interval = 100}
+        AddHandler rename.Tick, Sub()
+                                    Dim box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso f.GetType Is GetType(Form))
+                                    If box Is Nothing Then Exit Sub
+                                    Dim name = names.Dequeue()
+                                    If names.Count = 0 Then rename.Stop()
+                                    If name IsNot Nothing Then box.Controls.OfType(Of TextBox).Single.Text = name
+                                    box.Controls.OfType(Of Button).First(Function(b) b.Text = If(name Is Nothing, "Cancel", "OK")).PerformClick()
+                                End Sub
         Forms.frm_main.ts_ImportFile.PerformClick()
-        PickFiles(a, doc)
+        PickFiles(a, doc, longName)
         Forms.frm_ImportFile.btnAddFile.PerformClick()
-        Assert.Equal(2, Forms.frm_ImportFile.ListView1.Items.Count)
+        Assert.Equal(3, Forms.frm_ImportFile.ListView1.Items.Count)
         Forms.frm_ImportFile.btnImportFile.PerformClick()
         Assert.Equal("2019-05", Forms.frm_ImportAlert.TextAddDir.Text)
         Forms.frm_ImportAlert.chkFileDel.Checked = True
-        Answer("Yes", "No")
+        Answer("Yes", "OK", "No", "No")
+        rename.Start()
         Forms.frm_ImportAlert.Button2.PerformClick()
+        rename.Stop()
         ' The originals are deleted on a thread of their own.
         Dim until = Now.AddSeconds(10)
         Do While File.Exists(a) And Now < until
@@ -625,7 +644,7 @@ Public Class AlbumTests
         Assert.Equal(1, dir.Rows.Count)
         Assert.Equal("2019-05", dir.Rows(0)("DirName"))
         Dim rec = UDB_ExecuteSQL("select * from ImportFileRec order by Filename")
-        Assert.Equal(2, rec.Rows.Count)
+        Assert.Equal(3, rec.Rows.Count)
         Assert.Equal("a.jpg", rec.Rows(0)("Filename"))
         Assert.Equal(New Date(2019, 5, 6, 7, 8, 9), CDate(rec.Rows(0)("FileTime")))
         Assert.Equal(New Date(2018, 1, 2, 3, 4, 5), CDate(rec.Rows(1)("FileTime")))
@@ -634,6 +653,7 @@ Public Class AlbumTests
         ' exiftool cleared the orientation of the copy.
         Assert.Equal(0, ReadJpgOrientation(Path.Combine(album, "a.jpg")))
         Assert.True(File.Exists(Path.Combine(album, "notes.txt")))
+        Assert.True(File.Exists(Path.Combine(album, "short.jpg")))
         Assert.Contains("[notes.txt]", File.ReadAllText(Path.Combine(album, "plrs.ini")))
     End Sub
 End Class
